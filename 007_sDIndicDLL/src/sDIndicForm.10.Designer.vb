@@ -1,0 +1,67 @@
+Partial Class sDIndicForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TLP6TSMI3_0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TLP6TSMI3_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI3_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents TLP5TSMI4_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI4_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI4_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI3_0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TLP5TSMI3_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI4_0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents buyEvenTbx3 As System.Windows.Forms.TextBox
+    Friend WithEvents buyEvenTbx2 As System.Windows.Forms.TextBox
+    Friend WithEvents buyEvenTbx1 As System.Windows.Forms.TextBox
+    Friend WithEvents buyEvenCbx3 As System.Windows.Forms.CheckBox
+    Friend WithEvents buyEvenCbx2 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents buyEvenCbx1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents buyAddTbx2 As System.Windows.Forms.TextBox
+    Friend WithEvents buyAddTbx1 As System.Windows.Forms.TextBox
+    Friend WithEvents buyAddCbx2 As System.Windows.Forms.CheckBox
+    Friend WithEvents buyAddCbx1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents buyNum As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox16 As System.Windows.Forms.GroupBox
+    Friend WithEvents sellEvenTbx3 As System.Windows.Forms.TextBox
+    Friend WithEvents sellEvenTbx2 As System.Windows.Forms.TextBox
+    Friend WithEvents sellEvenTbx1 As System.Windows.Forms.TextBox
+    Friend WithEvents sellEvenCbx3 As System.Windows.Forms.CheckBox
+    Friend WithEvents sellEvenCbx2 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents sellEvenCbx1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox15 As System.Windows.Forms.GroupBox
+    Friend WithEvents sellAddNum As System.Windows.Forms.TextBox
+    Friend WithEvents sellAddTbx2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents sellAddTbx1 As System.Windows.Forms.TextBox
+    Friend WithEvents sellAddCbx2 As System.Windows.Forms.CheckBox
+    Friend WithEvents sellAddCbx1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents buyAddNum As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents sellNum As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents CLBsell As System.Windows.Forms.CheckedListBox
+    Friend WithEvents sellAddTimes As System.Windows.Forms.TextBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents buyAddTimes As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents GroupBox17 As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Public WithEvents PBX3 As System.Windows.Forms.PictureBox
+    Friend WithEvents sellRevBuy As System.Windows.Forms.CheckBox
+
+End Class

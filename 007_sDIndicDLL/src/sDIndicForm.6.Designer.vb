@@ -1,0 +1,49 @@
+Partial Class sDIndicForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents 運算元1開根號TSTB As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents PC1TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NToolStripMenuItem12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem41 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents PCupperTSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PClowerTSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 資料來源2GroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents MenuStrip6 As System.Windows.Forms.MenuStrip
+    Friend WithEvents k棒選擇2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2tickTSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2分k1TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2分k5TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2分k10TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2分k15TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2分k30TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2分k60TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2自訂分kTSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 自訂分K2TSTB As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents 線型2日kTSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2週kTSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 線型2月kTSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 數值2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Open2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents High2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Low2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Close2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Volume2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents MenuStrip7 As System.Windows.Forms.MenuStrip
+    Friend WithEvents 函式庫選擇2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 函數2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SUM2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem78 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripTextBox5 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents MAX2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem80 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripTextBox6 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents MIN2TSMI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem82 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripTextBox7 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents MEDIUM2TSMI As System.Windows.Forms.ToolStripMenuItem
+End Class

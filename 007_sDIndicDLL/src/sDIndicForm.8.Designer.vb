@@ -1,0 +1,53 @@
+Partial Class sDIndicForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripMenuItem18 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem19 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem37 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Equ As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Ueq As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Button13 As System.Windows.Forms.Button
+    Friend WithEvents Button17 As System.Windows.Forms.Button
+    Friend WithEvents Button16 As System.Windows.Forms.Button
+    Friend WithEvents Button15 As System.Windows.Forms.Button
+    Friend WithEvents Button14 As System.Windows.Forms.Button
+    Friend WithEvents Button22 As System.Windows.Forms.Button
+    Friend WithEvents Button21 As System.Windows.Forms.Button
+    Friend WithEvents Button20 As System.Windows.Forms.Button
+    Friend WithEvents Button19 As System.Windows.Forms.Button
+    Friend WithEvents Button18 As System.Windows.Forms.Button
+    Friend WithEvents Button23 As System.Windows.Forms.Button
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents RichTextBox3 As System.Windows.Forms.RichTextBox
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Public WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Public WithEvents PBX2 As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
+    Friend WithEvents TableLayoutPanel4 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents CLB1 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents TLP5MS1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP5TSMI1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5TSMI1_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
+    Friend WithEvents vNum As System.Windows.Forms.TextBox
+    Friend WithEvents RadioButton5 As System.Windows.Forms.RadioButton
+    Public WithEvents Button26 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents CLBbuy As System.Windows.Forms.CheckedListBox
+    Friend WithEvents TSMI_Ucross As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSMI_Dcross As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CLB3 As System.Windows.Forms.CheckedListBox
+    Friend WithEvents TLP5TSMI1_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5TSMI1_2 As System.Windows.Forms.ToolStripMenuItem
+End Class

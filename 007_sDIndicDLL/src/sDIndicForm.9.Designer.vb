@@ -1,0 +1,54 @@
+Partial Class sDIndicForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TLP5TSMI1_3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5TSMI1_4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5MS0 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP5TSMI0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5MS2 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP5MS3 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP5TSMI3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5MS4 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP5TSMI4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5TSMI1_5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5TSMI1_5_0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TLP5TSMI2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP5TSMI2_0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TLP7 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TLP7MS1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP7TSMI1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI1_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI1_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7MS0 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP7TSMI0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI0_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI0_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI0_1_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI0_1_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7MS2 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP7TSMI2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7MS3 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP7TSMI３ As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7MS4 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP7TSMI4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI2_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP7TSMI2_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents TLP6MS1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP6TSMI1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI1_0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI1_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI1_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI1_3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI1_4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI1_5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI1_5_0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TLP6MS0 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP6TSMI0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6MS2 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP6TSMI2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TLP6TSMI2_0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents TLP6MS3 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TLP6TSMI3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CLB2 As System.Windows.Forms.CheckedListBox
+End Class

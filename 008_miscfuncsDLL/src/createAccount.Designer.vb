@@ -1,0 +1,3 @@
+Partial Class createAccount
+
+End Class
