@@ -1,8 +1,9 @@
 Partial Public Class TCPCli
     Implements IDisposable
 
-    Public Shared ipAddrServ As String = ""
-    Public Shared portServ As Integer = 8004
+    ' appSettings "serverIP" / "serverPort" (App.config) point the client at a chosen server, e.g. 127.0.0.1.
+    Public Shared ipAddrServ As String = System.Configuration.ConfigurationManager.AppSettings("serverIP") & ""
+    Public Shared portServ As Integer = CInt(If(System.Configuration.ConfigurationManager.AppSettings("serverPort"), "8004"))
     Public Sub chgPort()
         portServ = 8004 + (portServ - 8004 + 1) Mod serverCnt
     End Sub
@@ -226,6 +227,20 @@ resnd:
         End If
 
     End Sub
+
+    Public Function tcpIni() As Integer
+        Try
+            Call getIPfromHostname()
+            If Not connectToServer(ipAddrServ, portServ, loginName) Then
+                Return 1
+            End If
+
+        Catch ex As Exception
+            MsgBox("無法連接至伺服器，請檢查您的網路連線。")
+            Return 1
+        End Try
+        Return 0
+    End Function
 
     Private Function waitTillreadDone(ByVal waitTime As Integer, Optional ByVal str As String = Nothing) As Object
         Dim a As Integer = 0

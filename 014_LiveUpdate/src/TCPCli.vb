@@ -5,7 +5,7 @@ Imports System.Threading
 Public Class TCPCli
     Private ipAddrServ As String = ""
     Private portServ As Integer = globalVars.portServ
-    Private serverHostName As String = "update-host.example"
+    Private serverHostName As String = globalVars.serverHostName
     Private sockErr As String = ("無法連至伺服器, 請檢查您的網路或是伺服器目前無回應。")
     Public tcpThd As Threading.Thread
     Public readBuffer(16383) As Byte

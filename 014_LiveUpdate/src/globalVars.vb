@@ -3,8 +3,8 @@ Imports System.IO
 Imports Ionic.Zip
 Public Module globalVars
     Public ipAddrServ As String = ""
-    Public portServ As Integer = 8000
-    Public serverHostName As String = "update-server.example"
+    Public portServ As Integer = System.Configuration.ConfigurationManager.AppSettings("updatePort")
+    Public serverHostName As String = System.Configuration.ConfigurationManager.AppSettings("updateHost")
     Public disBoardUrl As String = "http://board.example/news"
     Public commonPWD As String = "YOUR_ZIP_PASSWORD"
     Public tcpc1 As TCPCli

@@ -6,8 +6,8 @@ Public Class liveupdate
     Dim ttimer As System.Windows.Forms.Timer
     Dim tnumFilesIsUpdated As Integer = -99
 
-    Dim ISP_static_ip As String = "203.0.113.10"
-    Dim serverHostName As String = "update-server.example"
+    Dim ISP_static_ip As String = globalVars.serverHostName
+    Dim serverHostName As String = globalVars.serverHostName & ":" & portServ
 
     Dim numFilesToUpdate, numFilesIsUpdated, bytesToUpdate, bytesIsUpdated As Single
     Dim ccurdir As String = CurDir()
@@ -16,7 +16,7 @@ Public Class liveupdate
 
     Dim curDLfn As String
     Dim outDN As String
-    Dim progName As String = "WelviVia.exe"
+    Dim progName As String = "FutureLearning.exe"
     Dim thrd As Thread
 
     Public FLlogDir As String = ""
@@ -83,7 +83,7 @@ Public Class liveupdate
     Private Sub getprogramfile()
 
         outDN = ccurdir & "\tmp\"
-        Dim ServURL As String = "http://" + serverHostName + "/liveupdate2/WelviVia/"
+        Dim ServURL As String = "http://" + serverHostName + "/liveupdate2/FutureLearning/"
         Dim TGfn As String = ""
         Dim bpname As String = "liveupdate.exe"
         Dim mainprogname As String = outDN + progName
