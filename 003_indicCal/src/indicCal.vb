@@ -613,7 +613,7 @@ Public Module indicCal
                 indicSrcVI = paras.indicSrcVI : indicSrc = paras.indicSrc
                 ind = paras.ind - paras.tstarti + (ind - paras.ind)
             End If
-            If tind >= paras.indic.Length Then ReDim paras.indic(tind)
+            If tind >= paras.indic.Length Then ReDim Preserve paras.indic(tind) : indic = paras.indic
             If paras.indic(tind) Is Nothing Then ReDim paras.indic(tind)(1)
             ' paraObj(0) = 0 uses the passed sums directly: up 6 and down 2 give 75.
             ' paraObj(5) = 1 reports 100 minus the value, and no movement at all gives 50.
@@ -1345,9 +1345,9 @@ Public Module indicCal
         Dim tv As Single, pv() As Single, pVBs As Single, dta() As Object
         Try
             Dim tind As Integer = tparas.ind - tparas.tstarti
-            ' The previous total is added only when tind > 1, so rows 0 and 1 hold just their
+            ' The previous total is added from tind 1 on, so only row 0 holds just its
             ' own value.
-            If tind > 1 Then
+            If tind > 0 Then
                 pv = tparas.indic(tind - 1)
                 If pv IsNot Nothing Then pVBs = pv(0)
             End If
@@ -1450,10 +1450,10 @@ Public Module indicCal
                     If pdarr IsNot Nothing Then arlist.Add(getKValue(pdarr, tparas.mode, tparas.ct))
                 Next
             End If
-            ' Values stay in newest-first order and index Count / 2 is rounded to even: 5
-            ' values and 3 values both pick index 2. With no values the lookup throws, which
+            ' Values are sorted and index Count \ 2 is the middle: 5
+            ' values pick index 2, 3 values index 1. With no values the lookup throws, which
             ' is logged, and nothing is stored.
-            saveToSArray(tparas.indic, tind, CSng(arlist(arlist.Count / 2)))
+            arlist.Sort() : saveToSArray(tparas.indic, tind, CSng(arlist(arlist.Count \ 2)))
         Catch ex As Exception
             Dim exStr As String = ex.ToString
             sendLogStrToServer(exStr)
@@ -1463,7 +1463,7 @@ Public Module indicCal
         Dim dI As Integer, pdarr() As Object, pdarr2() As Single, tv As Single, calRe As Boolean
         Try
             Dim tind As Integer = tparas.ind - tparas.tstarti
-            pdarr2 = tparas.indic(tind - 1)
+            If tind >= tlens Then pdarr2 = tparas.indic(tind - 1)
             If pdarr2 IsNot Nothing Then
                 tv = pdarr2(0)
                 If tparas.indicSrc IsNot Nothing Then

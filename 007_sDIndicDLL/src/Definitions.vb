@@ -15,7 +15,7 @@ Public Enum equStatus
     isDoubleValue = 6
     isLogicValue = 7
     isArrayValue = 8
-    inKsrc = 9
+    inKsrc = 9 : eqs_lastE_shouldbe_single = 10 : eqs_lastE_shouldbe_bool = 11 : eqs_lastE_should_be_like_single_or_Object_of_array_or_indi_or_bool_or_oo = 12
     isEnd = 999
 End Enum
 

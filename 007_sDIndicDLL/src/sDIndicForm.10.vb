@@ -25,7 +25,7 @@ Imports miscDLL.msc
 Imports miscDLL.ecrpt
 #End Region
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+'<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class sDIndicForm
     Inherits System.Windows.Forms.Form
 

@@ -9,7 +9,7 @@ Partial Public Class sDIndicForm
     ''' One entry per panel. Each element holds a Single array with the top-left of a circle's box
     ''' and its index in the source array.
     ''' </summary>
-    Dim objArea()() As Object
+    'Dim objArea()() As Object
 #End Region
 
 #Region "Const"

@@ -15,7 +15,7 @@ Partial Public Class sDIndicForm
     ''' <summary>
     ''' Per panel, one Single() per item: left, top, item index.
     ''' </summary>
-    Private objArea()() As Object
+    'Private objArea()() As Object
 
     ' indicObj global setting
 

@@ -177,7 +177,7 @@ Partial Public Class sDIndicForm
     ''' compiles only with Option Strict Off. Resizing the outer array leaves every inner entry as
     ''' Nothing, so each row must be allocated on its own before it is indexed.
     ''' </summary>
-    Private objArea()()
+    'Private objArea()()
     Public funcMode As Integer
     Private isOverPbx As Integer
     Private userData() As String
@@ -199,8 +199,8 @@ Partial Public Class sDIndicForm
     Private Const GV_des As String = "得到Ｋ棒運算過後的值，並儲存為常數"
     '----------------------------------------------------------------
 
-    Private lObjParasInd As Integer 'Link物件所選的Parameter Index
-    Private condKParasInd As Integer '條件式物件K棒所選的Parameter Index
+    'Private lObjParasInd As Integer 'Link物件所選的Parameter Index
+    'Private condKParasInd As Integer '條件式物件K棒所選的Parameter Index
 
     'Variables used for send schedule
     Private sendTime As Integer

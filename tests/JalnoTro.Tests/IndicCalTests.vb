@@ -1,0 +1,75 @@
+Imports indicCal
+
+Public Class IndicCalTests
+    ' Bar rows for chart type "5" (minutes): getKValue reads field 1 high from column 2, 2 low
+    ' from column 3 and 3 close from column 4.
+    Private Shared Function Bar(h As Single, l As Single, c As Single) As Object()
+        Return New Object() {0, c, h, l, c, 0}
+    End Function
+
+    Private Shared Function Closes(ParamArray c() As Single) As Object()
+        Return c.Select(Function(v) CObj(Bar(v, v, v))).ToArray()
+    End Function
+
+    Private Shared Function Paras(dt() As Object, ind As Integer, tstarti As Integer, rows As Integer, ParamArray pObj() As Object) As para_struct
+        Dim p As New para_struct With {.dt = dt, .ind = ind, .tstarti = tstarti, .ct = "5", .mode = 3, .pObj = pObj, .tFVArealInd = UBound(dt)}
+        ReDim p.indic(rows - 1)
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub KDMovesEachLineAThirdAndHalfWayAndWeighsJ()
+        ' RSV of close 106 in 90..110 is 80; K 50 -> 60 (s1 3), D 50 -> 55 (s2 2), J = 3*60 - 2*55.
+        Dim p = Paras({Bar(100, 100, 100), Bar(110, 90, 106)}, 1, 0, 2, 1, 3, 2, 0, 0, 0, 0, 0, 0, 0, 0, 0, "3,2")
+        p.indic(0) = {50, 50, 50}
+        calSingleKD(p)
+        Assert.Equal(New Single() {60, 55, 70}, p.indic(1))
+    End Sub
+
+    <Fact>
+    Public Sub RSIFromUpAndDownMovesOverTwoLengths()
+        ' Closes 100, 103, 101, 105: last 2 moves up 4 / down 2 -> 66.7; last 3 up 7 / down 2 -> 77.8.
+        Dim p = Paras(Closes(100, 103, 101, 105), 3, 0, 4, 0, 2, 3, 0, 0, 0, 0, 0, 0, 0, 3, 3)
+        Dim up() As Single = {0, 0}, dn() As Single = {0, 0}
+        calSingleRSI(3, p, up, dn)
+        calRSI(3, 3, p, up, dn)
+        Assert.Equal(66.667, p.indic(3)(0), 3)
+        Assert.Equal(77.778, p.indic(3)(1), 3)
+        ' A row past the end of indic is added to the caller's array (issue 11: ReDim without Preserve).
+        p.indic = New Single(-1)() {}
+        calRSI(3, 0, p, up, dn)
+        Assert.Equal(66.667, p.indic(0)(0), 3)
+    End Sub
+
+    <Fact>
+    Public Sub MACDIsShortMinusLongEMAAndDEAAveragesDIF()
+        ' EMA(1) of 104 is 104; EMA(3) weighs 104 by 1/2 and the earlier 100s by 1/4, 1/8 ... (14 bars).
+        Dim p = Paras(Closes(100, 100, 100, 100, 100, 100, 104), 6, 5, 2, 1, 3, 3, 0, 0, 0, 0, 0, 3, 3)
+        p.indic(0) = {0, 0}
+        calSingleMACD(6, p)
+        Assert.Equal(2.0061, p.indic(1)(0), 3)
+        Assert.Equal(1.0031, p.indic(1)(1), 3)
+    End Sub
+
+    <Fact>
+    Public Sub BBIsMeanPlusMinusKPopulationSD()
+        Dim p = Paras(Closes(98, 102, 98, 102), 3, 0, 4, 4, 2)
+        calSingleBB(p, 3)
+        Assert.Equal(New Single() {104, 100, 96}, p.indic(3))
+    End Sub
+
+    <Fact>
+    Public Sub ACUSUMAndMEDIUMOverCloses()
+        Dim a = Paras(Closes(4, 7, 5, 8), 0, 0, 4), s = Paras(a.dt, 0, 0, 4), m = Paras(a.dt, 2, 0, 4)
+        For i = 0 To 3
+            a.ind = i : calACU(a)
+            s.ind = i : calSUM(s, 3)
+        Next
+        ' issue 11: ACU left row 0 out of row 1; SUM read row -1 at row 0.
+        Assert.Equal({4.0F, 11, 16, 24}, a.indic.Select(Function(r) r(0)))
+        Assert.Equal({4.0F, 11, 16, 20}, s.indic.Select(Function(r) r(0)))
+        ' MEDIUM of 4, 7, 5 is the middle value once sorted (issue 11).
+        calMEDIUM(m, 3)
+        Assert.Equal(5.0F, m.indic(2)(0))
+    End Sub
+End Class
