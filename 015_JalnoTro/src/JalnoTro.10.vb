@@ -36,7 +36,7 @@ Partial Public Class JalnoTro
             End If
             ' Entries are "date~..."; only the date part is kept.
             TXdataDate = Split(sa(0), "~")(0)
-        ElseIf typeMode = trendType.specificDay Then
+        ElseIf typeMode = trendType.specificDate Then
             Dim monInd As Integer
             Dim tX_MonInfo As Object() = MonInfo(dTselectedInd)
             Dim date1 As System.DateTime
@@ -180,7 +180,7 @@ Partial Public Class JalnoTro
             End If
             If sa(0) = TXdataDate Then isLoadSameDay = True
             TXdataDate = sa(0)
-        ElseIf typeMode = trendType.specificDay Then
+        ElseIf typeMode = trendType.specificDate Then
             Dim date1 As System.DateTime
             date1 = DTP1.Value
             Dim targetDate As String = date1.Year & Format(date1.Month, "00") & Format(date1.Day, "00")

@@ -7,9 +7,9 @@ Imports miscDLL.miscFuncs
 Partial Public Class JalnoTro
     Inherits System.Windows.Forms.Form
 
-    Public dFVArray()(), tFVArray()() As Object
+    'Public dFVArray()(), tFVArray()() As Object
 
-    Private dFVArray2()(), tFVArray2()(), tFVArray3()() As Object
+    'Private dFVArray2()(), tFVArray2()(), tFVArray3()() As Object
 
     Public Sub updatetranDetail()      '20120507 add ind
         If tranDetail_M.tranDetail Is Nothing OrElse tranDetail_M.tranDetail.IsDisposed Then Exit Sub

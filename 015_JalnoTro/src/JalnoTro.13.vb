@@ -154,7 +154,7 @@ Partial Public Class JalnoTro
             updateFastForm(True)
             UpdateDailyLabel(TimeToShow, ShowTimeOnly, False)
             For i As Integer = 0 To UBound(tkchart)
-                If kcLayout(i + 1).showStatus <> LAYOUT_NOW.NO Then
+                If kcLayout(i + 1).showStatus <> kcShowStatus.isHidden Then
                     tkchart(i).forceDraw = 1
                     tkchart(i).DrawAll(False, Nothing)
                 End If
@@ -215,7 +215,7 @@ Partial Public Class JalnoTro
                     End If
                 End If
                 For j As Integer = 0 To 4
-                    If kcLayout(j + 1).showStatus <> LAYOUT_NOW.NO Then
+                    If kcLayout(j + 1).showStatus <> kcShowStatus.isHidden Then
                         Dim dateTmp As String = tkchart(j).txdatestr
                         tkchart(j).txdatestr = TXdataDate
                         iniSdindicWhenLoad(j, False, True, tkchart(j))
@@ -250,7 +250,7 @@ Partial Public Class JalnoTro
                         startTime = CInt(dFVArray(startInd)(0))
                     End If
                     For k As Integer = 0 To UBound(tkchart)
-                        If kcLayout(k + 1).showStatus <> LAYOUT_NOW.NO Then
+                        If kcLayout(k + 1).showStatus <> kcShowStatus.isHidden Then
                             dFVA2tFVA_tkchart_bykcind(startInd, startTime, tkchart(k).kcInd, True)
                         End If
                     Next
@@ -350,7 +350,7 @@ Partial Public Class JalnoTro
                     End Try
                     Try
                         For i = 0 To UBound(tkchart)
-                            If kcLayout(i + 1).showStatus = KChart_funcs.LAYOUT_NOW.NO Then
+                            If kcLayout(i + 1).showStatus = kcShowStatus.isHidden Then
                                 Continue For
                             End If
                             ' The chart for the selected instrument shares the main index. The
@@ -530,7 +530,7 @@ Partial Public Class JalnoTro
             tmp = timeLabel.Text
             timeLabel.Text = Mid(timeToSeek, 1, 2) & ":" & Mid(timeToSeek, 3, 2) & ":" & Mid(timeToSeek, 5, 2)
             For i = 0 To 4
-                If kcLayout(i + 1).showStatus = LAYOUT_NOW.NO Then
+                If kcLayout(i + 1).showStatus = kcShowStatus.isHidden Then
                     Continue For
                 End If
                 With kcLayout(i + 1)

@@ -194,7 +194,7 @@ exit_sub:
             Else
                 pskc.hScroll.Value = sv
             End If
-            pskc.DrawAll()
+            pskc.DrawAll(True)
         End With
     End Sub
 
@@ -209,7 +209,7 @@ exit_sub:
             cb.SelectionStart = 100
             cb.SelectionStart = 0
         Next
-        pskc.DrawAll()
+        pskc.DrawAll(False)
 
         pattern_search.initPbx2()
         pattern_search.doResultAnalysis()
@@ -225,7 +225,7 @@ exit_sub:
         pattern_search.linenum = rt.GetLineFromCharIndex(charInd)
         If ln.Trim = "" OrElse pattern_search.linenum > UBound(rt.Lines) Then Exit Sub
 
-        handleCurLine(rt, pattern_search.linenum)
+        handleCurLine(rt, pattern_search.linenum, False)
 
         With pattern_search
             ' A psa entry is "start~end", and each side may carry "@" followed by a time. The text
@@ -450,12 +450,12 @@ exit_sub:
             If pskc.hScroll.Value + pskc.hScroll.SmallChange <= pskc.hScroll.Maximum Then
                 pskc.hScroll.Value += pskc.hScroll.SmallChange
             End If
-            pskc.DrawAll()
+            pskc.DrawAll(True)
         ElseIf e.KeyCode = pattern_search.leftKey Then
             If pskc.hScroll.Value - pskc.hScroll.SmallChange >= pskc.hScroll.Minimum Then
                 pskc.hScroll.Value -= pskc.hScroll.SmallChange
             End If
-            pskc.DrawAll()
+            pskc.DrawAll(True)
         End If
     End Sub
 

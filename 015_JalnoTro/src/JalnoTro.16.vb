@@ -200,7 +200,7 @@ Partial Public Class JalnoTro
                     retaddr = pattern_search.RichTextBox1.GetFirstCharIndexFromLine(pattern_search.RichTextBox1.Lines.Length - 1)
                     Dim pos As Integer = pattern_search.RichTextBox1.Text.Substring(retaddr).IndexOf(vbLf)
                     pattern_search.linenum = pattern_search.RichTextBox1.GetLineFromCharIndex(retaddr) - 1
-                    handleCurLine(pattern_search.RichTextBox1, pattern_search.linenum)
+                    handleCurLine(pattern_search.RichTextBox1, pattern_search.linenum, True)
                     pattern_search.CheckBox1.Checked = True
                 End If
             Else
@@ -213,7 +213,7 @@ Partial Public Class JalnoTro
                     MsgBox("Shouldn't happen.")
                 End If
             End If
-            pskc.DrawAll()
+            pskc.DrawAll(False)
         Catch ex As Exception
             ' Exceptions only go to the log server; the user sees nothing.
             sendLogStrToServer(ex.ToString())
@@ -409,6 +409,6 @@ Partial Public Class JalnoTro
         Else
             pskc.updateKVinfoLabel(UBound(pskc.tFVArray))
         End If
-        pskc.DrawAll()
+        pskc.DrawAll(False)
     End Sub
 End Class

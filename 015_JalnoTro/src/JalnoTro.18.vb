@@ -69,7 +69,7 @@ Partial Public Class JalnoTro
     ''' close price, and -1 when the order should fill now with donePrice set.
     ''' </summary>
     Private Function checkTP(ByVal isBuy As Boolean, ByRef donePrice As Single) As Integer
-        Dim tdti As Integer = Me.dTselectedInd
+        Dim tdti As Integer = dTselectedInd
         ' This local hides the dayClose field and is read from the label instead.
         Dim dayClose As Single = CSng(Me.daycloseLabel.Text)
         Dim miSF As Single = MinTick(tdti)
@@ -641,7 +641,7 @@ donothing:
                     longShortInfo &= "空單未平倉。"
                 End If
 
-                If Me.practiceMode = 0 Then
+                If practiceMode = 0 Then
                     longShortInfo &= vbNewLine & vbNewLine & "如需儲存練習過程，請按 '儲存結果'。"
                 Else
                     longShortInfo &= vbNewLine & vbNewLine & "往後如需繼續此波段單，請先按 '儲存結果' 儲存目前狀態。"

@@ -5,7 +5,7 @@ Imports miscDLL.miscFuncs
 Partial Public Class JalnoTro
     Inherits System.Windows.Forms.Form
 
-    Public dFVArray()() As Object
+    'Public dFVArray()() As Object
 
 
     Sub cntDown()

@@ -7,9 +7,9 @@ Imports tranRelatedDLL
 Partial Public Class JalnoTro
     Inherits Form
 
-    Public dFVArray()(), tFVArray()() As Object 'this is the data array for displaying
+    'Public dFVArray()(), tFVArray()() As Object 'this is the data array for displaying
 
-    Private dFVArray2()() As Object
+    'Private dFVArray2()() As Object
 
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
         Dim tt As Long, dfvaL, tfvaL As Integer

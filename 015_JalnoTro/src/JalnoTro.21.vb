@@ -14,8 +14,8 @@ Imports miscDLL
 Partial Public Class JalnoTro
     Inherits System.Windows.Forms.Form
 
-    Public dFVArray()() '最原始的資料來源
-    Public tFVArray()() '小線圖會用到的資料來源, 含 sdIndic2
+    'Public dFVArray()() '最原始的資料來源
+    'Public tFVArray()() '小線圖會用到的資料來源, 含 sdIndic2
 
     Private WithEvents ie As SHDocVw.InternetExplorer
 
@@ -46,7 +46,7 @@ Partial Public Class JalnoTro
             End If
             For i = 0 To indicInds.Length - 1
                 If globalVars.isSdindic(indicInds(i)) Then
-                    Dim indiInf() = indiPara(i)(3)
+                    Dim indiInf() As Object = indiPara(i)(3)
                     ' Only in today mode is each indicator's data refilled before its current bar
                     ' is updated.
                     If globalVars.typeMode = globalVars.trendType.today Then
@@ -418,7 +418,7 @@ exitForLoop:
                 ' thread is resumed instead.
                 If thdsToday(tind) Is Nothing OrElse Not thdsToday(tind).IsAlive Then
                     If tind = 0 Then
-                        thdsToday(0) = New Thread(AddressOf triggerforTX)
+                        thdsToday(0) = New Thread(AddressOf triggerforTX2)
                     ElseIf tind = 1 Then
                         thdsToday(1) = New Thread(AddressOf triggerforTW)
                     Else

@@ -15,8 +15,8 @@ Partial Public Class JalnoTro
     ''' Tick rows are {time as HHMMSS Integer, price as Single, per-tick volume}; dFVArealInd is the
     ''' index of the last filled row, so sums run from 0 to dFVArealInd.
     ''' </summary>
-    Public dFVArray()() As Object
-    Dim dFVArray2()() As Object
+    'Public dFVArray()() As Object
+    'Dim dFVArray2()() As Object
 
     ''' <summary>
     ''' rnd = 0 covers k 0 to 3 and rnd = 1 covers only k = 4. Only k = 4 parses the page, so for k
@@ -161,7 +161,7 @@ Partial Public Class JalnoTro
                                 ' The increment returning 1 works as a try-lock: only the caller
                                 ' that moved the counter from 0 fills this chart, and the
                                 ' decrement below releases it.
-                                If kcLayout(cind + 1).showStatus <> fmStatus.loading AndAlso Not tkchart(cind).isLoading AndAlso tkchart(cind).doFillData AndAlso tkchart(cind).isUseFillData <= 0 AndAlso Interlocked.Increment(tkchart(cind).isUseFillData) = 1 Then
+                                If kcLayout(cind + 1).showStatus <> kcShowStatus.isHidden AndAlso Not tkchart(cind).isLoading AndAlso tkchart(cind).doFillData AndAlso tkchart(cind).isUseFillData <= 0 AndAlso Interlocked.Increment(tkchart(cind).isUseFillData) = 1 Then
 
                                     tsvol = pvtsvol
                                     ' The dTind <> dTselectedInd test keeps the selected chart's

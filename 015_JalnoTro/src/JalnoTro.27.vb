@@ -46,7 +46,7 @@ Partial Public Class JalnoTro
                         tstring = "觸價"
                         .dgv(0, 0).Value = tstring
                         .dgv(6, 0).Value = tstring
-                        .touchMode = touchModes.pureTouch
+                        .touchMode = tranMode.pureTouch
                     Case "移動停損ToolStripMenuItem"
                         ' Trailing stop needs a positive distance and a positive contract count
                         ' before the mode changes.
@@ -62,7 +62,7 @@ Partial Public Class JalnoTro
                         tstring = "移停"
                         .dgv(0, 0).Value = tstring
                         .dgv(6, 0).Value = tstring
-                        .touchMode = touchModes.shiftTouch
+                        .touchMode = tranMode.shiftTouch
                 End Select
 
             End If
@@ -91,7 +91,7 @@ Partial Public Class JalnoTro
             Dim upTick As Single = miscDLL.miscFuncs.MinTick(dTselectedInd)
             Dim numCont = .contractCnt
 
-            Dim touchMode As Boolean = IIf(.touchMode = touchModes.shiftTouch, True, False)
+            Dim touchMode As Boolean = IIf(.touchMode = tranMode.shiftTouch, True, False)
             If nCnt <> -1 Then
                 numCont = nCnt
             End If
@@ -377,7 +377,7 @@ Partial Public Class JalnoTro
             Dim BrowInd = ltForm.priceRowInd + 2
             Dim numCont = ltForm.contractCnt
 
-            Dim touchMode As Boolean = IIf(ltForm.touchMode = touchModes.shiftTouch, True, False)
+            Dim touchMode As Boolean = IIf(ltForm.touchMode = tranMode.shiftTouch, True, False)
             .ClearSelection()
             If Math.Abs(curCI - BcolumnI) > 1 Then
                 If curRI <= 1 Then Exit Sub

@@ -292,7 +292,7 @@ Partial Public Class JalnoTro
             ' tkchart(1).
             If (InStr(atran.Name, "bPanel") <> 0) Then
                 Dim tmp = Split(atran.Name, "_")
-                tkchart(CInt(CDbl(tmp(1)) - 1)).doBPanelDragDrop(e)
+                doBPanelDragDrop(tkchart(CInt(CDbl(tmp(1)) - 1)), e)
                 Return
             End If
 
@@ -492,14 +492,14 @@ Partial Public Class JalnoTro
             End If
 
             nbutton.BackColor = originColor
-            tarTool = dt.drawTool.normal
+            dt_var.tarTool = dt.drawTool.normal
         Else
             For j = 0 To UBound(totalBtns)
                 btsTmp = totalBtns(j)
                 For i = 0 To UBound(btsTmp)
                     If (txt = btsTmp(i)) Then
 
-                        If (focusDto = -1) Then
+                        If (dt_var.focusDto = -1) Then
 
                             mainForm.Cursor = Cursors.Default
 
@@ -507,7 +507,7 @@ Partial Public Class JalnoTro
                         ' The tool value is the group times 10 plus the place in the group. For
                         ' example Button_DT_Symbol gives 16 and Button_DT_Rect gives 20. The
                         ' drawTool values must follow this layout.
-                        tarTool = CType(i + j * 10, dt.drawTool)
+                        dt_var.tarTool = CType(i + j * 10, dt.drawTool)
 
                         'use to determine which line to drawn putinto array 
 
@@ -631,7 +631,7 @@ Partial Public Class JalnoTro
 
             symTblf.Show()
             ' The first symbol is chosen until a cell is clicked.
-            sym = symb(0)(0)
+            dt_var.sym = symb(0)(0)
         Catch ex As Exception
             sendLogStrToServer(ex.ToString(), False, False)
         End Try
@@ -642,7 +642,7 @@ Partial Public Class JalnoTro
         Dim col = e.ColumnIndex
         Try
 
-            sym = CType(dgv.Item(col, row).Value, String)
+            dt_var.sym = CType(dgv.Item(col, row).Value, String)
         Catch ex As Exception
             sendLogStrToServer(ex.ToString(), False, False)
         End Try

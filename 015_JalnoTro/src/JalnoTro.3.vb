@@ -33,8 +33,8 @@ Partial Public Class JalnoTro
     ''' <summary>
     ''' Starts as an empty jagged array with upper bound -1.
     ''' </summary>
-    Private dFVArray(-1)() As Object  '準備改以datetime為key 用hashtable或SortSet來裝dFVArray9和之後的相關資料
-    Dim dFVArealInd As Integer = -1
+    Public dFVArray(-1)() As Object  '準備改以datetime為key 用hashtable或SortSet來裝dFVArray9和之後的相關資料
+    Friend dFVArealInd As Integer = -1
     Dim tFVArealInd As Integer = -1
     Dim dFVA2realInd As Integer = -1
     ''' <summary>
@@ -56,7 +56,7 @@ Partial Public Class JalnoTro
     Private ShowTimeOnly As Boolean = False
     Private ShowTimeCnt As Integer = 0
     Private TimeToShow As Integer = 84500
-    Private TXdataDate As String = "", TXdataFile As String = ""
+    Public TXdataDate As String = "", TXdataFile As String = ""
     Private dayLow As Single = 100000
 
     Friend menustrip1itemOriW(3) As Single

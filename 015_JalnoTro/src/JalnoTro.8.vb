@@ -438,7 +438,7 @@ Partial Public Class JalnoTro
                         createKCfromScratch(i, -1, 0)
                     Else
                         If .basePanel.IsDisposed Then
-                            kcLayout(i + 1).applyToKchart(i, Nothing, 0)
+                            applyToKchart(kcLayout(i + 1), i, Nothing, 0)
                         End If
                     End If
                 End With

@@ -13,8 +13,8 @@ Imports tranRelatedDLL
 Partial Public Class KChart : Implements IDisposable
 
 
-    Public dFVArray()() As Object
-    Public tFVArray()() As Object
+    'Public dFVArray()() As Object
+    'Public tFVArray()() As Object
 
 #Region "Methods"
     Public Sub setPrevDayClose(prevdaystr As String)

@@ -5,8 +5,8 @@ Imports miscDLL
 Partial Public Class KChart
     Implements IDisposable
 
-    Public dFVArray()() As Object
-    Public tFVArray()() As Object
+    'Public dFVArray()() As Object
+    'Public tFVArray()() As Object
 
     Public Sub iniTableLayoutPanel()
         commentTLP = New TableLayoutPanel()

@@ -32,7 +32,7 @@ Partial Public Class KChart
     Implements IDisposable
 
 
-    Public tFVArray()() As Object
+    'Public tFVArray()() As Object
 
     Public Sub panel_keydown(sender As Object, e As KeyEventArgs)
         If Not pbx(0).Enabled Then Exit Sub

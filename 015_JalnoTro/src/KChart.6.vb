@@ -6,8 +6,8 @@ Imports miscDLL
 
 Partial Public Class KChart
     Implements IDisposable
-    Public mrPos()() As Integer '所有record的位置
-    Public tFVArray()() As Object '全時間
+    'Public mrPos()() As Integer '所有record的位置
+    'Public tFVArray()() As Object '全時間
     ''' <summary>
     ''' Handles the cursor at X, Y inside picture box pbxInd. Box 0 is the price chart and gets the
     ''' trade and settlement popups. The other boxes get only the crosshair and a price label. Each

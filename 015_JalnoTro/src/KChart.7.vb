@@ -2,15 +2,15 @@ Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Partial Public Class KChart
     Implements IDisposable
-    Public priceLab()() As Label
-    Public dFVArray()() As Object
-    Public tFVArray()() As Object
-    Public DIF()() As Object
-    Public dFVArray2()() As Object
-    Public tFVArray2()() As Object
-    Public avgLData()()() As Single
-    Public avgLineInfo()() As Single
-    Public indic()()() As Single
+    'Public priceLab()() As Label
+    'Public dFVArray()() As Object
+    'Public tFVArray()() As Object
+    'Public DIF()() As Object
+    'Public dFVArray2()() As Object
+    'Public tFVArray2()() As Object
+    'Public avgLData()()() As Single
+    'Public avgLineInfo()() As Single
+    'Public indic()()() As Single
 
     Private Function isNoteInScope(ByVal tagTime As String) As Boolean
         Dim cnt As Integer = 0

@@ -11,13 +11,13 @@ Imports indicCal.mvWeight
 Imports System.Threading
 Partial Public Class KChart
 
-    Public priceLab()() As Label
+    'Public priceLab()() As Label
 
 
-    Public dFVArray()() As Object
-    Public tFVArray()() As Object
-    Public dFVArray2()() As Object
-    Public tFVArray2()() As Object
+    'Public dFVArray()() As Object
+    'Public tFVArray()() As Object
+    'Public dFVArray2()() As Object
+    'Public tFVArray2()() As Object
 
 
     Sub new_KCLayout(ByRef tkc_layout As KC_LAYOUT, Optional ByVal enHandler As Integer = 1)
@@ -271,7 +271,7 @@ Partial Public Class KChart
             wratiolabelPanel = Me.labelPanel(0).Width / Me.pbx(0).Parent.Width
             wratioinfopanel = Me.infoPanel(0).Width / Me.infoPanel(0).Parent.Width
 
-            Call Me.newKBoard()
+            Call newKBoard(Me)
 
 
             For cnt1 = 0 To UBound(priceLab)
@@ -497,16 +497,16 @@ Partial Public Class KChart
                     ' The clock time is packed as HHMM before comparing with endTimeTX, e.g. 13:45
                     ' gives 1345.
                     If Now.Hour * 100 + Now.Minute <= globalVars.endTimeTX Then
-                        Me.getLatestDataForTypeMode8(getMaxhScrollValue)
+                        getLatestDataForTypeMode8(Me, getMaxhScrollValue)
                         GoTo skipgetlatestdata
                     End If
                 End If
 
 
                 If dTind = 2 Then
-                    Me.getLatestdataFromDay(txdatestr, Nothing, -999, True, False)
+                    getLatestdataFromDay(Me, txdatestr, Nothing, -999, True, False)
                 Else
-                    Me.getLatestdata(-999)
+                    getLatestdata(Me, -999)
                 End If
 skipgetlatestdata:
 

@@ -83,7 +83,7 @@ Partial Public Module KChart_funcs
         If (mode <> 0 OrElse isNewDto = False) AndAlso mode <= 0 Then Exit Sub
 
         Dim pbxInd As Integer
-        Dim D As frmDBoard
+        Dim D As miscDLL.baseClassPaint
         With dt_var
             pbxInd = .dto(dind).pbxind
             D = kc.DBoard(pbxInd)

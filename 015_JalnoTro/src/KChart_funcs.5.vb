@@ -2,7 +2,7 @@ Imports System.Math
 Imports System.Drawing.Drawing2D
 Imports Microsoft.VisualBasic.Information
 Imports Microsoft.VisualBasic.Interaction
-Imports Microsoft.VisualBasic.MsgBoxStyle
+'Imports Microsoft.VisualBasic.MsgBoxStyle
 Imports Microsoft.VisualBasic.Strings
 Imports Microsoft.VisualBasic.FileIO
 

@@ -15,7 +15,7 @@ Partial Public Module KChart_funcs
         Dim k As Integer
         ' A popped-out chart only syncs its own splitters. Otherwise every chart still docked with
         ' normal status takes the new position.
-        If kcLayout(ind1).showStatus = eKChartStatus.minimized Then
+        If kcLayout(ind1).showStatus = kcShowStatus.isSeparated Then
             With tkchart(ind1 - 1)
                 For k = 0 To UBound(.tspl)
                     ' Removing the handler before setting SplitPosition keeps the assignment from
@@ -28,7 +28,7 @@ Partial Public Module KChart_funcs
             Exit Sub
         Else
             For kk = 0 To UBound(tkchart)
-                If kcLayout(kk + 1).showStatus = eKChartStatus.normal Then
+                If kcLayout(kk + 1).showStatus = kcShowStatus.isShow Then
                     With tkchart(kk)
                         For k = 0 To UBound(.tspl)
                             RemoveHandler .tspl(k).SplitterMoved, AddressOf tspl_SplitterMoved
@@ -51,7 +51,7 @@ Partial Public Module KChart_funcs
             showMsgBox("主畫面至少需有一個Ｋ線圖", MsgBoxStyle.OkOnly, Nothing)
             Exit Sub
         End If
-        kcLayout(kc.kcInd).showStatus = eKChartStatus.minimized
+        kcLayout(kc.kcInd).showStatus = kcShowStatus.isSeparated
 
         bPanelForm.Text = "Ｋ線圖 " & kc.kcInd
         bPanelForm.ControlBox = True
@@ -113,7 +113,7 @@ Partial Public Module KChart_funcs
             End If
             tpanel.Dock = DockStyle.Fill
         End With
-        kcLayout(kind).showStatus = eKChartStatus.maximized
+        kcLayout(kind).showStatus = kcShowStatus.isShow
         kchartCnt = kchartCnt - 1
         f.Controls.Remove(tpanel)
     End Sub

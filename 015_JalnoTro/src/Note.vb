@@ -7,6 +7,7 @@ Imports Microsoft.VisualBasic.Information
 
 Public Class Note
     Inherits baseNote
+    Public srcCtrl As KChart
 
     Public Sub New(ByVal tT As String,
                    ByVal w As Integer, ByVal h As Integer,

@@ -227,8 +227,8 @@ LABEL_TOGGLE_DRAWAGAIN:
     Private Sub clearCurBar(ByRef _g As Graphics, ByVal ind As Single, ByRef kc As KChart, ByVal k As Integer,
                             ByVal unitPriceHeight As Double, ByVal tH As Single)
         Dim curCdType As String = kc.chartType
-        Dim pdva As KChart.dayValueSt = kc.tFVArray(kc.curToInd - 1)
-        Dim cdva As KChart.dayValueSt = kc.tFVArray(kc.curToInd)
+        Dim pdva As Object() = kc.tFVArray(kc.curToInd - 1)
+        Dim cdva As Object() = kc.tFVArray(kc.curToInd)
         Dim pb As PictureBox = kc.pbx(k)
         Dim bI As Integer = CInt(kc.KGap)
 

@@ -30,13 +30,14 @@ Partial Public Module classPaint_drawFuncs
 
         Dim a0 As Single
         Dim crtTran As Integer
-        Dim unitCost As Single = miscFuncs.pricePerMinTick(globalVars.dTselectedInd)
+        Dim unitCost As Single = miscDLL.miscFuncs.pricePerMinTick(globalVars.dTselectedInd)
         Dim tickMode As String = kcLayout(kc.kcInd).tickMode
 
         Dim result As Integer
         Dim rslvted() As Boolean
         Dim tokens() As String
         Dim tbsObjIndxArr As Object
+        Dim tbsObj As bsObj
         Dim tstr As String
         Dim fwObj() As dataObj
         Dim subk As baseClassPaint
@@ -98,7 +99,7 @@ Partial Public Module classPaint_drawFuncs
         End Try
 
 
-        Dim minTick As Single = miscFuncs.MinTick(kc.dTind)
+        Dim minTick As Single = miscDLL.miscFuncs.MinTick(kc.dTind)
         Dim besti As Single = -1
         Dim besttrans As String = ""
         bsConds = tbsObj.bsCondExp

@@ -389,7 +389,7 @@ Partial Public Module classPaint_drawFuncs
                     If arr(3) = indicdt(ind)(3) Then '连线
                         g.DrawLine(p, x1, x0, paras.x, x2)
                     ElseIf cInd = UBound(kArr) Then
-                        g.DrawLine(p, paras.x - gap * 0.4, x2, paras.x + gap * 0.4, x2)
+                        g.DrawLine(p, paras.x - gap * 0.4F, x2, paras.x + gap * 0.4F, x2)
                     End If
                 End Using
             End If

@@ -2,7 +2,7 @@ Imports TCPCliDLL
 Imports System.Text
 Imports miscDLL.miscFuncs
 
-Module globalVars
+Public Module globalVars
 
 #Region "public"
 
@@ -213,6 +213,9 @@ Module globalVars
         sDIndicK2 = 31
         sDIndicK3 = 32
         sDIndicBs = 33
+        ADXR = DMI ' the FI..ADXR range is the panel indicators up to DMI (ADX/ADXR)
+        sD1 = sDIndicI1
+        sD3 = sDIndicI3
         max = 999
     End Enum
     ''' <summary>
