@@ -122,7 +122,7 @@ Public Class fastTran
                         cs(i).BackColor = tColor(2)
                 End Select
             Next
-            boldF.Dispose()
+            'boldF.Dispose()     ' the cell styles cs() still draw with boldF; under Mono a disposed font fails the grid's paint
 
             ' With priceRowCnt 19 the form height is split into 25 parts: the grid's 21 rows plus
             ' spare.

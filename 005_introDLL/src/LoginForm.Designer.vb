@@ -50,6 +50,7 @@ Partial Class LoginForm
         '
         Me.UsernameTextBox.Location = New System.Drawing.Point(12, 62)
         Me.UsernameTextBox.Size = New System.Drawing.Size(180, 22)
+        Me.UsernameTextBox.TabIndex = 0
         '
         'PasswordLabel
         '
@@ -62,36 +63,42 @@ Partial Class LoginForm
         Me.PasswordTextBox.Location = New System.Drawing.Point(12, 116)
         Me.PasswordTextBox.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.PasswordTextBox.Size = New System.Drawing.Size(180, 22)
+        Me.PasswordTextBox.TabIndex = 1
         '
         'CheckBox1
         '
         Me.CheckBox1.Location = New System.Drawing.Point(12, 150)
         Me.CheckBox1.Size = New System.Drawing.Size(180, 22)
         Me.CheckBox1.Text = "記住帳號"
+        Me.CheckBox1.TabIndex = 2
         '
         'CheckBox2
         '
         Me.CheckBox2.Location = New System.Drawing.Point(12, 174)
         Me.CheckBox2.Size = New System.Drawing.Size(180, 22)
         Me.CheckBox2.Text = "記住密碼"
+        Me.CheckBox2.TabIndex = 3
         '
         'CheckBox3
         '
         Me.CheckBox3.Location = New System.Drawing.Point(12, 198)
         Me.CheckBox3.Size = New System.Drawing.Size(180, 22)
         Me.CheckBox3.Text = "自動重新連線"
+        Me.CheckBox3.TabIndex = 4
         '
         'OK
         '
         Me.OK.Location = New System.Drawing.Point(12, 236)
         Me.OK.Size = New System.Drawing.Size(180, 30)
         Me.OK.Text = "登入"
+        Me.OK.TabIndex = 5
         '
         'Button1
         '
         Me.Button1.Location = New System.Drawing.Point(12, 274)
         Me.Button1.Size = New System.Drawing.Size(180, 30)
         Me.Button1.Text = "申請試用"
+        Me.Button1.TabIndex = 6
         '
         'PlusButton
         '
@@ -116,17 +123,18 @@ Partial Class LoginForm
         Me.TabControl1.Controls.Add(Me.TabPage5)
         Me.TabControl1.Location = New System.Drawing.Point(204, 30)
         Me.TabControl1.Size = New System.Drawing.Size(424, 370)
+        Me.TabControl1.TabIndex = 7
         '
-        'TabPage1 .. TabPage5: tabs 0-3 hold the server's news in RichTextBox1-4, tab 4 the purchase links in RichTextBox6
+        'TabPage1 .. TabPage5: tabs 0-3 hold the server's news getNews0-3 in RichTextBox1-4, tab 4 the purchase links in RichTextBox6
         '
         Me.TabPage1.Controls.Add(Me.RichTextBox1)
         Me.TabPage1.Text = "最新消息"
         Me.TabPage2.Controls.Add(Me.RichTextBox2)
-        Me.TabPage2.Text = "軟體更新"
+        Me.TabPage2.Text = "FAQ"
         Me.TabPage3.Controls.Add(Me.RichTextBox3)
-        Me.TabPage3.Text = "FAQ"
+        Me.TabPage3.Text = "操作說明"
         Me.TabPage4.Controls.Add(Me.RichTextBox4)
-        Me.TabPage4.Text = "預計功能"
+        Me.TabPage4.Text = "軟體更新"
         Me.TabPage5.Controls.Add(Me.RichTextBox6)
         Me.TabPage5.Text = "購買須知"
         Me.RichTextBox1.Dock = System.Windows.Forms.DockStyle.Fill

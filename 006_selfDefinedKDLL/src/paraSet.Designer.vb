@@ -256,7 +256,7 @@ Partial Class paraSet
         Me.Cancel_Button.Font = New System.Drawing.Font("新細明體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.Cancel_Button.Location = New System.Drawing.Point(64, 3)
         Me.Cancel_Button.Name = "Cancel_Button"
-        Me.Cancel_Button.Size = New System.Drawing.Size(47, 21)
+        Me.Cancel_Button.Size = New System.Drawing.Size(47, 23)
         Me.Cancel_Button.TabIndex = 999
         Me.Cancel_Button.Text = "取消"
         '
@@ -266,7 +266,7 @@ Partial Class paraSet
         Me.OK_Button.Font = New System.Drawing.Font("新細明體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.OK_Button.Location = New System.Drawing.Point(3, 3)
         Me.OK_Button.Name = "OK_Button"
-        Me.OK_Button.Size = New System.Drawing.Size(55, 21)
+        Me.OK_Button.Size = New System.Drawing.Size(55, 23)
         Me.OK_Button.TabIndex = 998
         Me.OK_Button.Text = "確定"
         '
@@ -276,7 +276,7 @@ Partial Class paraSet
         Me.Apply_Button.Font = New System.Drawing.Font("新細明體", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
         Me.Apply_Button.Location = New System.Drawing.Point(138, 3)
         Me.Apply_Button.Name = "Apply_Button"
-        Me.Apply_Button.Size = New System.Drawing.Size(57, 21)
+        Me.Apply_Button.Size = New System.Drawing.Size(57, 23)
         Me.Apply_Button.TabIndex = 1000
         Me.Apply_Button.Text = "套用"
         '

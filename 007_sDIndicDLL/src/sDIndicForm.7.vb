@@ -234,6 +234,28 @@ Partial Public Class sDIndicForm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' What 套用 (Button26, handled by the main program) hands to the chart, the reverse of
+    ''' loadUserObjects: {dataObj(), indicObj, bsObj} as copies, with the indicator (funcMode 2) or
+    ''' the buy/sell object (funcMode 3) in focus and Nothing for the other; Nothing when none is in
+    ''' focus. Copies, because closing the form disposes its own objects.
+    ''' </summary>
+    Public Function getApplyObjs() As Object()
+        If funcMode < 2 OrElse funcMode > 3 OrElse focusID(funcMode - 1) = -1 Then MsgBox("尚未選定一個元件") : Return Nothing
+        Dim objs(UBound(objArray)) As dataObj
+        For ii As Integer = 0 To UBound(objArray)
+            objs(ii) = New dataObj
+            objArray(ii).CopyTo(objs(ii))
+        Next
+        Dim tind As New indicObj, tbs As New bsObj
+        If funcMode = 2 Then
+            indicArray(focusID(1)).copyTo(tind)
+            Return {objs, tind, Nothing}
+        End If
+        bsArray(focusID(2)).copyTo(tbs)
+        Return {objs, Nothing, tbs}
+    End Function
+
     Private Sub rstPBXs()
         For ii As Integer = 0 To 2
             _g(ii).Clear(_BC(ii))

@@ -523,7 +523,7 @@ Public Class userFuncForm
                     .Columns(idx + 2).Width = 40
                     .Columns(idx + 1).Width = 55
                     .Columns(idx).Width = fw - .Columns(idx + 1).Width
-                    .Columns(idx + 3).Width = 0
+                    .Columns(idx + 3).Width = .Columns(idx + 3).MinimumWidth
                     ' Widths are saved only for the ten-column layout with 執行.
                     ReDim tdgvColWidth(9)
                     For i As Integer = 0 To 9
@@ -533,7 +533,7 @@ Public Class userFuncForm
                     ' Without 執行, progress takes all of fw, the hidden thread column at index 8 is
                     ' set to 0, and 加註 keeps its default width.
                     .Columns(idx).Width = fw
-                    .Columns(idx + 2).Width = 0
+                    .Columns(idx + 2).Width = .Columns(idx + 2).MinimumWidth
                 End If
             End With
         Catch ex As Exception
@@ -639,7 +639,7 @@ Public Class userFuncForm
                 .Columns(1).Width = CInt(colWith * 0.6)
                 .Columns(2).Width = colWith * 1
                 .Columns(3).Width = CInt(colWith * 1.9)
-                .Columns(4).Width = 0
+                .Columns(4).Width = .Columns(4).MinimumWidth
                 .Columns(5).Width = CInt(colWith * 0.5)
             End With
         End If

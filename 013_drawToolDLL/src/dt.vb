@@ -15,7 +15,9 @@ Public Class dt
     Public Enum drawTool
         none = 0
         normal = 1
-        selectPiC = 2
+        ' The horizontal-line tool: a right click on a chart asks for the line's value
+        ' (KChart.pbx_MouseDown), which nbClick then draws with this tool.
+        selectPiC = 14
         Eras = 3
         tline = 3
         ErasAll = 4

@@ -102,7 +102,7 @@ Partial Public Class JalnoTro
                             tempPB.updateLblText("背景工作完成中... 請稍候", 0, False, 3)
                         End If
                     End If
-                    Application.DoEvents()
+                    Thread.Sleep(10) ' was DoEvents: off the UI thread it pumps nothing on Windows, but under Mono it takes the UI thread's X events and a scroll bar moved meanwhile waits for ever
                 Catch ex As Exception
                 End Try
             End While

@@ -107,6 +107,7 @@ Partial Public Class JalnoTro
             start2stop = True
         End If
         practiceSpeed += speedIncrement
+        maxSpeed = ps_speed.Max() ' the speed menu's top speed
         If practiceSpeed > maxSpeed Then
             practiceSpeed = maxSpeed
         End If

@@ -334,7 +334,8 @@ Partial Public Class JalnoTro
                     For i = 0 To psai
                         dfs = Split(pattern_search.psa(i)(0), "~")
                         If dfs(0) >= bsd AndAlso dfs(1) <= ted Then
-                            pattern_search.RichTextBox1.AppendText(dfs(0) & vbNewLine)
+                            ' Under Mono a text box that scrolls off the UI thread hangs, so the line is added on it.
+                            pattern_search.RichTextBox1.Invoke(New Action(Of String)(AddressOf pattern_search.RichTextBox1.AppendText), dfs(0) & vbNewLine)
                             If pattern_search.rtBase = -1 Then pattern_search.rtBase = i
                         End If
                     Next

@@ -182,7 +182,7 @@ Partial Public Class JalnoTro
         ' mode: 5, donePrice => 票面價買多進  mode: 6, donePrice => 票面價買空進
         ' trantime, tprice用於開機時的交管
         ' trantime: "20101024@093700"
-        Dim dealMode As Boolean = mode >= 17 OrElse Not (mode > 22)
+        Dim dealMode As Boolean = mode >= 17 AndAlso Not (mode > 22)
         If Not isPracticing AndAlso Not dealMode Then
             Return -1
         End If

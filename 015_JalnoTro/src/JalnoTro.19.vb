@@ -311,7 +311,7 @@ label1:
                         End If
 
 
-                        Do While tcbCnt + ttfInd <= dFVArealInd OrElse accuInterval <= 0
+                        Do While tcbCnt + ttfInd <= dFVArealInd AndAlso accuInterval <= 0 ' the rows up to the next later second (OrElse took the whole day as one batch, and the clock stood still)
 label2:
                             Dim i As Integer = tcbCnt + ttfInd
                             If tcbCnt + ttfInd > 0 Then

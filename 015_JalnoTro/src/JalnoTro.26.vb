@@ -182,7 +182,7 @@ Partial Public Class JalnoTro
 
         End If
     End Sub
-    Private Sub contractStatus_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub contractStatus_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles contractStatus.FormClosing
         ' Detaching tStatus first keeps it from being disposed along with the closing form, so it
         ' can be shown again.
         contractStatus.Controls.Remove(tStatus)
@@ -190,7 +190,7 @@ Partial Public Class JalnoTro
     Private Sub TextBox2_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox2.MouseClick
         TextBox2.SelectAll()
     End Sub
-    Private Sub PanelInfo_Click(sender As Object, e As EventArgs)
+    Private Sub PanelInfo_Click(sender As Object, e As EventArgs) Handles PanelInfo.Click
         PanelInfo.Select()
     End Sub
 

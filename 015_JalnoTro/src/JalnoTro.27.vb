@@ -158,7 +158,7 @@ Partial Public Class JalnoTro
             Else
                 Button7.PerformClick()
             End If
-        ElseIf e.KeyCode = psSMKey Then
+        ElseIf e.KeyCode = psSMKey AndAlso psStepMode Then
             If psStepMode AndAlso Not isPracticing Then
                 Button7.PerformClick()
             End If

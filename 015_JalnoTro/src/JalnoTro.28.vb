@@ -439,8 +439,11 @@ Partial Public Class JalnoTro
                 Dim fileName = saveFileDialog1.FileName
 
                 With mainForm
-                    CaptureScreen(.Location.X + 8 + .PanelChart.Location.X,
-                          .Location.Y + 9 + .PanelChart.Location.Y + 20,
+                    ' The chart area is painted again where the dialog was, then read from the
+                    ' screen at its own place (the window frame's size differs by platform).
+                    .Refresh()
+                    CaptureScreen(.PanelChart.PointToScreen(Point.Empty).X,
+                          .PanelChart.PointToScreen(Point.Empty).Y,
                           .PanelChart.Width,
                           .PanelChart.Height).Save(fileName, System.Drawing.Imaging.ImageFormat.Jpeg)
                 End With

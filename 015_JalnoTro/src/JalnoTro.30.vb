@@ -22,6 +22,33 @@ Partial Public Class JalnoTro
             Next
         Next
         AddHandler tStatus.SelectedIndexChanged, AddressOf tc_SelectedIndexChanged
+        AddHandler tStatus.tpages(0).Controls("tlp2").Controls("btns").Click, AddressOf btns_Click
+    End Sub
+
+    ''' <summary>
+    ''' Button26 opens the order book in its window 買賣現況與報酬分析, as Button25 opens its table;
+    ''' contractStatus_FormClosing takes tStatus out again, so a later click builds a new window.
+    ''' </summary>
+    Private Sub Button26_Click(sender As Object, e As EventArgs) Handles Button26.Click
+        If Not checkFormExistNChangeState(contractStatus, False) Then
+            inittStatus()
+            contractStatus = New miscfuncsDLL.baseSimpleFormClass(tStatus.Width, tStatus.Height, "買賣現況與報酬分析")
+            contractStatus.ClientSize = tStatus.Size
+            contractStatus.Controls.Add(tStatus)
+            contractStatus.TopMost = True
+            contractStatus.Show()
+        End If
+        checkTranStatusNShow()
+    End Sub
+
+    ''' <summary>
+    ''' 送出 of 手動下單: cbox 0 委買賣單 / 1 觸價單, 買 (rbtn1) or 賣, 價格 and 口數, sent as the ladder
+    ''' would (doFastTranClickFromContractStatus); a price that is not a number is refused as checkTP does.
+    ''' </summary>
+    Private Sub btns_Click(sender As Object, e As EventArgs)
+        Dim tlp2 As Control = CType(sender, Control).Parent
+        If Not IsNumeric(tlp2.Controls("ptbox").Text) Then showMsgBox("非市價單請輸入價位。", MsgBoxStyle.OkOnly, Nothing) : Exit Sub
+        doFastTranClickFromContractStatus(CType(tlp2.Controls("cbox"), ComboBox).SelectedIndex, CType(tlp2.Controls("rbtn1"), RadioButton).Checked, tlp2.Controls("ptbox").Text, tlp2.Controls("ntbox").Text)
     End Sub
 
     ''' <summary>

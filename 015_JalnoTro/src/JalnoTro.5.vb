@@ -244,6 +244,8 @@ Partial Public Class JalnoTro
                 If My.Computer.FileSystem.FileExists(str & FgSysFn) Then
                     ' The system file's creation time is set 15 days in the past.
                     My.Computer.FileSystem.GetFileInfo(str & FgSysFn).CreationTime = Now.AddDays(-15)
+                    ' Mono cannot set a creation time and reads the earlier of the write and change times, so the write time goes back too.
+                    My.Computer.FileSystem.GetFileInfo(str & FgSysFn).LastWriteTime = Now.AddDays(-15)
                 Else
                     If Not My.Computer.FileSystem.FileExists(nFgDir & nFgFn) Then
                         My.Computer.FileSystem.CreateDirectory(nFgDir)

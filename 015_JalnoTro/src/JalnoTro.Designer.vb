@@ -33,6 +33,8 @@ Partial Class JalnoTro
         Me.GroupBox5 = New System.Windows.Forms.GroupBox()
         Me.ComboBox3 = New System.Windows.Forms.ComboBox()
         Me.ComboBox1 = New System.Windows.Forms.ComboBox()
+        ' Not placed on the form; setHscrollValue (JalnoTro.16.vb) reads its text.
+        Me.ComboBox2 = New System.Windows.Forms.ComboBox()
         Me.RadioButton3 = New System.Windows.Forms.RadioButton()
         Me.RadioButton1 = New System.Windows.Forms.RadioButton()
         Me.RadioButton2 = New System.Windows.Forms.RadioButton()
@@ -672,6 +674,7 @@ Partial Class JalnoTro
         Me.電子期TSMI.Text = "電子期"
         Me.金融期TSMI.Name = "金融期TSMI"
         Me.金融期TSMI.Text = "金融期"
+        Me.productCM.Items.Add(New System.Windows.Forms.ToolStripMenuItem("量價走勢", Nothing, AddressOf 台指期TSMI_Click, "量價走勢TSMI"))
         '
         'periodCM: items 6, 10 and 11 take their value from their first sub-item (TSMI_1_Click)
         '

@@ -80,6 +80,8 @@ Partial Public Class KChart
         Return mx1 + (KGap - bal)
     End Function
     Public Sub setMaxhScrollValue()
+        ' The chart loader thread calls this; under Mono a scroll bar moved off the UI thread hangs, so it moves on the UI thread.
+        If hScroll.InvokeRequired Then hScroll.Invoke(New MethodInvoker(AddressOf setMaxhScrollValue)) : Exit Sub
         hScroll.Value = getMaxhScrollValue()
     End Sub
     ''' <summary>

@@ -63,7 +63,7 @@ Partial Public Class KChart
             ' This sits after End Try so the counter drops whether zoomchart throws or Exit Try is
             ' taken.
             Interlocked.Decrement(isUseFillData)
-        ElseIf e.KeyCode = globalVars.psSMKey Then
+        ElseIf e.KeyCode = globalVars.psSMKey AndAlso globalVars.psStepMode Then
             If Not globalVars.psStepMode OrElse mainForm.isPracticing Then Exit Sub
             mainForm.Button7.PerformClick()
             Exit Sub

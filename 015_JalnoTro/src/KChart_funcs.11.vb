@@ -404,7 +404,7 @@ Partial Public Class KChart
             ' its latest data instead.
             If Me.kcInd <> 0 Then
                 Me.scrollToMax = True
-                Me.hScroll.Value = Me.hScroll.Maximum - 1
+                Me.hScroll.Invoke(New MethodInvoker(Sub() Me.hScroll.Value = Me.hScroll.Maximum - 1)) ' on the UI thread: under Mono a scroll bar moved from this worker hangs
 
                 ' Same period as before: rebuild the display array from the source data already
                 ' held instead of refilling by chart type.

@@ -44,11 +44,18 @@ Partial Public Module KChart_funcs
                             Next
                             .dto = keep.ToArray()
                         ElseIf dt_EP_enable AndAlso .focusDto <> -1 AndAlso .focusDto <= UBound(.dto) Then
-                            ' The grabbed object becomes the last one, the object in progress.
+                            ' The grabbed object becomes the last one, the object in progress. In copy
+                            ' mode (Button_DT_Copy, Ctrl) a copy is grabbed and the object stays.
                             Dim o As DT_Obj = .dto(.focusDto)
-                            For k = .focusDto To UBound(.dto) - 1
-                                .dto(k) = .dto(k + 1)
-                            Next
+                            If isCtrlPressed Then
+                                o = New DT_Obj With {.dTool = o.dTool, .kcind = o.kcind, .pbxind = o.pbxind,
+                                    .posInfo = CType(o.posInfo.Clone(), Pos_Info()), .tcolor = o.tcolor, .isDone = o.isDone, .sym = o.sym}
+                                ReDim Preserve .dto(.dto.Length)
+                            Else
+                                For k = .focusDto To UBound(.dto) - 1
+                                    .dto(k) = .dto(k + 1)
+                                Next
+                            End If
                             .dto(UBound(.dto)) = o
                             .curDtoInd = UBound(.dto) : .focusDto = -1
                             ' DT_MouseMove shows the hand cursor over an end point.
@@ -131,7 +138,42 @@ Partial Public Module KChart_funcs
         Dim tobj() As Object = Nothing
         If ind >= 0 Then tobj = kcLayout(kcInd).IndiPara(ind)
         sdform(kcInd) = New sDIndicDLL.sDIndicForm(userData, kcInd, tobj, ind)
+        AddHandler CType(sdform(kcInd), sDIndicDLL.sDIndicForm).Button26.Click, AddressOf sdformButton26_Click
         sdform(kcInd).Show()
+    End Sub
+
+    ''' <summary>
+    ''' The editor's 套用: the indicator (sDIndicK/I 1-3 by showInK/showInI) or the buy/sell object
+    ''' (sDIndicBs) in focus goes into its chart's slot showing the same one, else the first free
+    ''' slot, and is drawn. 執行 on the back-test page runs the form's checkBackTest.
+    ''' </summary>
+    Private Sub sdformButton26_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim f As sDIndicDLL.sDIndicForm = CType(sender, Control).FindForm()
+        If f.funcMode = 4 Then f.checkBackTest() : Exit Sub
+        Dim tobj() As Object = f.getApplyObjs()
+        If tobj Is Nothing Then Exit Sub
+        Dim kcl As KC_LAYOUT = kcLayout(f.kcind), j, jfree As Integer, code As indicInd = indicInd.sDIndicBs
+        Dim io As sDIndicDLL.indicObj = tobj(1)
+        If io IsNot Nothing Then code = If(io.showInI, indicInd.sDIndicI1, indicInd.sDIndicK1)
+        jfree = -1
+        For j = 0 To UBound(kcl.IndicatorInd)
+            If kcl.IndicatorInd(j) = indicInd.undefined AndAlso jfree = -1 Then jfree = j
+            If isSdindic(kcl.IndicatorInd(j)) AndAlso kcl.IndiPara(j) IsNot Nothing AndAlso (io Is Nothing) = (kcl.IndiPara(j)(1) Is Nothing) AndAlso
+                (io Is Nothing OrElse io.ID = CType(kcl.IndiPara(j)(1), sDIndicDLL.indicObj).ID) Then Exit For
+        Next
+        If j > UBound(kcl.IndicatorInd) Then j = jfree
+        If j = -1 Then Exit Sub
+        ' sDIndicK1..K3 and I1..I3 each keep their own kc.indic, so the first one not in use elsewhere.
+        Dim ocode As indicInd = kcl.IndicatorInd(j)
+        kcl.IndicatorInd(j) = indicInd.undefined
+        Do While code <> indicInd.sDIndicBs AndAlso Array.IndexOf(kcl.IndicatorInd, code) >= 0
+            code += 1
+        Loop
+        If io IsNot Nothing AndAlso code > If(io.showInI, indicInd.sDIndicI3, indicInd.sDIndicK3) Then kcl.IndicatorInd(j) = ocode : Exit Sub
+        kcl.IndicatorInd(j) = code
+        doPrepareData(f.kcind, j, tobj(0), tobj(1), tobj(2), tkchart(f.kcind - 1))
+        resetBsBeforeApply(f.kcind, tkchart(f.kcind - 1))
+        applyToKchart(kcl, f.kcind - 1, tkchart(f.kcind - 1), 1)
     End Sub
 
     ''' <summary>
@@ -151,15 +193,124 @@ Partial Public Module KChart_funcs
         indiPara = Nothing
     End Sub
 
-    ' The evaluation side of applied self-defined indicators (issue 12 joins it to sDIndicForm):
-    ' these hold the places where the main program prepares, clears and reloads that state.
+    ''' <summary>
+    ''' Forgets what was worked out from a slot's objects: the per-object results (5) and the
+    ''' lookup cache (7), and unless skipObjData the source series (3) too.
+    ''' </summary>
     Public Sub clrobjDataNrslvts(ByVal skipObjData As Boolean, ByRef indiPara As Object)
+        If indiPara Is Nothing OrElse UBound(indiPara) < 7 Then Exit Sub
+        If Not skipObjData Then indiPara(3) = New Object() {}
+        indiPara(5) = New Object(UBound(indiPara(4))) {}
+        indiPara(7) = Nothing
     End Sub
+
+    ''' <summary>
+    ''' Lays out slot j of chart kci for the evaluation (DrawsDIndic, drawLineByIndicObj,
+    ''' handleBSobj): {0 dataObj(), 1 indicObj, 2 bsObj, 3 source series, 4 the IDs of the objects to
+    ''' work out, 5 their results, 6 their index in 0, 7 cache}. 4 holds the objects the lines, the
+    ''' conditional bars and the buy/sell conditions name, with the ones they build on, by level.
+    ''' A source series is one per KSrc bar type, {{type}, bars, last bar allowed, current bar, day
+    ''' names, bars per day} as updateCurBarForSdindic2 keeps it, copied from a chart of that type.
+    ''' </summary>
     Public Sub doPrepareData(ByVal kci As Integer, ByVal j As Integer, ByVal p0 As Object, ByVal p1 As Object, ByVal p2 As Object, ByRef kc As KChart)
+        Dim objs() As sDIndicDLL.dataObj = p0, io As sDIndicDLL.indicObj = p1, bso As sDIndicDLL.bsObj = p2
+        Dim need(UBound(objs)) As Boolean, ids As New List(Of Integer), i, k As Integer
+        If io IsNot Nothing Then
+            For Each n As sDIndicDLL.nObjPara In io.nObjParas
+                ids.Add(n.nObjID)
+                If n.lObjParas IsNot Nothing Then
+                    For Each l As sDIndicDLL.lObjPara In n.lObjParas : ids.Add(l.lObjID) : Next
+                End If
+            Next
+            For Each c As sDIndicDLL.condKPara In io.condKParas : ids.Add(c.condKID) : Next
+        End If
+        If bso IsNot Nothing Then
+            For k = 0 To 1
+                If bso.bsCondRslvt(k) Is Nothing Then Continue For
+                For Each r As sDIndicDLL.resolvant_C In bso.bsCondRslvt(k)
+                    Dim eq As String = r.equation.Trim
+                    If InStr(LCase(eq), "rslvt") <> 0 Then Continue For
+                    If InStr(LCase(eq), "not") <> 0 Then eq = Mid(eq, 5)
+                    ids.Add(getObjIdFromUnknowStr(objs, eq))
+                Next
+            Next
+        End If
+        For Each id As Integer In ids
+            i = getObjIndFromId(objs, id)
+            If i <= UBound(objs) Then need(i) = True
+        Next
+        ' inheritFrom holds indexes into objs; repeated until nothing more is added.
+        Dim more As Boolean = True
+        Do While more
+            more = False
+            For i = 0 To UBound(objs)
+                If Not need(i) Then Continue For
+                For Each k In objs(i).inheritFrom
+                    If Not need(k) Then need(k) = True : more = True
+                Next
+            Next
+        Loop
+        Dim inds As List(Of Integer) = Enumerable.Range(0, objs.Length).Where(Function(x) need(x)).OrderBy(Function(x) objs(x).level).ToList()
+        Dim srcs As New List(Of Object), cts As New List(Of String)
+        For Each i In inds
+            For Each r As sDIndicDLL.resolvant_C In objs(i).resolvant_tree
+                If r.ksrc Is Nothing OrElse cts.Contains(r.ksrc(0)) Then Continue For
+                cts.Add(r.ksrc(0))
+                Dim ct As String = r.ksrc(0), dti As Integer = kc.dTind
+                Dim skc As KChart = If(kc.chartType = ct, kc, tkchart.FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.chartType = ct AndAlso t.dTind = dti))
+                If skc Is Nothing OrElse skc.tFVArealInd < 0 Then Continue For
+                Dim bars(skc.tFVArealInd) As Object
+                For k = 0 To skc.tFVArealInd
+                    If skc.tFVArray(k) IsNot Nothing Then bars(k) = skc.tFVArray(k).Clone()
+                Next
+                ' A minute type may still get the bars up to the session's end.
+                Dim last As Integer = skc.tFVArealInd
+                If IsNumeric(r.ksrc(0)) Then last += getbarcnt(845, CInt(r.ksrc(0)), endTimeTX)
+                srcs.Add(New Object() {New String() {r.ksrc(0), "", If(IsNumeric(r.ksrc(0)), "2", "0")}, bars, last, skc.tFVArealInd,
+                                       skc.curDataItems.Clone(), skc.curDataItemSize.Clone()})
+            Next
+        Next
+        Dim pObj() As Object = kcLayout(kci).IndiPara(j)
+        If pObj Is Nothing OrElse UBound(pObj) < 7 Then ReDim Preserve pObj(7)
+        pObj(0) = objs : pObj(1) = io : pObj(2) = bso : pObj(3) = srcs.ToArray()
+        pObj(4) = inds.Select(Function(x) objs(x).ID).ToArray() : pObj(5) = New Object(inds.Count - 1) {}
+        pObj(6) = inds.ToArray() : pObj(7) = Nothing
+        kcLayout(kci).IndiPara(j) = pObj
     End Sub
+
+    ''' <summary>
+    ''' Starts the chart's buy/sell handling afresh (firstReset, no open extremes), with as many adds
+    ''' left per side as the applied buy/sell object allows.
+    ''' </summary>
     Public Sub resetBsBeforeApply(ByVal kci As Integer, ByRef kc As KChart)
+        For Each b As baseClassPaint In kc.MBoard
+            If b Is Nothing Then Continue For
+            b.resetSdGlobal()
+            With kcLayout(kci)
+                For j As Integer = 0 To UBound(.IndicatorInd)
+                    If isSdindic(.IndicatorInd(j)) AndAlso .IndiPara(j) IsNot Nothing AndAlso .IndiPara(j)(2) IsNot Nothing Then
+                        b.addCnt = CType(.IndiPara(j)(2), sDIndicDLL.bsObj).bsAddTimes.Clone()
+                    End If
+                Next
+            End With
+        Next
     End Sub
+
+    ''' <summary>
+    ''' After a chart's data is (re)loaded its self-defined indicators are laid out again from their
+    ''' objects, so they draw on the new bars. kcInd (the tkchart index, or -1) and the two flags of
+    ''' the callers are not needed for that: kc is the chart.
+    ''' </summary>
     Public Sub iniSdindicWhenLoad(ByVal kcInd As Integer, ByVal b1 As Boolean, ByVal b2 As Boolean, ByRef kc As KChart)
+        With kcLayout(kc.kcInd)
+            For j As Integer = 0 To UBound(.IndicatorInd)
+                If isSdindic(.IndicatorInd(j)) AndAlso .IndiPara(j) IsNot Nothing Then
+                    clrobjDataNrslvts(False, .IndiPara(j))
+                    doPrepareData(kc.kcInd, j, .IndiPara(j)(0), .IndiPara(j)(1), .IndiPara(j)(2), kc)
+                End If
+            Next
+        End With
+        resetBsBeforeApply(kc.kcInd, kc)
     End Sub
 #End Region
 End Module

@@ -114,7 +114,7 @@ Partial Public Module KChart_funcs
             tpanel.Dock = DockStyle.Fill
         End With
         kcLayout(kind).showStatus = kcShowStatus.isShow
-        kchartCnt = kchartCnt - 1
+        mainForm.adjustKCharts() ' lays the docked chart out again; kchartCnt already counts it (popping out left it counted, as doRemoveKC counts every chart not closed)
         f.Controls.Remove(tpanel)
     End Sub
 
@@ -144,9 +144,8 @@ Partial Public Module KChart_funcs
                     ' of a point grabs that point.
                     Dim hh = 3
                     Dim thre = 10
-                    ' In the drawTool order, tools from BDArrow through SymLbl get no endpoint
-                    ' handles.
-                    Dim isThreeP = (dto.dTool >= drawTool.BDArrow AndAlso Not (dto.dTool > drawTool.SymLbl))
+                    ' Arrows (BDArrow, SDArrow) and symbols (SymLbl) get no endpoint handles.
+                    Dim isThreeP = (dto.dTool = drawTool.BDArrow OrElse dto.dTool = drawTool.SDArrow OrElse dto.dTool = drawTool.SymLbl)
                     ' pbxInd equals dto.pbxind here, because getMatchDto skips objects on other
                     ' pictures.
                     Dim x0 = getXPosFromValue(kc, pbxInd, posInfo(0).xind)

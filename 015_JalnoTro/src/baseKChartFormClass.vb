@@ -31,7 +31,8 @@ Public Class baseKChartFormClass
         Try
             bbPanel.Dispose()
             kc.Dispose()
-            If tfont IsNot Nothing Then tfont.Dispose()
+            ' tfont is the shared sdprFont (defThemeFont until Para sets it), which other windows
+            ' still draw with, so it is left undisposed.
             If Panel1 IsNot Nothing Then Panel1.Dispose()
             If Panel2 IsNot Nothing Then Panel2.Dispose()
             If checkbox2 IsNot Nothing Then checkbox2.Dispose()

@@ -354,7 +354,12 @@ Public Module globalVars
     ''' first.
     ''' </summary>
     Public FgSysFn As String = "JL_" & paraVer & ".sys"
-    Public nFgDir As String = "c:\tmp\"
+    ''' <summary>
+    ''' The trial markers' drive paths (c:\sysdata\, c:\tmp\ ...) start here: "" on Windows; under Mono,
+    ''' which has no drives, the user's home, so that c:\sysdata\ becomes ~/c:/sysdata/.
+    ''' </summary>
+    Public fgRootDir As String = If(IO.Path.DirectorySeparatorChar = "\"c, "", Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "\")
+    Public nFgDir As String = fgRootDir & "c:\tmp\"
     Public nFgFn As String = "nfg.sys"
 
     Public defThemeFont As New Font("Times New Roman", 9, FontStyle.Regular, GraphicsUnit.Point, 0, False)
@@ -377,7 +382,7 @@ Public Module globalVars
     Public zoomInKey As Integer = 65 ' 'A'
     Public zoomOutKey As Integer = 83 ' 'S'
 
-    Public srFont As Font = defThemeFont
+    Public srFont As Font = defThemeFont.Clone() ' its own copy: setsrFontSize disposes it, and defThemeFont is the labels' font
 
     Public rememberID As Boolean = True
     Public rememberPWD As Boolean = True
@@ -432,7 +437,7 @@ Public Module globalVars
     Public DayInfo()() As Object = New Object(UBound(combo1items))() {}
     Public MonInfo()() As Object = New Object(UBound(combo1items))() {}
 
-    Public disBoardUrl As String = "http://www.tradeschool.example"
+    Public disBoardUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("disBoardUrl"), "http://www.tradeschool.example")
     Public purMethodUrl As String = ""
     Public purchaseUrl As String = "http://www.tradeschool.example/p/blog-page_5.html"
     Public chargeAnno As String = "http://www.tradeschool.example/p/blog-page_11.html"
@@ -2627,7 +2632,7 @@ check1:
         fgDirMode2 = {"sysdata", "windows", "wins", "win", ""}
         For fgDirModeV = 0 To fgDirMode.Length - 1
             For subfgDirMode = 0 To fgDirMode2.Length - 1
-                tpStr = fgDirMode(fgDirModeV) & ":\" & fgDirMode2(subfgDirMode) & "\"
+                tpStr = fgRootDir & fgDirMode(fgDirModeV) & ":\" & fgDirMode2(subfgDirMode) & "\"
                 rs1 = tpStr & FgSysFn
                 rs2 = tpStr & OriFgSysFn
                 If My.Computer.FileSystem.FileExists(rs1) Or My.Computer.FileSystem.FileExists(rs2) Then
@@ -2641,10 +2646,10 @@ check1:
         ' Fallback order is c:\, then d:\, then nFgDir & nFgFn, and "" when none exists. FgSysDir
         ' is left at "d:\" when the last fallback is used.
         If fgFound = 0 Then
-            FgSysDir = "c:\"
+            FgSysDir = fgRootDir & "c:\"
             rs1 = FgSysDir & FgSysFn
             If Not My.Computer.FileSystem.FileExists(rs1) Then
-                FgSysDir = "d:\"
+                FgSysDir = fgRootDir & "d:\"
                 rs1 = FgSysDir & FgSysFn
                 If Not My.Computer.FileSystem.FileExists(rs1) Then
                     rs1 = nFgDir & nFgFn
@@ -2667,9 +2672,9 @@ check1:
         Dim fgDirMode2() As String = {"sysdata", "windows", "wins", "win"}
         fgDirModeV = 0
         If fgDirModeV = 0 Then
-            rs1 = "c:\sysdata\"
+            rs1 = fgRootDir & "c:\sysdata\"
             If Not My.Computer.FileSystem.DirectoryExists(rs1) Then My.Computer.FileSystem.CreateDirectory(rs1)
-            If Not My.Computer.FileSystem.DirectoryExists(rs1) Then rs1 = "d:\sysdata\" : My.Computer.FileSystem.CreateDirectory(rs1)
+            If Not My.Computer.FileSystem.DirectoryExists(rs1) Then rs1 = fgRootDir & "d:\sysdata\" : My.Computer.FileSystem.CreateDirectory(rs1)
         End If
         Return rs1
     End Function

@@ -10,7 +10,9 @@ Imports Ionic.Zip
 Public Module miscFuncs
 
 #Region "product tables"
-    Public combo1items() As String = {"台指期", "加權指數", "價差圖", "小台指", "電子期", "金融期"}
+    ' Entry 6 is no product: 量價走勢, the preset of five charts (applyToKchart2) that the chart's
+    ' product menu offers last (KChart.tsBtn_Clicked, tsBtn_TextChanged).
+    Public combo1items() As String = {"台指期", "加權指數", "價差圖", "小台指", "電子期", "金融期", "量價走勢"}
     ' Chart periods: minutes, then day, week and month (PatternSearch takes the last three as
     ' the day/week/month choices).
     Public combo2items() As String = {"1", "5", "10", "15", "30", "60", "日", "週", "月"}
@@ -23,17 +25,18 @@ Public Module miscFuncs
     ' Money per point of price (the callers multiply a price difference by it): TX 200, MTX 50,
     ' TE 4000, TF 1000; the index and the spread are valued like TX.
     Public pricePerMinTick() As Integer = {200, 200, 200, 50, 4000, 1000}
-    ' Futures transaction tax on stock-index futures: 2 / 100000 of the contract value.
-    Public taxRate As Double = 0.00002
+    ' Futures transaction tax on stock-index futures, in 1/100000 of the contract value (十萬分之, as
+    ' the settings dialog's TextBox13 shows and takes it, default "2").
+    Public taxRate As Double = 2
     ' Divisor: tax per contract = Round(price / taxPerTran(dti)); see setTaxPerTran.
     Public taxPerTran() As Double = {250, 250, 250, 1000, 12.5, 50}
 
     ''' <summary>
-    ''' Recomputes taxPerTran from taxRate: price * pricePerMinTick * taxRate = price / taxPerTran.
+    ''' Recomputes taxPerTran from taxRate: price * pricePerMinTick * taxRate / 100000 = price / taxPerTran.
     ''' </summary>
     Public Sub setTaxPerTran()
         For i As Integer = 0 To UBound(taxPerTran)
-            taxPerTran(i) = 1 / (taxRate * pricePerMinTick(i))
+            taxPerTran(i) = 100000 / (taxRate * pricePerMinTick(i))
         Next
     End Sub
 #End Region

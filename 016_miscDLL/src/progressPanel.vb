@@ -1,5 +1,5 @@
 ''' <summary>
-''' A busy panel placed over a form while background work runs: a message label, a marquee
+''' A busy panel placed over a form while background work runs: a message label (Name "label"), a marquee
 ''' progress bar, a cancel button (tbutton, Name "cancel") and a help label (Name "hl").
 ''' </summary>
 Public Class progressPanel
@@ -16,7 +16,7 @@ Public Class progressPanel
         Me.Width = w
         Me.Height = h
         Me.BorderStyle = BorderStyle.FixedSingle
-        lbl = New Label With {.Name = "msg", .Text = msg, .AutoSize = False, .TextAlign = ContentAlignment.MiddleCenter,
+        lbl = New Label With {.Name = "label", .Text = msg, .AutoSize = False, .TextAlign = ContentAlignment.MiddleCenter,
                               .Location = New Point(5, 5), .Size = New Size(w - 10, h / 3)}
         pbar = New ProgressBar With {.Name = "bar", .Style = ProgressBarStyle.Marquee, .MarqueeAnimationSpeed = 30,
                                      .Location = New Point(10, lbl.Bottom + 5), .Size = New Size(w - 20, 20)}

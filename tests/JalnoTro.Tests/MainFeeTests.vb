@@ -14,6 +14,7 @@ Public Class MainFeeTests
             JalnoTro.globalVarsNFuncs.mainForm = f
             f.doLayout(1)
             f.inittStatus()
+            f.ResetGlobal() : f.isPracticing = True     ' doTranClick refuses orders outside practice
             JalnoTro.globalVars.dTselectedInd = 0
             miscDLL.miscFuncs.taxPerTran(0) = 4000
             ctl(f, "daycloseLabel").Text = "17999"

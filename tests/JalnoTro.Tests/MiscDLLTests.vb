@@ -38,9 +38,9 @@ Public Class MiscDLLTests
     Public Sub SetTaxPerTranGivesPriceTimesPointValueTimesRate()
         Dim old As Double = miscDLL.miscFuncs.taxRate
         Try
-            miscDLL.miscFuncs.taxRate = 0.00004
+            miscDLL.miscFuncs.taxRate = 4                ' 十萬分之 4
             miscDLL.miscFuncs.setTaxPerTran()
-            ' TX 17850 * 200 * 0.00004 = 142.8; TE 500 * 4000 * 0.00004 = 80.
+            ' TX 17850 * 200 * 4 / 100000 = 142.8; TE 500 * 4000 * 4 / 100000 = 80.
             Assert.Equal(143.0, Math.Round(17850 / miscDLL.miscFuncs.taxPerTran(0)))
             Assert.Equal(80.0, Math.Round(500 / miscDLL.miscFuncs.taxPerTran(4)))
         Finally
