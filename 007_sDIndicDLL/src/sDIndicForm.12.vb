@@ -165,12 +165,12 @@ Partial Public Class sDIndicForm
             ' chosen by the control's Name.
             If txtbox.Name = "CLBsellExp" Then logLvl = 1
             Dim txt As String = ""
-            ' Each character classed as numeric or rightClosure is wrapped in spaces so Split
+            ' Each "(" or ")" (num_str: the leftClosure the ticked list writes) is wrapped in spaces so Split
             ' gives it its own token. The padded text, not the raw box text, is what gets checked
             ' and stored.
             For icc As Integer = 0 To nme.Length - 1
                 Dim ctp As tOStr = getTypeOfStr(nme(icc))
-                If ctp = tOStr.numeric OrElse ctp = tOStr.rightClosure Then
+                If ctp = tOStr.leftClosure OrElse ctp = tOStr.rightClosure Then
                     txt += " " & nme(icc) & " "
                 Else
                     txt += nme(icc)
@@ -184,9 +184,9 @@ Partial Public Class sDIndicForm
                     ' An unclassified token counts as an object only if it names a live entry in
                     ' objArray.
                     If ctp = tOStr.undefined AndAlso getObjIndFromName(objArray, condary(icc)) <= UBound(objArray) Then ctp = tOStr.obj
-                    ' The allowed tokens are logicNot, numeric, rightClosure, live object names,
+                    ' The allowed tokens are logicNot, leftClosure, rightClosure, live object names,
                     ' and "and"/"or" in any case. Any other token returns -1.
-                    If ctp <> tOStr.logicNot AndAlso ctp <> tOStr.numeric AndAlso ctp <> tOStr.rightClosure AndAlso ctp <> tOStr.obj _
+                    If ctp <> tOStr.logicNot AndAlso ctp <> tOStr.leftClosure AndAlso ctp <> tOStr.rightClosure AndAlso ctp <> tOStr.obj _
                     AndAlso LCase(condary(icc)) <> "and" AndAlso LCase(condary(icc)) <> "or" Then
                         If logLvl = 0 Then nme = "買入" Else nme = "賣出"
                         MsgBox(nme & "條件邏輯式中有無法解釋的字串: " & condary(icc))

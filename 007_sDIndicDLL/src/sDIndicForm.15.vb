@@ -499,6 +499,9 @@ Partial Public Class sDIndicForm
                     .bsCondExp(0) = ta(0)
                     .bsCondExp(1) = ta(1)
                     i = i + 1
+                    ' The conditions' resolvants are worked out again from their text, as the objects' are.
+                    CLBbuyExp.Text = .bsCondExp(0) : CLBsellExp.Text = .bsCondExp(1)
+                    chkCondExp(CLBbuyExp) : chkCondExp(CLBsellExp)
 
                     tbsObj.backColor = Color.White
                     tbsObj.foreColor = Color.Black

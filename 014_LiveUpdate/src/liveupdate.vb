@@ -234,7 +234,8 @@ Public Class liveupdate
 
         Dim procDrawing As System.Diagnostics.Process
         procDrawing = New System.Diagnostics.Process()
-        procDrawing.StartInfo.FileName = ccurdir & "\" & progName
+        ' By name in the current (program) folder: under Mono a path joined with "\" gives the started exe a wrong base folder.
+        procDrawing.StartInfo.FileName = progName
         'http://msdn.microsoft.com/zh-tw/library/system.diagnostics.processwindowstyle(v=vs.71).aspx
         '   Hidden = 1, Maximized = 3, Minimized = 2, Normal = 0, 
         procDrawing.StartInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Maximized

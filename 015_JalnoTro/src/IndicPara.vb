@@ -17,7 +17,7 @@ Public Class IndicPara : Implements IDisposable
     Private vals() As Object
 
     Public Sub New(ByVal name As String, ByVal tkcInd As Integer, ByVal tslot As Integer)
-        kcInd = tkcInd : slot = tslot
+        kcInd = tkcInd : slot = tslot : name = name.Trim ' 自訂版面.setPara passes "KDJ " as cut before "("
         tdialogResult = DialogResult.Cancel
         If name.StartsWith("sD") Then
             createSDIndic(kcInd, slot)

@@ -266,7 +266,8 @@ nextFile:
                     End If
                     My.Computer.FileSystem.WriteAllText("tmp\LU.txt", tstr, False)
                     Dim p As New System.Diagnostics.Process
-                    p.StartInfo.FileName = currDir & luProgName
+                    ' By name in the current (program) folder: under Mono a path joined with "\" gives the started exe a wrong base folder.
+                    p.StartInfo.FileName = luProgName
                     p.StartInfo.CreateNoWindow = True
                     p.StartInfo.WindowStyle = ProcessWindowStyle.Normal
                     p.Start()

@@ -422,6 +422,7 @@ label2:
                             End If
                         End If
                     Next
+                    stopProgressBar(1) ' the charts are refreshed once: the load is over (nothing else ends it in modes 0 and 4, and the live prices wait for it)
                 Else
                     ' After the first refresh the timer switches to a 2-second cycle.
                     Timer2.Interval = 2000

@@ -65,7 +65,7 @@ Partial Public Class JalnoTro
 
       Dim cur_tim_int, start_tim_int, end_tim_int As Integer '台指期
       start_tim_int = startTimeTX - 1 : end_tim_int = endTimeTX + 1
-      Dim urltxt As String = "mis.twse.com.tw/stock/index.jsp"
+      Dim urltxt As String = If(System.Configuration.ConfigurationManager.AppSettings("indexPageUrl"), "mis.twse.com.tw/stock/index.jsp")
       Dim SleepTime_int As Integer = 200, Sleep_int As Integer
       Dim i As Integer
 

@@ -386,7 +386,7 @@ eep1:
             ' The window is HHMM, widened by one on each side of startTimeTX and endTimeTX.
             tstime = startTimeTX - 1
             tetime = endTimeTX + 1
-            ttd = "mis.twse.com.tw/stock/index.jsp"
+            ttd = If(System.Configuration.ConfigurationManager.AppSettings("indexPageUrl"), "mis.twse.com.tw/stock/index.jsp")
             newPageGap = 200
 
             Do

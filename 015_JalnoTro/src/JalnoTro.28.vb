@@ -439,9 +439,9 @@ Partial Public Class JalnoTro
                 Dim fileName = saveFileDialog1.FileName
 
                 With mainForm
-                    ' The chart area is painted again where the dialog was, then read from the
-                    ' screen at its own place (the window frame's size differs by platform).
-                    .Refresh()
+                    ' The dialog's close and the chart area's repaint are let through first, then
+                    ' the area is read from the screen at its own place (frame sizes differ by platform).
+                    Application.DoEvents()
                     CaptureScreen(.PanelChart.PointToScreen(Point.Empty).X,
                           .PanelChart.PointToScreen(Point.Empty).Y,
                           .PanelChart.Width,

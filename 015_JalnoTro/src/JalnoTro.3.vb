@@ -83,6 +83,8 @@ Partial Public Class JalnoTro
         AddHandler uic.spcm.Closed, AddressOf SPCM_Closed
         For i = 0 To uic.spcm.Items.Count - 1
             AddHandler uic.spcm.Items(i).Click, AddressOf TSMI_Clicked
+            ' Under Mono an item with a sub-menu (1…300 倍, 步進模式) raises no Click and is not checked on click: its MouseDown does both there.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then AddHandler uic.spcm.Items(i).MouseDown, Sub(s As Object, e As MouseEventArgs) If CType(s, ToolStripMenuItem).HasDropDownItems Then CType(s, ToolStripMenuItem).Checked = Not CType(s, ToolStripMenuItem).Checked : TSMI_Clicked(s, e)
         Next
 
         PanelMenu.ContextMenuStrip = uic.tbcm

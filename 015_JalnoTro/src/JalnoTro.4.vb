@@ -265,7 +265,7 @@ Partial Public Class JalnoTro
         Dim ary() As String
         Dim cs, fs, bd As String
         Try
-            cs = "www.taifex.com.tw/chinese/4/4_2.htm"
+            cs = If(System.Configuration.ConfigurationManager.AppSettings("closingDaysUrl"), "www.taifex.com.tw/chinese/4/4_2.htm")
             fs = LCase("background:#00ccff")
 
             Dim wb As WebBrowser = New WebBrowser

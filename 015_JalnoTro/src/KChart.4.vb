@@ -523,6 +523,7 @@ Partial Public Class KChart
     ''' clamped at Minimum, which need not be a multiple of KGap.
     ''' </summary>
     Public Sub modifyhScrollValue()
+        If hScroll.InvokeRequired Then hScroll.Invoke(New MethodInvoker(AddressOf modifyhScrollValue)) : Exit Sub ' doZoomChart's thread: under Mono a scroll bar moved off the UI thread hangs
         Dim bal As Single = hScroll.Value Mod KGap
         If bal = 0 Then Exit Sub
 

@@ -249,14 +249,17 @@ Partial Public Class KChart
         Dim tval As String = tform.Controls.Item("nt").Text
         Console.WriteLine("Write horizon line @ pbx" & pbxind & " & value " & tval)
         Dim pbxind0 As Integer = Val(pbxind)
-        ' A non-numeric entry leaves the dialog open.
-        If IsNumeric(tval) AndAlso pbx(0).Enabled Then
+        ' A non-numeric entry leaves the dialog open. pbx(0).Enabled was checked before the dialog
+        ' opened (pbx_MouseRightButtonClick); while it is open, Mono reports the charts disabled.
+        If IsNumeric(tval) Then
             If tFVArray.Length = 0 Then Exit Sub
             If dt_var.tarTool >= dt.drawTool.tline Then
                 ' The line is placed at mid-width. Stages 0 then 2 repeat what mouse down and
                 ' mouse up pass to doDrawTool.
                 Dim tlx As Single = pbx(0).Width / 2
                 Dim tly As Single = getYPosFromValue(Me, pbxind0, CSng(tval))
+                ' A new line, not the object the right click was over.
+                dt_var.focusDto = -1
                 doDrawTool(Me, pbxind0, tlx, tly, 0)
                 doDrawTool(Me, pbxind0, tlx, tly, 2)
                 clickcnt = 0

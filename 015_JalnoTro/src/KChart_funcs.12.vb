@@ -144,32 +144,38 @@ Partial Public Module KChart_funcs
 
     ''' <summary>
     ''' The editor's 套用: the indicator (sDIndicK/I 1-3 by showInK/showInI) or the buy/sell object
-    ''' (sDIndicBs) in focus goes into its chart's slot showing the same one, else the first free
-    ''' slot, and is drawn. 執行 on the back-test page runs the form's checkBackTest.
+    ''' (with an indicator on the K chart in its slot, else sDIndicBs) in focus goes into its
+    ''' chart's slot showing the same, else the first free slot, and is drawn. 執行 on the back-test
+    ''' page runs the form's checkBackTest.
     ''' </summary>
     Private Sub sdformButton26_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim f As sDIndicDLL.sDIndicForm = CType(sender, Control).FindForm()
         If f.funcMode = 4 Then f.checkBackTest() : Exit Sub
         Dim tobj() As Object = f.getApplyObjs()
         If tobj Is Nothing Then Exit Sub
-        Dim kcl As KC_LAYOUT = kcLayout(f.kcind), j, jfree As Integer, code As indicInd = indicInd.sDIndicBs
-        Dim io As sDIndicDLL.indicObj = tobj(1)
-        If io IsNot Nothing Then code = If(io.showInI, indicInd.sDIndicI1, indicInd.sDIndicK1)
+        Dim kcl As KC_LAYOUT = kcLayout(f.kcind), j, jfree As Integer
+        Dim io As sDIndicDLL.indicObj = tobj(1), inI As Boolean = io IsNot Nothing AndAlso io.showInI
         jfree = -1
+        ' The K chart draws only its first self-defined slot, so its indicator and the buy/sell
+        ' object share that slot; each indicator area one has its own.
         For j = 0 To UBound(kcl.IndicatorInd)
             If kcl.IndicatorInd(j) = indicInd.undefined AndAlso jfree = -1 Then jfree = j
-            If isSdindic(kcl.IndicatorInd(j)) AndAlso kcl.IndiPara(j) IsNot Nothing AndAlso (io Is Nothing) = (kcl.IndiPara(j)(1) Is Nothing) AndAlso
-                (io Is Nothing OrElse io.ID = CType(kcl.IndiPara(j)(1), sDIndicDLL.indicObj).ID) Then Exit For
+            If Not inI AndAlso isSdindicKoBs(kcl.IndicatorInd(j)) OrElse
+                inI AndAlso isSdindicI(kcl.IndicatorInd(j)) AndAlso io.ID = CType(kcl.IndiPara(j)(1), sDIndicDLL.indicObj).ID Then Exit For
         Next
         If j > UBound(kcl.IndicatorInd) Then j = jfree
         If j = -1 Then Exit Sub
+        If Not inI AndAlso kcl.IndiPara(j) IsNot Nothing Then
+            If io Is Nothing Then tobj(1) = kcl.IndiPara(j)(1) Else tobj(2) = kcl.IndiPara(j)(2)
+        End If
+        Dim ocode As indicInd = kcl.IndicatorInd(j), code As indicInd = If(inI, indicInd.sDIndicI1, indicInd.sDIndicK1)
+        If tobj(1) Is Nothing Then code = indicInd.sDIndicBs
         ' sDIndicK1..K3 and I1..I3 each keep their own kc.indic, so the first one not in use elsewhere.
-        Dim ocode As indicInd = kcl.IndicatorInd(j)
         kcl.IndicatorInd(j) = indicInd.undefined
         Do While code <> indicInd.sDIndicBs AndAlso Array.IndexOf(kcl.IndicatorInd, code) >= 0
             code += 1
         Loop
-        If io IsNot Nothing AndAlso code > If(io.showInI, indicInd.sDIndicI3, indicInd.sDIndicK3) Then kcl.IndicatorInd(j) = ocode : Exit Sub
+        If tobj(1) IsNot Nothing AndAlso code > If(inI, indicInd.sDIndicI3, indicInd.sDIndicK3) Then kcl.IndicatorInd(j) = ocode : Exit Sub
         kcl.IndicatorInd(j) = code
         doPrepareData(f.kcind, j, tobj(0), tobj(1), tobj(2), tkchart(f.kcind - 1))
         resetBsBeforeApply(f.kcind, tkchart(f.kcind - 1))
@@ -209,8 +215,8 @@ Partial Public Module KChart_funcs
     ''' handleBSobj): {0 dataObj(), 1 indicObj, 2 bsObj, 3 source series, 4 the IDs of the objects to
     ''' work out, 5 their results, 6 their index in 0, 7 cache}. 4 holds the objects the lines, the
     ''' conditional bars and the buy/sell conditions name, with the ones they build on, by level.
-    ''' A source series is one per KSrc bar type, {{type}, bars, last bar allowed, current bar, day
-    ''' names, bars per day} as updateCurBarForSdindic2 keeps it, copied from a chart of that type.
+    ''' A source series is one per KSrc bar type, {{type}, bars, last bar, current bar, day names,
+    ''' bars per day} as updateCurBarForSdindic2 keeps it, from a chart of that type.
     ''' </summary>
     Public Sub doPrepareData(ByVal kci As Integer, ByVal j As Integer, ByVal p0 As Object, ByVal p1 As Object, ByVal p2 As Object, ByRef kc As KChart)
         Dim objs() As sDIndicDLL.dataObj = p0, io As sDIndicDLL.indicObj = p1, bso As sDIndicDLL.bsObj = p2
@@ -259,15 +265,28 @@ Partial Public Module KChart_funcs
                 Dim ct As String = r.ksrc(0), dti As Integer = kc.dTind
                 Dim skc As KChart = If(kc.chartType = ct, kc, tkchart.FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.chartType = ct AndAlso t.dTind = dti))
                 If skc Is Nothing OrElse skc.tFVArealInd < 0 Then Continue For
-                Dim bars(skc.tFVArealInd) As Object
+                Dim bars(skc.tFVArealInd)() As Object, last As Integer = skc.tFVArealInd
                 For k = 0 To skc.tFVArealInd
                     If skc.tFVArray(k) IsNot Nothing Then bars(k) = skc.tFVArray(k).Clone()
                 Next
-                ' A minute type may still get the bars up to the session's end.
-                Dim last As Integer = skc.tFVArealInd
-                If IsNumeric(r.ksrc(0)) Then last += getbarcnt(845, CInt(r.ksrc(0)), endTimeTX)
-                srcs.Add(New Object() {New String() {r.ksrc(0), "", If(IsNumeric(r.ksrc(0)), "2", "0")}, bars, last, skc.tFVArealInd,
-                                       skc.curDataItems.Clone(), skc.curDataItemSize.Clone()})
+                Dim names() As String = skc.curDataItems.Clone(), sizes() As Integer = skc.curDataItemSize.Clone()
+                If IsNumeric(ct) Then
+                    ' A source holds the whole day, as the chart builds it from the day's ticks it
+                    ' has not reached yet; updateCurBarForSdindic2 then follows the replay through it.
+                    Dim dfva() As Object = skc.dFVArray, dind As Integer = skc.dFVArealInd, sm As Integer = kcLayout(skc.kcInd).sMlastSec
+                    If skc.dTind = dTselectedInd Then dfva = mainForm.dFVArray : dind = mainForm.dFVArealInd
+                    For t As Integer = Math.Max(skc.tcbCnt, 0) To dind
+                        InputData.FillData4(dind, last, dfva, bars, t, ct, skc.dTind, skc.txdatestr, kcLayout(skc.kcInd).tickMode, sm, "")
+                    Next
+                    ' Bars per day end with that day: after the chart's bars unless it has begun it.
+                    Dim first As Integer = skc.tFVArealInd + 1
+                    If names.Length > 0 AndAlso names(UBound(names)) = skc.txdatestr AndAlso sizes.Sum() = first Then
+                        first -= sizes(UBound(sizes)) : ReDim Preserve names(UBound(names) - 1), sizes(UBound(sizes) - 1)
+                    End If
+                    If sizes.Sum() <> first Then names = {""} : sizes = {first}
+                    names = names.Concat({skc.txdatestr}).ToArray() : sizes = sizes.Concat({last - first + 1}).ToArray()
+                End If
+                srcs.Add(New Object() {New String() {ct, "", If(IsNumeric(ct), "2", "0")}, bars, last, skc.tFVArealInd, names, sizes})
             Next
         Next
         Dim pObj() As Object = kcLayout(kci).IndiPara(j)

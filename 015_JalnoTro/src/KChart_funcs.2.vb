@@ -321,7 +321,7 @@ Partial Public Module KChart_funcs
             dateHM = getHM(kc.tFVArray(index)(0)) 'keep HMS
         End If
 
-        dtInd = checkDatePre(tkchart(kcind - 1), index, dateHM) 'ref @ KChart.vb
+        dtInd = checkDatePre(tkchart(kcind - 1), index, dateHM) : dtname = dateHM 'ref @ KChart.vb; dtname is the note's tag time (mended: was never assigned, the note got none)
         If dtInd = -1 Then
             Exit Sub
         End If
@@ -335,7 +335,7 @@ Partial Public Module KChart_funcs
         ' Only one note is allowed per time index returned by checkDatePre.
         If Not kc.notes Is Nothing Then 'check is there such a note?
             For it = 0 To UBound(kc.notes)
-                If kc.notes(it).tagTime = dtInd Then
+                If kc.notes(it).tagTime = dtname Then
                     Dim msg As New StringBuilder("時間: " & dtname & " 已經有註解了。")
                     showMsgBox(msg.ToString, MsgBoxStyle.OkOnly, Nothing)
                     Exit Sub
@@ -366,11 +366,11 @@ Partial Public Module KChart_funcs
             dateHM = getHM(kc.tFVArray(index)(0)) 'keep HMS
         End If
 
-        index = checkDatePre(tkchart(kcind - 1), index, dateHM) 'ref @ KChart.vb
+        index = checkDatePre(tkchart(kcind - 1), index, dateHM) : dtname = dateHM 'ref @ KChart.vb
         If index = -1 Then Exit Sub
         If Not kc.notes Is Nothing Then
             For it = 0 To UBound(kc.notes)
-                If kc.notes(it).tagTime = index Then
+                If kc.notes(it).tagTime = dtname Then
                     kc.notes(it).Visible = True : Exit Sub
                 End If
             Next
@@ -396,12 +396,12 @@ Partial Public Module KChart_funcs
             dateHM = getHM(kc.tFVArray(index)(0)) 'keep HMS
         End If
 
-        dtInd = checkDatePre(tkchart(kcind - 1), index, dateHM)
+        dtInd = checkDatePre(tkchart(kcind - 1), index, dateHM) : dtname = dateHM
         If dtInd = -1 Then Exit Sub
 
 
         For it = 0 To UBound(kc.notes)
-            If kc.notes(it).tagTime = dtInd Then Exit For
+            If kc.notes(it).tagTime = dtname Then Exit For
         Next
         ' A For loop that ends without Exit For leaves it one past UBound, which means no note has
         ' this time.

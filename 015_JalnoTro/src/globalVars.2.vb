@@ -89,10 +89,12 @@ Partial Public Module globalVars
     End Function
 
     ''' <summary>
-    ''' The number of whole mstep-minute bars from openhhmm to hhmm: 845, 5, 912 gives 5.
+    ''' The number of mstep-minute bars from openhhmm up to the one hhmm falls in, counted from 1
+    ''' (updateCurBarForSdindic2 adds it to the index before the day's first bar): 845, 5, 912
+    ''' gives 6.
     ''' </summary>
     Function getbarcnt(ByVal openhhmm As Integer, ByVal mstep As Integer, ByVal hhmm As Integer) As Integer
-        Return Math.Floor(getTimeDistance(openhhmm, hhmm) / mstep)
+        Return Math.Floor(getTimeDistance(openhhmm, hhmm) / mstep) + 1
     End Function
 
     ''' <summary>

@@ -463,7 +463,7 @@ Public Module globalVars
     Public LU12Name As String = "sDIndicDLL.dll"
     Public LU13Name As String = "UIComp.dll"
     Public LU14Name As String = "drawToolDLL.dll"
-    Public LU15Name As String = "Ionic.Zip.dll"
+    Public LU15Name As String = "DotNetZip.dll"
     Public LU16Name As String = ""
     ''' <summary>
     ''' Built from the name fields above at initialisation; later changes to those fields do not
@@ -1194,7 +1194,7 @@ check1:
             Else
                 kc.scrollToMax = False
             End If
-            kc.hScroll.Value = tWS
+            Dim hs As HScrollBar = kc.hScroll : hs.Invoke(New MethodInvoker(Sub() hs.Value = tWS)) ' on the UI thread (doZoomChart runs on its own; under Mono a scroll bar moved from there hangs)
             kc.modifyhScrollValue()
         End If
         Return False

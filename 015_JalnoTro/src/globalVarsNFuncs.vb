@@ -250,7 +250,7 @@ Public Module globalVarsNFuncs
             If ct_r = "月" Then
                 ' ti3 is clamped to the last bar so a position past the data still reads a year.
                 If ti3 > UBound(dt) Then ti3 = UBound(dt)
-                If kc.getYear(ti3) & d1(0) = Mid(Trim(to1), 1, 6) Then
+                If kc.getYear(ti3) & Format(d1(0), "00") = Mid(Trim(to1), 1, 6) Then ' d1(0) is the month parsed to an Integer (GetFutureValues4): 3, not "03"
                     Return Mid(Trim(to1), 1, 6)
                 Else
                     GoTo ordInfo

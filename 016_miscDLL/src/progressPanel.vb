@@ -1,6 +1,6 @@
 ''' <summary>
 ''' A busy panel placed over a form while background work runs: a message label (Name "label"), a marquee
-''' progress bar, a cancel button (tbutton, Name "cancel") and a help label (Name "hl").
+''' progress bar (Name "progressbar", cntDown), a cancel button (tbutton, Name "cancel") and a help label (Name "hl").
 ''' </summary>
 Public Class progressPanel
     Inherits Panel
@@ -18,7 +18,7 @@ Public Class progressPanel
         Me.BorderStyle = BorderStyle.FixedSingle
         lbl = New Label With {.Name = "label", .Text = msg, .AutoSize = False, .TextAlign = ContentAlignment.MiddleCenter,
                               .Location = New Point(5, 5), .Size = New Size(w - 10, h / 3)}
-        pbar = New ProgressBar With {.Name = "bar", .Style = ProgressBarStyle.Marquee, .MarqueeAnimationSpeed = 30,
+        pbar = New ProgressBar With {.Name = "progressbar", .Style = ProgressBarStyle.Marquee, .MarqueeAnimationSpeed = 30,
                                      .Location = New Point(10, lbl.Bottom + 5), .Size = New Size(w - 20, 20)}
         tbutton = New Button With {.Name = "cancel", .Text = "取消", .AutoSize = True}
         tbutton.Location = New Point(w / 2 - tbutton.Width / 2, pbar.Bottom + 10)

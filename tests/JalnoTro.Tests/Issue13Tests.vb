@@ -83,23 +83,6 @@ Public Class Issue13Tests
     End Sub
 
     <Fact>
-    Public Sub ScratchEnabled()
-        Using f = newForm(), d As New Form, t As New Timer With {.Interval = 200}
-            Dim kc = chart(f, True)
-            f.Show()
-            Dim r = ""
-            AddHandler t.Tick, Sub()
-                                   t.Stop()
-                                   r = kc.pbx(0).Enabled & "/" & f.Enabled
-                                   d.Close()
-                               End Sub
-            t.Start()
-            d.ShowDialog()
-            Assert.Equal("", r)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub CopyModeDragsACopyAndKeepsTheObject()
         Using f = newForm()
             Dim kc = chart(f, True)

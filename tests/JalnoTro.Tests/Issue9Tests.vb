@@ -142,6 +142,26 @@ Public Class Issue9Tests
     End Sub
 
     <Fact>
+    Public Sub ATrailingStopFollowsTheRiseThenSellsOnTheDrop()
+        Using f = newForm("18000")
+            run(f, "Button_FastTran_Click", f, EventArgs.Empty)
+            ltForm.touchMode = 1 : ltForm.tstbValue = 5 : ltForm.tstbValue2 = 1     ' 移動停損 5 點 1 口
+            fastTranDLL.fastTran.sellHash(1).Add(17995.0F, 1)
+            run(f, "fTaddTranIntoStatus", 3, 17995.0F, 1)
+            f.GetType().GetField("updatecnt", NP).SetValue(f, 5)
+            f.dayClose = 18010
+            run(f, "updateFastForm", True)                              ' 18010 - 5: the stop moves up
+            Assert.Equal({18005.0F}, fastTranDLL.fastTran.sellHash(1).Keys.Cast(Of Single)())
+            Assert.Equal(18005.0F, CSng(status(f).tArray(0)(3)))
+            f.dayClose = 18004
+            run(f, "updateFastForm", True)                              ' below the stop: sold there
+            Assert.Equal(0, fastTranDLL.fastTran.sellHash(1).Count)
+            Assert.Equal({1.0F, 18005.0F, 1.0F}, {CSng(status(f).tArray(0)(1)), CSng(status(f).tArray(0)(3)), CSng(status(f).tArray(0)(5))})
+            ltForm.Dispose()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheGainTabTakesCapitalAndGainsFromTheMainForm()
         Using f = newForm("18000")
             capitalUB = 50
