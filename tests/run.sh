@@ -1,0 +1,19 @@
+#!/usr/bin/env bash
+# Builds the solution and runs the tests one test class per process: the program keeps its state in
+# module-level globals, so each class starts from a fresh process. Ends with "N passed, M failed".
+set -o pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+dotnet build JalnoTro.sln 2>&1 | tail -n 3 || exit 1
+pass=0; fail=0
+for c in $(sed -n 's/^Public Class \([A-Za-z0-9_]*Tests\)\b.*/\1/p' tests/JalnoTro.Tests/*.vb); do
+  out=$(timeout 600 xvfb-run -a dotnet test tests/JalnoTro.Tests --no-build --filter "FullyQualifiedName~Tests.$c." 2>&1)
+  line=$(grep -E "(Passed|Failed)! +- " <<<"$out")
+  echo "$c: ${line:-no result (hung or crashed)}"
+  if [ -z "$line" ]; then fail=$((fail + 1)); echo "$out" | tail -n 30; continue; fi
+  grep -q "Failed!" <<<"$line" && echo "$out" | grep -v "^\s*$" | tail -n 60
+  pass=$((pass + $(sed 's/.*Passed: *\([0-9]*\).*/\1/' <<<"$line")))
+  fail=$((fail + $(sed 's/.*Failed: *\([0-9]*\),.*/\1/' <<<"$line")))
+done
+echo "$pass passed, $fail failed"
+[ "$fail" -eq 0 ]
