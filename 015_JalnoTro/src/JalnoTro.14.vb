@@ -186,7 +186,7 @@ Partial Public Class JalnoTro
         Return False
     End Function
     Private Sub Button17_Click(sender As Object, e As EventArgs) Handles Button17.Click
-        Process.Start(disBoardUrl)
+        initBrowser(disBoardUrl) ' Process.Start(url) fails under Mono 6.8 (mono/mono#19836); initBrowser starts the browser/opener
     End Sub
 
     Private Sub Button18_Click(sender As Object, e As EventArgs) Handles Button18.Click

@@ -194,7 +194,8 @@ Partial Public Class JalnoTro
             maxFileSize += 1
             If maxFileSize > 1 AndAlso (curFileSize > pskc.hScroll.Maximum OrElse maxFileSize >= maxdays OrElse pskc.tFVArealInd + 1 >= maxDataCnt) Then
                 If maxDataCnt <> 9999 Then Exit Do
-                pskc.hScroll.Maximum = curFileSize + pskc.hScroll.LargeChange
+                ' Under Mono a scroll bar changed off the UI thread hangs, so it changes on it.
+                pskc.hScroll.Invoke(New MethodInvoker(Sub() pskc.hScroll.Maximum = curFileSize + pskc.hScroll.LargeChange))
                 Exit Do
             End If
 

@@ -313,14 +313,18 @@ Public Module miscFuncs
     End Sub
 
     ''' <summary>
-    ''' The exe of the default web browser from the registry, or "" when the system gives none
-    ''' (the caller then falls back to fixed paths).
+    ''' The exe of the default web browser from the registry (without one, as under Mono, the system's
+    ''' xdg-open), or "" when the system gives none (the caller then falls back to fixed paths).
     ''' </summary>
     Public Function getDefaultBrowser() As String
         Try
             Dim pid As String = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\Shell\Associations\UrlAssociations\http\UserChoice", "ProgId", Nothing)
             Dim cmd As String = My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\" & If(pid, "http") & "\shell\open\command", "", Nothing)
-            If cmd Is Nothing Then Return ""
+            If cmd Is Nothing Then
+                ' No registry entry (Mono on Linux): the system's URL opener xdg-open from PATH, the one Mono's own shell execute uses.
+                Dim dir As String = Array.Find(Split(Environment.GetEnvironmentVariable("PATH"), Path.PathSeparator), Function(d) File.Exists(d & "/xdg-open"))
+                Return If(dir Is Nothing, "", dir & "/xdg-open")
+            End If
             If cmd.StartsWith("""") Then Return Split(cmd, """")(1)
             Return Split(cmd, " ")(0)
         Catch ex As Exception
