@@ -113,7 +113,11 @@ Public Class baseFuncClass
         If p Is Nothing Then Exit Sub
         Dim pt As Point = p.PointToClient(scr)
         If pt.X + infoLabel.Width > p.ClientSize.Width Then pt.X = p.ClientSize.Width - infoLabel.Width
-        If pt.Y + infoLabel.Height > p.ClientSize.Height Then pt.Y = p.ClientSize.Height - infoLabel.Height
+        ' Kept above hPanel (docked at the bottom of the same parent): reaching into it scrolls an
+        ' AutoScroll bPanel and pushes the record labels out of view.
+        Dim bottom As Integer = p.ClientSize.Height
+        If hPanel.Parent Is p Then bottom = hPanel.Top
+        If pt.Y + infoLabel.Height > bottom Then pt.Y = bottom - infoLabel.Height
         infoLabel.Location = New Point(Math.Max(pt.X, 0), Math.Max(pt.Y, 0))
         infoLabel.Visible = True
         infoLabel.BringToFront()

@@ -242,7 +242,7 @@ Public Class 損益記錄
                 _g.DrawLine(_pen, 5, vpos, maxX, vpos)
                 vLabels(y) = Format(CType(tinyvar, Integer), "0")
                 vLabelheights(y) = vpos
-                vpos = vpos + unity_y
+                vpos = vpos + diff_vLabel ' one division per label, as DataAnalysis.DrawStatistics steps by tintY
                 tinyvar -= maximu_y
             Next
             ReDim Preserve vLabels(UBound(vLabels) + 1)

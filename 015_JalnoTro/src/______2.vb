@@ -189,7 +189,7 @@ Public Class 單次練習成果2 : Inherits baseKChartFormClass
         sc2.Orientation = pInf.Orientation
         sc2.SplitterWidth = pInf.SplitterWidth
         Dim cbx1 As New CheckBox With {.Name = "CheckBox1", .Text = "顯示全部", .Checked = True, .Location = New Point(2, 2)}
-        Dim rTB1 As New RichTextBox With {.Name = "RichTextBox1", .Width = sc2.Panel1.Width - 5, .ReadOnly = True, .Location = New Point(2, cbx1.Location.Y + cbx1.Height + 2)}
+        Dim rTB1 As New RichTextBox With {.Name = "RichTextBox1", .Width = sc2.Panel1.Size.Width - 5, .ReadOnly = True, .Location = New Point(2, cbx1.Location.Y + cbx1.Height + 2)}
         sc2.Panel1.Controls.Add(cbx1)
         sc2.Panel1.Controls.Add(rTB1)
 
@@ -208,7 +208,8 @@ Public Class 單次練習成果2 : Inherits baseKChartFormClass
 
         ' The available height is split into 13 + 5 = 18 rows. The layout below uses 9 single rows
         ' plus 4 double rows, which is 17 rows, so it fits.
-        Dim lineGap As Integer = Math.Floor(sc2.Panel2.Height / (labelName.Length + 5))
+        ' Size, not Width/Height: Mono's SplitterPanel reports 0 for those until the form is shown.
+        Dim lineGap As Integer = Math.Floor(sc2.Panel2.Size.Height / (labelName.Length + 5))
         For Li = 0 To UBound(labelName)
             label1(Li) = New Label
             label2(Li) = New Label
