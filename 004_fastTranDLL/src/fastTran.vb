@@ -211,6 +211,11 @@ Public Class fastTran
             If tstbValue2 = Nothing Then
                 tstbValue2 = 1
             End If
+            ' Under Mono a text box in a drop-down raises no KeyUp: TSTB1/TSTB2 are read once CM1 has closed, so their message box shows outside the menu grab.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                AddHandler CM1.Closed, Sub(s As Object, e As ToolStripDropDownClosedEventArgs) BeginInvoke(New KeyEventHandler(AddressOf TSTB1_KeyUp), TSTB1, Nothing)
+                AddHandler CM1.Closed, Sub(s As Object, e As ToolStripDropDownClosedEventArgs) BeginInvoke(New KeyEventHandler(AddressOf TSTB2_KeyUp), TSTB2, Nothing)
+            End If
         Catch ex As Exception
         End Try
     End Sub

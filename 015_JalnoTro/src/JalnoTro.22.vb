@@ -106,7 +106,7 @@ Partial Public Class JalnoTro
               Call RemoveTag(dt, "", 1)
               dt = dt.Replace("&nbsp;", "")
               ' Prices are parsed only when the date at the chart title is today's date.
-              If (CDate(dt) - Now).Days = 0 Then getpriceTW(ts, 1, 0)
+              If (CDate(dt) - Now).Days = 0 Then getprice_20230619(ts, 0, 0)
             End If
           End If
           is_thdstoday_safe(1) = True : Sleep_int = 1000

@@ -482,6 +482,8 @@ Partial Public Class JalnoTro
                 AddHandler ltForm.dgv.KeyDown, AddressOf dgv_KeyDown
                 AddHandler ltForm.觸價ToolStripMenuItem.Click, AddressOf 觸價ToolStripMenuItem_Click
                 AddHandler ltForm.移動停損ToolStripMenuItem.Click, AddressOf 觸價ToolStripMenuItem_Click
+                ' Under Mono an item with a sub-menu (點數/口數) raises no Click and is not checked on click: its MouseDown toggles it, closes CM1 and runs the handler after the menu has let go (its message box would hang inside the menu grab).
+                If System.Type.GetType("Mono.Runtime") IsNot Nothing Then AddHandler ltForm.移動停損ToolStripMenuItem.MouseDown, Sub(s As Object, e As MouseEventArgs) If CType(s, ToolStripMenuItem).HasDropDownItems Then CType(s, ToolStripMenuItem).Checked = Not CType(s, ToolStripMenuItem).Checked : ltForm.CM1.Close() : ltForm.BeginInvoke(New EventHandler(AddressOf 觸價ToolStripMenuItem_Click), s, e)
                 If tStatus.tArray IsNot Nothing Then
                     For ii = 0 To tStatus.tArray.Length - 1
                         newclass = tStatus.tArray(ii)
