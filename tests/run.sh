@@ -5,6 +5,11 @@ set -o pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 dotnet build JalnoTro.sln 2>&1 | tail -n 3 || exit 1
+# The tests' App.config points the program's client at 127.0.0.1:8004: a server stand-in answers there, so that a
+# path which logs to the server gets its answer instead of the program's "cannot reach the server" box.
+srv=$(mktemp -d)
+mono bin/server/JalnoServer.exe "$srv" 18080 >/dev/null 2>&1 &
+trap 'kill $! 2>/dev/null; rm -rf "$srv"' EXIT
 pass=0; fail=0
 for c in $(sed -n 's/^Public Class \([A-Za-z0-9_]*Tests\)\b.*/\1/p' tests/JalnoTro.Tests/*.vb); do
   out=$(timeout 600 xvfb-run -a dotnet test tests/JalnoTro.Tests --no-build --filter "FullyQualifiedName~Tests.$c." 2>&1)
