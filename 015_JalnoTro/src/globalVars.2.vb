@@ -79,16 +79,6 @@ Partial Public Module globalVars
     Public sdform(5) As Form
 
     ''' <summary>
-    ''' Carries an overflow of the last two digits into the next two, then of those into the next:
-    ''' 125970 becomes 130010, and 860 (hhmm) becomes 900. As sDIndicForm.getTimeForm.
-    ''' </summary>
-    Function getTimeForm(ByVal src As Integer) As Integer
-        If src Mod 100 >= 60 Then src = CInt((Math.Floor(src / 100) + 1) * 100 + src Mod 100 - 60)
-        If src Mod 10000 >= 6000 Then src = CInt((Math.Floor(src / 10000) + 1) * 10000 + src Mod 10000 - 6000)
-        Return src
-    End Function
-
-    ''' <summary>
     ''' The number of mstep-minute bars from openhhmm up to the one hhmm falls in, counted from 1
     ''' (updateCurBarForSdindic2 adds it to the index before the day's first bar): 845, 5, 912
     ''' gives 6.

@@ -181,7 +181,7 @@ Public Module miscFuncs
 #Region "time"
     ' The next HHMMSS (or HHMM) value: 60 seconds carry into the minute, 60 minutes into the hour
     ' (as sDIndicForm.getTimeForm).
-    Private Function getTimeForm(ByVal src As Integer) As Integer
+    Public Function getTimeForm(ByVal src As Integer) As Integer
         If src Mod 100 >= 60 Then
             src = CInt((Math.Floor(src / 100) + 1) * 100 + src Mod 100 - 60)
         End If
