@@ -17,19 +17,8 @@ Public Class Issue15Tests
         Directory.CreateDirectory(dir)
     End Sub
 
-    ' Runs act; every message box it raises is closed and its text collected, "|" after each.
     Private Shared Function boxes(act As Action) As String
-        Dim seen As String = ""
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each mb In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToArray()
-                                       seen &= CStr(mb.GetType.GetField("msgbox_text", NP).GetValue(mb)) & "|" : mb.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            act()
-        End Using
-        Return seen
+        Return msgs(act, "|")
     End Function
 
     Private Shared Function newAccount() As String

@@ -28,21 +28,6 @@ Public Class Issue8Tests
         Return CType(member(f, name), Control)
     End Function
 
-    ' Runs act while closing the message boxes it raises; returns their texts.
-    Private Shared Function msgs(act As Action) As String
-        Dim seen As String = ""
-        Using t As New System.Windows.Forms.Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each mb In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToArray()
-                                       seen &= CStr(mb.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mb)) : mb.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            act()
-        End Using
-        Return seen
-    End Function
-
     ' A logged-in main form on 台指期 (dti 0) with the charts hidden.
     Private Shared Function newForm() As JalnoTro.JalnoTro
         isMeCreated = False

@@ -38,21 +38,6 @@ Public Class Issue9Tests
         Return f
     End Function
 
-    ' Runs act while closing the message boxes it raises; returns their texts.
-    Private Shared Function msgs(act As Action) As String
-        Dim seen As String = ""
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each mb In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToArray()
-                                       seen &= CStr(mb.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mb)) : mb.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            act()
-        End Using
-        Return seen
-    End Function
-
     <Fact>
     Public Sub ASellClosingALongPaysFeeAndTaxAndRealisesTheGain()
         Using f = newForm("17999")
