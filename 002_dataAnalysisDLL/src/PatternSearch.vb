@@ -348,7 +348,7 @@ Public Class PatternSearch
             For i = 1 To UBound(mstr)
                 If mstr(i).Trim <> "" Then
                     str1 = Split(mstr(i), ":")
-                    str2 = {str1(0), str1(1), str1(2), str1(3)}
+                    str2 = {str1(0), CSng(str1(1)), CSng(str1(2)), CSng(str1(3))}
                     ReDim Preserve psa(psa.Length)
                     psa(UBound(psa)) = str2
                     ' The first field must contain "~". Without it InStr returns 0 and Mid gets

@@ -159,9 +159,9 @@ Partial Public Class JalnoTro
                     End If
 
                     getFromEndDay(ct, fdaystr, edaystr, pattern_search.mcsi, pattern_search.mcei)
-                    ' Sentinels: a high below -1000 or a low above 9999 leaves them unchanged.
+                    ' Sentinels: a high below -1000 or a low above 99999 leaves them unchanged.
                     maxV = -1000
-                    minV = 9999
+                    minV = 99999
                     titlestr = ""
                     ' startind/endind were just overwritten by getFromEndDay with the clicked
                     ' range.

@@ -374,7 +374,8 @@ Partial Public Class KChart
         ElseIf dt_var.tarTool >= dt.drawTool.tline Then
             doDrawTool(Me, pbxind, e.X, e.Y, 0)
             clickcnt = 0
-        ElseIf globalVars.kcLayout(kcInd).showStatus = 0 AndAlso e.Button = MouseButtons.Left Then
+            ' The pattern-search chart takes single clicks for its ROI (pskcMouseClick); a drag here would swallow them.
+        ElseIf globalVars.kcLayout(kcInd).showStatus = 0 AndAlso e.Button = MouseButtons.Left AndAlso (pattern_search Is Nothing OrElse basePanel IsNot pattern_search.Panel2) Then
             basePanel.DoDragDrop(basePanel, DragDropEffects.All)
             ' The second counted left press acts as a double-click. The count has no time limit
             ' and resets only after a draw or a reload.

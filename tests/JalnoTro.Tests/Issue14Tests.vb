@@ -48,13 +48,13 @@ Public Class Issue14Tests
     End Sub
 
     ' The pattern-search tab of Button18 searched for W over 2009 (bars 2009 and 2010 cached).
-    Private Function searchW(f As JalnoTro.JalnoTro) As dataAnalysisDLL.PatternSearch
+    Private Function searchW(f As JalnoTro.JalnoTro, Optional b As Integer = 100) As dataAnalysisDLL.PatternSearch
         ' Day bars from 2009/03/02: a W over the first 30 weekdays (114, down to 100, up, down, up
         ' to 114), then one point higher a day; three more in 2010.
         Dim d As Date = #3/2/2009#, i As Integer, y2009 As String = "", c As Integer
         Do While d <= #4/30/2009#
             If d.DayOfWeek <> DayOfWeek.Saturday AndAlso d.DayOfWeek <> DayOfWeek.Sunday Then
-                c = If(i < 30, 100 + Math.Abs((i Mod 15) - 7) * 2, 114 + i - 29)
+                c = If(i < 30, b + Math.Abs((i Mod 15) - 7) * 2, b + 14 + i - 29)
                 y2009 &= d.ToString("yyyyMMdd") & ",," & c & "," & (c + 1) & "," & (c - 1) & "," & c & ",1000" & vbCrLf
                 i += 1
             End If
@@ -102,6 +102,21 @@ Public Class Issue14Tests
             run(f, "ps_Button7_Click", ps.Button7, EventArgs.Empty)                                          ' 執行分析
             ' 均值 (115 + 99) / 2 = 107: the W's last close 114, then 115, 116, ... up to 2010's 131.
             Assert.Equal(Enumerable.Range(7, 18).Select(Function(v) CSng(v)), ps.diff)
+            dataAnalysisForm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TwoClicksOnTheChartAddTheirRangeAsAnROIWithItsHighAndLow()
+        isMeCreated = False
+        Using f As New JalnoTro.JalnoTro()
+            mainForm = f : f.doLayout(1)
+            Dim ps = searchW(f, 20000), kc As JalnoTro.KChart = fld(f, "pskc")
+            run(f, "pskcMouseClick", kc.pbx(0), New MouseEventArgs(MouseButtons.Left, 1, 0, 5, 0))               ' 自選 ROI: left end
+            run(f, "pskcMouseClick", kc.pbx(0), New MouseEventArgs(MouseButtons.Left, 1, kc.KGap * 10, 5, 0))   ' and right end
+            Dim roi = ps.psa(UBound(ps.psa)), bars = Enumerable.Range(ps.startind, ps.endind - ps.startind + 1).Select(Function(k) kc.tFVArray(k))
+            ' Bars above 9999: the low is the lowest bar's, not the start value.
+            Assert.Equal({bars.Max(Function(r) CSng(r(3))), bars.Min(Function(r) CSng(r(4)))}, {CSng(roi(1)), CSng(roi(2))})
             dataAnalysisForm.Close()
         End Using
     End Sub
