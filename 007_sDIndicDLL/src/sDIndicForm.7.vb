@@ -41,7 +41,7 @@ Partial Public Class sDIndicForm
     ''' </summary>
     Private isDataFromKChart As Integer = -1
 
-    Private btSetting As New btObj
+    Public btSetting As New btObj
     Private src() As String = {"資料來源1", "資料來源2"} 'array index={0,1} > {運算子左邊,運算子右邊}
     Private osrc() As String = {"", ""}
     Private ksrcct() As String = {"1", "1"}
@@ -238,17 +238,19 @@ Partial Public Class sDIndicForm
     ''' What 套用 (Button26, handled by the main program) hands to the chart, the reverse of
     ''' loadUserObjects: {dataObj(), indicObj, bsObj} as copies, with the indicator (funcMode 2) or
     ''' the buy/sell object (funcMode 3) in focus and Nothing for the other; Nothing when none is in
-    ''' focus. Copies, because closing the form disposes its own objects.
+    ''' focus. Copies, because closing the form disposes its own objects. The back-test (funcMode 4) runs
+    ''' the buy/sell object in focus.
     ''' </summary>
     Public Function getApplyObjs() As Object()
-        If funcMode < 2 OrElse funcMode > 3 OrElse focusID(funcMode - 1) = -1 Then MsgBox("尚未選定一個元件") : Return Nothing
+        Dim fm As Integer = If(funcMode = 4, 3, funcMode)
+        If fm < 2 OrElse fm > 3 OrElse focusID(fm - 1) = -1 Then MsgBox("尚未選定一個元件") : Return Nothing
         Dim objs(UBound(objArray)) As dataObj
         For ii As Integer = 0 To UBound(objArray)
             objs(ii) = New dataObj
             objArray(ii).CopyTo(objs(ii))
         Next
         Dim tind As New indicObj, tbs As New bsObj
-        If funcMode = 2 Then
+        If fm = 2 Then
             indicArray(focusID(1)).copyTo(tind)
             Return {objs, tind, Nothing}
         End If

@@ -146,11 +146,14 @@ Partial Public Module KChart_funcs
     ''' The editor's 套用: the indicator (sDIndicK/I 1-3 by showInK/showInI) or the buy/sell object
     ''' (with an indicator on the K chart in its slot, else sDIndicBs) in focus goes into its
     ''' chart's slot showing the same, else the first free slot, and is drawn. 執行 on the back-test
-    ''' page runs the form's checkBackTest.
+    ''' page runs the form's checkBackTest and then the back-test.
     ''' </summary>
     Private Sub sdformButton26_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim f As sDIndicDLL.sDIndicForm = CType(sender, Control).FindForm()
-        If f.funcMode = 4 Then f.checkBackTest() : Exit Sub
+        If f.funcMode = 4 Then
+            If f.checkBackTest() <> -1 Then doBackTest(f)
+            Exit Sub
+        End If
         Dim tobj() As Object = f.getApplyObjs()
         If tobj Is Nothing Then Exit Sub
         Dim kcl As KC_LAYOUT = kcLayout(f.kcind), j, jfree As Integer
@@ -180,6 +183,94 @@ Partial Public Module KChart_funcs
         doPrepareData(f.kcind, j, tobj(0), tobj(1), tobj(2), tkchart(f.kcind - 1))
         resetBsBeforeApply(f.kcind, tkchart(f.kcind - 1))
         applyToKchart(kcl, f.kcind - 1, tkchart(f.kcind - 1), 1)
+    End Sub
+
+    ''' <summary>
+    ''' 策略回測 with the settings checkBackTest took: the buy/sell object in focus runs on a
+    ''' back-test chart (kcInd 0) of the product and period for each picked day, oldest first, where
+    ''' handleBSobj books every signal into kc.btTranObj. The trades of the picked days open in a
+    ''' 回測結果 window (單次練習成果2 on that data) with their 損益記錄, one point per trade.
+    ''' </summary>
+    Private Sub doBackTest(ByVal f As sDIndicDLL.sDIndicForm)
+        Dim bt As sDIndicDLL.btObj = f.btSetting, tobj() As Object = f.getApplyObjs()
+        If tobj Is Nothing Then Exit Sub
+        Dim dti As Integer = bt.productNum, days As New List(Of String), d1, d2 As String
+        Using tcp As New TCPCliDLL.TCPCli(-1)
+            checkDayInfoExist(dti, tcp)
+        End Using
+        ' DayInfo rows are newest first, field 0 yyyyMMdd; MonInfo's field 0 is "yyyy/MM/dd~yyyy/MM/dd".
+        Dim ids() As Integer = {}, dom As Integer = bt.timeBased
+        d1 = Format(bt.date1, "yyyyMMdd") : d2 = If(bt.mode = 2, Format(bt.date2, "yyyyMMdd"), If(bt.mode = 1, d1, getNowDayStr()))
+        If bt.mode = 5 Then
+            ids = If(bt.trendType = TRENDTYPE.MMDIFF, GetInfoSortByMM(dom, Split(bt.mmdifftxt, " ")), getMatchDayOrMonByType(dom, dti, bt.trendType))
+            If Not bt.allData2 Then ids = ids.Take(1).ToArray()
+        ElseIf bt.mode = 1 AndAlso dom = TIMEBASED.BASEDMONTH Then
+            ids = Enumerable.Range(0, MonInfo(dti).Length).Where(Function(i) Split(MonInfo(dti)(i)(0), "~")(0).Replace("/", "") <= d1 AndAlso Split(MonInfo(dti)(i)(0), "~")(1).Replace("/", "") >= d1).ToArray()
+        Else
+            dom = 0 : ids = Enumerable.Range(0, DayInfo(dti).Length).Where(Function(i) DayInfo(dti)(i)(0) >= d1 AndAlso DayInfo(dti)(i)(0) <= d2).ToArray()
+        End If
+        For Each i As Integer In ids
+            If dom = 0 Then days.Add(DayInfo(dti)(i)(0)) : Continue For
+            Dim m() As String = Split(MonInfo(dti)(i)(0).Replace("/", ""), "~")
+            days.AddRange(DayInfo(dti).Select(Function(r) CStr(r(0))).Where(Function(d) d >= m(0) AndAlso d <= m(1)))
+        Next
+        ' Unregistered use stays within the month before tryoutDate, as getMatchDayOrMonByType keeps it.
+        Dim edi As Integer = CInt(tryoutDate.Replace("/", ""))
+        If isUnreg() Then days = days.Where(Function(d) CInt(d) >= edi - 100 AndAlso CInt(d) <= edi).ToList()
+        days = days.Distinct().OrderBy(Function(d) d).ToList()
+        If days.Count = 0 Then Exit Sub
+
+        Dim j As Integer
+        With kcLayout(0)
+            j = Array.FindIndex(.IndicatorInd, Function(x) isSdindicKoBs(x) OrElse x = indicInd.undefined)
+            If j = -1 Then j = .IndicatorInd.Length : ReDim Preserve .IndicatorInd(j), .IndiPara(j)
+            .IndicatorInd(j) = indicInd.sDIndicBs : .IndiPara(j) = tobj
+            .dti = dti : .ct = bt.periodTxt
+        End With
+        Dim pm As String = If(IsNumeric(bt.periodTxt), "0", "1"), btt() As Object = {New Object(511) {}, 0, New Object(511) {}, 0, New Object(511) {}, 0}
+        Dim lastClose As Single
+        For Each d As String In days
+            Dim kc As New KChart(New Panel With {.Size = New Size(sdpr_w, sdpr_h)}, sdpr_w, sdpr_h, kcLayout(0))
+            Using w As New 單次練習成果2(kc, sdpr_w, sdpr_h, mainForm.PanelInfo, mainForm.PanelInfo.BackColor, pm & ":" & d & ":" & dti & ":" & getNowDayStr() & ":", -1, "", "回測結果", True)
+                iniSdindicWhenLoad(-1, 0, 1, w.kc)
+                w.kc.btTranObj = btt
+                w.kc.DrawAll(False, Nothing)
+                If w.kc.tFVArealInd >= 0 Then lastClose = getKValue(w.kc.tFVArray(w.kc.tFVArealInd), kcFld.close, w.kc.chartType)
+                w.kc.Dispose()
+            End Using
+        Next
+
+        ' One record per contract, as doBTtrans books them, on the picked days; an opposite side
+        ' closes the oldest open contract.
+        Dim recs As New List(Of Object), gains As String = "", opens As New List(Of Single), side As Integer, realized As Single
+        Dim vpp As Single = miscFuncs.pricePerMinTick(dti) / miscFuncs.MinTick(dti)
+        For k As Integer = 0 To btt(5) - 1
+            Dim r() As Object = btt(4)(k), g As Single = 0
+            If Not days.Contains(Split(r(0), "@")(0)) Then Continue For
+            If opens.Count > 0 AndAlso r(1) <> side Then
+                g = If(side = 0, r(2) - opens(0), opens(0) - r(2)) * vpp : opens.RemoveAt(0)
+            Else
+                side = r(1) : opens.Add(r(2))
+            End If
+            realized += g
+            recs.Add(New Object() {r(0), r(1), r(2), r(3), 1})
+            ' 損益記錄 reads a record's header as the practice one, mode:date:product:…, and its gain line.
+            gains &= "[" & pm & ":" & Replace(r(0), "@", ":" & dti & ":") & ":" & If(r(1) = 0, "買", "賣") & "] gain: 0," & g & ",0,0" & vbCrLf
+        Next
+        Dim unreal As Single = If(opens.Count = 0, 0, (lastClose * opens.Count - opens.Sum()) * vpp * If(side = 0, 1, -1))
+        Dim hdr As String = pm & ":" & If(recs.Count > 0, Split(recs(0)(0), "@")(0), days(0)) & ":" & dti & ":" & getNowDayStr() & ":"
+        Dim tdata As String = "[" & hdr & "]" & vbCrLf & getCurPrac2StrByTran(recs.ToArray()) & "gain: " & recs.Count & "," & realized & "," &
+            If(opens.Count = 0, "", If(side = 0, "買", "賣")) & opens.Count & " (均價: " & Format(If(opens.Count = 0, 0, opens.Average()), "0.0") & ")," & unreal & vbCrLf
+        ' The result's chart books again into the same store, which is read no more.
+        Dim rkc As New KChart(New Panel With {.Size = New Size(sdpr_w, sdpr_h)}, sdpr_w, sdpr_h, kcLayout(0)) With {.btTranObj = btt}
+        Dim res As New 單次練習成果2(rkc, sdpr_w, sdpr_h, mainForm.PanelInfo, mainForm.PanelInfo.BackColor, hdr, -1, tdata, "回測結果", True)
+        res.glrc = New 損益記錄(sdpr_w, sdpr_h \ 2, gains, "損益記錄")
+        res.kc.sdpr = res : UserFuncM.sdpr = res
+        ' The slot is the result's only.
+        AddHandler res.FormClosed, Sub()
+                                       kcLayout(0).IndicatorInd(j) = indicInd.undefined : kcLayout(0).IndiPara(j) = Nothing
+                                   End Sub
+        res.Show() : res.glrc.nf.Show()
     End Sub
 
     ''' <summary>

@@ -5,6 +5,7 @@ Imports JalnoTro.globalVars
 ' The self-defined indicator editor (007 sDIndicForm) opened from chart 1 of a laid-out main form,
 ' and what its 套用 hands back to the chart.
 Public Class Issue12Tests
+    Implements IClassFixture(Of ServerStubFixture)
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     Private Shared Function run(f As Object, name As String, ParamArray args() As Object) As Object
@@ -169,5 +170,36 @@ Public Class Issue12Tests
             Assert.Equal("x", bs(0).bsCondRslvt(0)(0).equation.Trim)
         End Using
         System.IO.File.Delete(path)
+    End Sub
+
+    <Fact>
+    Public Sub ABackTestRunsTheBuySignalOverThePickedDayIntoItsResult()
+        isMeCreated = False
+        Using mf As New JalnoTro.JalnoTro()
+            chart(mf, {10, 9, 8})
+            ' The demo user, whose days the server serves: 2009/11-12.
+            dTselectedInd = 0 : tryoutDate = "2009/12/31" : userData = Enumerable.Repeat("test123", 21).ToArray()
+            decDir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName & IO.Path.DirectorySeparatorChar
+            JalnoTro.KChart_funcs.createSDIndic(1, -1)
+            Dim f As sDIndicForm = sdform(1)
+            newObjs(f, "ma2 = SMA(KSrc(1, close, 0), 2)", "ma3 = SMA(KSrc(1, close, 0), 3)", "x = ma2 ucross ma3")
+            click(f.Button3)
+            ctl(Of CheckedListBox)(f, "CLBbuy").SetItemChecked(0, True)
+            click(ctl(Of Button)(f, "Button9"))
+            GetType(sDIndicForm).GetField("isOverPbx", NP).SetValue(f, 2)
+            run(f, "doMouseClick", 0)
+            ' 策略回測: 台指期, one-minute bars, the day 2009/12/30.
+            click(f.Button4)
+            ctl(Of ComboBox)(f, "Product").SelectedIndex = 0 : ctl(Of ComboBox)(f, "Period").Text = "1"
+            ctl(Of CheckBox)(f, "dBased").Checked = True : ctl(Of RadioButton)(f, "Specific").Checked = True
+            ctl(Of DateTimePicker)(f, "DTP_Specific").Value = New Date(2009, 12, 30)
+            Assert.Equal("", msgs(Sub() click(f.Button26), "|"))
+            Dim res = Application.OpenForms.OfType(Of JalnoTro.單次練習成果2).Single(Function(w) w.Text = "回測結果")
+            Dim recs() As Object = res.kc.DayLongShortRecord
+            Assert.NotEmpty(recs)
+            Assert.All(recs, Sub(r) Assert.Equal({"20091230", "0"}, {Split(r(0), "@")(0), CStr(r(1))}))
+            Assert.Equal(recs.Length, res.glrc.phdata.Length)
+            res.glrc.nf.Close() : res.Close() : f.Close()
+        End Using
     End Sub
 End Class
