@@ -242,7 +242,7 @@ Partial Public Module KChart_funcs
 
         ' One record per contract, as doBTtrans books them, on the picked days; an opposite side
         ' closes the oldest open contract.
-        Dim recs As New List(Of Object), gains As String = "", opens As New List(Of Single), side As Integer, realized As Single
+        Dim recs As New List(Of Object), gains As String = "", opens As New List(Of Single), side As Integer, realized, pg As Single, gh As String = ""
         Dim vpp As Single = miscFuncs.pricePerMinTick(dti) / miscFuncs.MinTick(dti)
         For k As Integer = 0 To btt(5) - 1
             Dim r() As Object = btt(4)(k), g As Single = 0
@@ -252,11 +252,15 @@ Partial Public Module KChart_funcs
             Else
                 side = r(1) : opens.Add(r(2))
             End If
-            realized += g
+            realized += g : pg += g
             recs.Add(New Object() {r(0), r(1), r(2), r(3), 1})
             ' 損益記錄 reads a record's header as the practice one, mode:date:product:…, and its gain line.
-            gains &= "[" & pm & ":" & Replace(r(0), "@", ":" & dti & ":") & ":" & If(r(1) = 0, "買", "賣") & "] gain: 0," & g & ",0,0" & vbCrLf
+            ' It has a record per two trades, an open and its close: trade line n is record n \ 2
+            ' (setCrossPosNdraw), before (even n) or after (odd n) its gain.
+            gh = "[" & pm & ":" & Replace(r(0), "@", ":" & dti & ":") & ":" & If(r(1) = 0, "買", "賣") & "] gain: 0,"
+            If recs.Count Mod 2 = 0 Then gains &= gh & pg & ",0,0" & vbCrLf : pg = 0
         Next
+        If recs.Count Mod 2 = 1 Then gains &= gh & pg & ",0,0" & vbCrLf
         Dim unreal As Single = If(opens.Count = 0, 0, (lastClose * opens.Count - opens.Sum()) * vpp * If(side = 0, 1, -1))
         Dim hdr As String = pm & ":" & If(recs.Count > 0, Split(recs(0)(0), "@")(0), days(0)) & ":" & dti & ":" & getNowDayStr() & ":"
         Dim tdata As String = "[" & hdr & "]" & vbCrLf & getCurPrac2StrByTran(recs.ToArray()) & "gain: " & recs.Count & "," & realized & "," &
@@ -266,9 +270,9 @@ Partial Public Module KChart_funcs
         Dim res As New 單次練習成果2(rkc, sdpr_w, sdpr_h, mainForm.PanelInfo, mainForm.PanelInfo.BackColor, hdr, -1, tdata, "回測結果", True)
         res.glrc = New 損益記錄(sdpr_w, sdpr_h \ 2, gains, "損益記錄")
         res.kc.sdpr = res : UserFuncM.sdpr = res
-        ' The slot is the result's only.
+        ' The slot is the newest result's only.
         AddHandler res.FormClosed, Sub()
-                                       kcLayout(0).IndicatorInd(j) = indicInd.undefined : kcLayout(0).IndiPara(j) = Nothing
+                                       If UserFuncM.sdpr Is res Then kcLayout(0).IndicatorInd(j) = indicInd.undefined : kcLayout(0).IndiPara(j) = Nothing
                                    End Sub
         res.Show() : res.glrc.nf.Show()
     End Sub
@@ -365,7 +369,8 @@ Partial Public Module KChart_funcs
                     ' A source holds the whole day, as the chart builds it from the day's ticks it
                     ' has not reached yet; updateCurBarForSdindic2 then follows the replay through it.
                     Dim dfva() As Object = skc.dFVArray, dind As Integer = skc.dFVArealInd, sm As Integer = kcLayout(skc.kcInd).sMlastSec
-                    If skc.dTind = dTselectedInd Then dfva = mainForm.dFVArray : dind = mainForm.dFVArealInd
+                    ' The replayed day's ticks are the main window's; a chart of another day (kcInd 0) has its own.
+                    If skc.dTind = dTselectedInd AndAlso skc.kcInd <> 0 Then dfva = mainForm.dFVArray : dind = mainForm.dFVArealInd
                     For t As Integer = Math.Max(skc.tcbCnt, 0) To dind
                         InputData.FillData4(dind, last, dfva, bars, t, ct, skc.dTind, skc.txdatestr, kcLayout(skc.kcInd).tickMode, sm, "")
                     Next

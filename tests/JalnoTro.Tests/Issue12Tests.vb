@@ -182,9 +182,10 @@ Public Class Issue12Tests
             decDir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName & IO.Path.DirectorySeparatorChar
             JalnoTro.KChart_funcs.createSDIndic(1, -1)
             Dim f As sDIndicForm = sdform(1)
-            newObjs(f, "ma2 = SMA(KSrc(1, close, 0), 2)", "ma3 = SMA(KSrc(1, close, 0), 3)", "x = ma2 ucross ma3")
+            newObjs(f, "ma2 = SMA(KSrc(1, close, 0), 2)", "ma3 = SMA(KSrc(1, close, 0), 3)", "x = ma2 ucross ma3", "y = ma2 dcross ma3")
             click(f.Button3)
             ctl(Of CheckedListBox)(f, "CLBbuy").SetItemChecked(0, True)
+            ctl(Of CheckedListBox)(f, "CLBsell").SetItemChecked(1, True)
             click(ctl(Of Button)(f, "Button9"))
             GetType(sDIndicForm).GetField("isOverPbx", NP).SetValue(f, 2)
             run(f, "doMouseClick", 0)
@@ -197,8 +198,10 @@ Public Class Issue12Tests
             Dim res = Application.OpenForms.OfType(Of JalnoTro.單次練習成果2).Single(Function(w) w.Text = "回測結果")
             Dim recs() As Object = res.kc.DayLongShortRecord
             Assert.NotEmpty(recs)
-            Assert.All(recs, Sub(r) Assert.Equal({"20091230", "0"}, {Split(r(0), "@")(0), CStr(r(1))}))
-            Assert.Equal(recs.Length, res.glrc.phdata.Length)
+            Assert.All(recs, Sub(r) Assert.Equal("20091230", Split(r(0), "@")(0)))
+            ' 損益記錄 has a record per open and its close (trade lines 0 and 1), with their gain.
+            Assert.Equal((recs.Length + 1) \ 2, res.glrc.phdata.Length)
+            Assert.Equal((CSng(recs(1)(2)) - CSng(recs(0)(2))) * 200 * If(CInt(recs(0)(1)) = 0, 1, -1), CSng(res.glrc.phdata(0)(1)))
             res.glrc.nf.Close() : res.Close() : f.Close()
         End Using
     End Sub
