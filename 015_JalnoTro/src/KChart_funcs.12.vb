@@ -227,26 +227,28 @@ Partial Public Module KChart_funcs
             .IndicatorInd(j) = indicInd.sDIndicBs : .IndiPara(j) = tobj
             .dti = dti : .ct = bt.periodTxt
         End With
-        Dim pm As String = If(IsNumeric(bt.periodTxt), "0", "1"), btt() As Object = {New Object(511) {}, 0, New Object(511) {}, 0, New Object(511) {}, 0}
+        Dim pm As String = If(IsNumeric(bt.periodTxt), "0", "1"), btt() As Object = Nothing, booked As New List(Of Object)
         Dim lastClose As Single
         For Each d As String In days
+            ' A day's chart also shows the days before it; only the fills on the day itself count.
+            btt = {New Object(511) {}, 0, New Object(511) {}, 0, New Object(511) {}, 0}
             Dim kc As New KChart(New Panel With {.Size = New Size(sdpr_w, sdpr_h)}, sdpr_w, sdpr_h, kcLayout(0))
             Using w As New 單次練習成果2(kc, sdpr_w, sdpr_h, mainForm.PanelInfo, mainForm.PanelInfo.BackColor, pm & ":" & d & ":" & dti & ":" & getNowDayStr() & ":", -1, "", "回測結果", True)
                 iniSdindicWhenLoad(-1, 0, 1, w.kc)
                 w.kc.btTranObj = btt
                 w.kc.DrawAll(False, Nothing)
+                booked.AddRange(CType(btt(4), Object()).Take(btt(5)).Where(Function(r) Split(r(0), "@")(0) = d))
                 If w.kc.tFVArealInd >= 0 Then lastClose = getKValue(w.kc.tFVArray(w.kc.tFVArealInd), kcFld.close, w.kc.chartType)
                 w.kc.Dispose()
             End Using
         Next
 
-        ' One record per contract, as doBTtrans books them, on the picked days; an opposite side
+        ' One record per contract, as doBTtrans books them; an opposite side
         ' closes the oldest open contract.
         Dim recs As New List(Of Object), gains As String = "", opens As New List(Of Single), side As Integer, realized, pg As Single, gh As String = ""
         Dim vpp As Single = miscFuncs.pricePerMinTick(dti) / miscFuncs.MinTick(dti)
-        For k As Integer = 0 To btt(5) - 1
-            Dim r() As Object = btt(4)(k), g As Single = 0
-            If Not days.Contains(Split(r(0), "@")(0)) Then Continue For
+        For Each r() As Object In booked
+            Dim g As Single = 0
             If opens.Count > 0 AndAlso r(1) <> side Then
                 g = If(side = 0, r(2) - opens(0), opens(0) - r(2)) * vpp : opens.RemoveAt(0)
             Else
@@ -358,7 +360,8 @@ Partial Public Module KChart_funcs
                 If r.ksrc Is Nothing OrElse cts.Contains(r.ksrc(0)) Then Continue For
                 cts.Add(r.ksrc(0))
                 Dim ct As String = r.ksrc(0), dti As Integer = kc.dTind
-                Dim skc As KChart = If(kc.chartType = ct, kc, tkchart.FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.chartType = ct AndAlso t.dTind = dti))
+                ' A back-test chart (kcInd 0) is the source of every KSrc: the strategy runs on its period.
+                Dim skc As KChart = If(kc.chartType = ct OrElse kc.kcInd = 0, kc, tkchart.FirstOrDefault(Function(t) t IsNot Nothing AndAlso t.chartType = ct AndAlso t.dTind = dti))
                 If skc Is Nothing OrElse skc.tFVArealInd < 0 Then Continue For
                 Dim bars(skc.tFVArealInd)() As Object, last As Integer = skc.tFVArealInd
                 For k = 0 To skc.tFVArealInd

@@ -189,7 +189,8 @@ Public Class 單次練習成果2 : Inherits baseKChartFormClass
         sc2.Orientation = pInf.Orientation
         sc2.SplitterWidth = pInf.SplitterWidth
         Dim cbx1 As New CheckBox With {.Name = "CheckBox1", .Text = "顯示全部", .Checked = True, .Location = New Point(2, 2)}
-        Dim rTB1 As New RichTextBox With {.Name = "RichTextBox1", .Width = sc2.Panel1.Size.Width - 5, .ReadOnly = True, .Location = New Point(2, cbx1.Location.Y + cbx1.Height + 2)}
+        ' Lines don't wrap: a clicked line's number is its record's index.
+        Dim rTB1 As New RichTextBox With {.Name = "RichTextBox1", .Width = sc2.Panel1.Size.Width - 5, .ReadOnly = True, .WordWrap = False, .Location = New Point(2, cbx1.Location.Y + cbx1.Height + 2)}
         sc2.Panel1.Controls.Add(cbx1)
         sc2.Panel1.Controls.Add(rTB1)
 

@@ -1144,10 +1144,11 @@ check1:
         Dim lastLSIl As Integer
         If Not doScroll Then
             If IsNumeric(rt1.Name) Then
-                Dim li As Integer = CInt(rt1.Name)
-                If li > UBound(rt1.Lines) Then li = UBound(rt1.Lines)
+                ' rt1.Lines throws under Mono once lines are coloured; the text split at line feeds is the same.
+                Dim li As Integer = CInt(rt1.Name), lns() As String = Split(rt1.Text, vbLf)
+                If li > UBound(lns) Then li = UBound(lns)
                 ' When the stored line is blank, the line above it is cleared instead.
-                If rt1.Lines(li).Trim = "" Then li -= 1
+                If lns(li).Trim = "" Then li -= 1
                 lastLSI = rt1.GetFirstCharIndexFromLine(li)
                 lastLSIl = rt1.Text.Substring(lastLSI).IndexOf(vbLf)
                 rt1.Select(lastLSI, lastLSIl)

@@ -189,19 +189,27 @@ Public Class Issue12Tests
             click(ctl(Of Button)(f, "Button9"))
             GetType(sDIndicForm).GetField("isOverPbx", NP).SetValue(f, 2)
             run(f, "doMouseClick", 0)
-            ' 策略回測: 台指期, one-minute bars, the day 2009/12/30.
+            ' 策略回測: 台指期, five-minute bars (the formulas' one-minute sources run on them), 2009/12/29-30.
             click(f.Button4)
-            ctl(Of ComboBox)(f, "Product").SelectedIndex = 0 : ctl(Of ComboBox)(f, "Period").Text = "1"
-            ctl(Of CheckBox)(f, "dBased").Checked = True : ctl(Of RadioButton)(f, "Specific").Checked = True
-            ctl(Of DateTimePicker)(f, "DTP_Specific").Value = New Date(2009, 12, 30)
+            ctl(Of ComboBox)(f, "Product").SelectedIndex = 0 : ctl(Of ComboBox)(f, "Period").Text = "5"
+            ctl(Of CheckBox)(f, "dBased").Checked = True : ctl(Of RadioButton)(f, "Interval").Checked = True
+            ctl(Of DateTimePicker)(f, "DTP_From").Value = New Date(2009, 12, 29) : ctl(Of DateTimePicker)(f, "DTP_To").Value = New Date(2009, 12, 30)
             Assert.Equal("", msgs(Sub() click(f.Button26), "|"))
             Dim res = Application.OpenForms.OfType(Of JalnoTro.單次練習成果2).Single(Function(w) w.Text = "回測結果")
             Dim recs() As Object = res.kc.DayLongShortRecord
             Assert.NotEmpty(recs)
-            Assert.All(recs, Sub(r) Assert.Equal("20091230", Split(r(0), "@")(0)))
-            ' 損益記錄 has a record per open and its close (trade lines 0 and 1), with their gain.
+            ' Each day's fills once, in order, though a day's chart shows the day before too.
+            Assert.Equal({"20091229", "20091230"}, recs.Select(Function(r) Split(r(0), "@")(0)).Distinct())
+            Assert.Equal(recs.Select(Function(r) CStr(r(0))).Distinct().OrderBy(Function(t) t), recs.Select(Function(r) CStr(r(0))))
+            ' 損益記錄 has a point per two trade lines (an open and its close), adding up to the realized gain.
             Assert.Equal((recs.Length + 1) \ 2, res.glrc.phdata.Length)
-            Assert.Equal((CSng(recs(1)(2)) - CSng(recs(0)(2))) * 200 * If(CInt(recs(0)(1)) = 0, 1, -1), CSng(res.glrc.phdata(0)(1)))
+            Assert.Equal(CSng(res.Controls.Find("gain1Label", True)(0).Text), res.glrc.phdata.Sum(Function(p) CSng(p(1))))
+            Assert.NotEqual(0, res.glrc.phdata.Sum(Function(p) Math.Abs(CSng(p(1)))))
+            ' The result shows the first day; a click on the other day's last trade loads that day.
+            Dim rt As RichTextBox = res.Controls.Find("RichTextBox1", True)(0)
+            rt.Select(rt.GetFirstCharIndexFromLine(recs.Length - 1), 0)
+            click(rt)
+            Assert.Equal({"20091230", "20091230"}, {res.kc.txdatestr, res.kc.curDataItems.Last()})
             res.glrc.nf.Close() : res.Close() : f.Close()
         End Using
     End Sub
