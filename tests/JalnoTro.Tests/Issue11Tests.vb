@@ -19,26 +19,6 @@ Public Class Issue11Tests
         c.GetType().GetMethod("OnClick", NP, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
     End Sub
 
-    ' Runs act while a timer hands each open dialog to onForm (message boxes are closed and their
-    ' texts collected); returns the texts.
-    Private Shared Function dialogs(act As Action, Optional onForm As Action(Of Form) = Nothing) As String
-        Dim seen As String = ""
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each d In Application.OpenForms.Cast(Of Form).ToArray()
-                                       If d.GetType.Name = "MessageBoxForm" Then
-                                           seen &= CStr(d.GetType.GetField("msgbox_text", NP).GetValue(d)) : d.Close()
-                                       ElseIf onForm IsNot Nothing AndAlso d.Modal Then
-                                           onForm(d)
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            act()
-        End Using
-        Return seen
-    End Function
-
     ' A laid-out main form whose five charts hold one-minute bars closing at the given prices.
     Private Shared Function newForm(closes() As Single) As JalnoTro.JalnoTro
         isMeCreated = False
@@ -90,7 +70,7 @@ Public Class Issue11Tests
             CType(item(f, "TSMI_5"), ToolStripMenuItem).PerformClick()
             Assert.Equal("5", kcLayout(1).ct)
             CType(item(f, "ToolStripMenuItem7"), ToolStripTextBox).Text = "40"
-            Assert.Equal("自訂分Ｋ必須是 1 ~ 30 間的數字", dialogs(Sub() CType(item(f, "TSMI_自訂分Ｋ"), ToolStripMenuItem).PerformClick()))
+            Assert.Equal("自訂分Ｋ必須是 1 ~ 30 間的數字", msgs(Sub() CType(item(f, "TSMI_自訂分Ｋ"), ToolStripMenuItem).PerformClick()))
             Assert.Equal("5", kcLayout(1).ct)
             CType(item(f, "ToolStripMenuItem7"), ToolStripTextBox).Text = "3"
             CType(item(f, "TSMI_自訂分Ｋ"), ToolStripMenuItem).PerformClick()
@@ -110,13 +90,13 @@ Public Class Issue11Tests
                 f.doRemoveKC(tkchart(i))
             Next
             Assert.Equal(1, kchartCnt)
-            Assert.Equal("至少要有一個Ｋ線圖。", dialogs(Sub() f.doRemoveKC(tkchart(0))))
+            Assert.Equal("至少要有一個Ｋ線圖。", msgs(Sub() f.doRemoveKC(tkchart(0))))
             For i = 1 To 4
                 click(tkchart(0).icTLP.GetControlFromPosition(0, 1))       ' 增加一個Ｋ線圖
             Next
             Assert.Equal(5, kchartCnt)
             Assert.All(kcLayout.Skip(1).Take(5), Sub(l) Assert.Equal(0, l.showStatus))
-            Assert.Equal("至多 5 個Ｋ線圖", dialogs(Sub() f.doAddKC(False)))
+            Assert.Equal("至多 5 個Ｋ線圖", msgs(Sub() f.doAddKC(False)))
         End Using
     End Sub
 
@@ -144,7 +124,7 @@ Public Class Issue11Tests
                 Dim dlg = JalnoTro.自訂版面.sDKC
                 dlg.Show()
                 dlg.ComboBox_indic.SelectedIndex = indicInd.KDJ
-                Dim seen = dialogs(Sub() click(dlg.Button_add), Sub(d) CType(d.Controls.Find("ButtonOK", True)(0), Button).PerformClick())
+                Dim seen = msgs(Sub() click(dlg.Button_add), onForm:=Sub(d) CType(d.Controls.Find("ButtonOK", True)(0), Button).PerformClick())
                 Assert.Equal("", seen)
                 Assert.Equal("KDJ", dlg.CheckBox_indic1.Text)
                 Assert.Equal(indicInd.KDJ, JalnoTro.自訂版面.tkclo.IndicatorInd(0))
@@ -164,9 +144,9 @@ Public Class Issue11Tests
             Using sd As New JalnoTro.自訂版面(kcLayout(1), New Point(0, 0), tkchart(0))
                 Dim dlg = JalnoTro.自訂版面.sDKC
                 dlg.ComboBox_indic.SelectedIndex = UBound(indicStr)              ' 自訂
-                Assert.Equal("基本版不支援自訂指標。", dialogs(Sub() click(dlg.Button_add)))
+                Assert.Equal("基本版不支援自訂指標。", msgs(Sub() click(dlg.Button_add)))
             End Using
-            Assert.Equal("基本版不支援自訂指標模組", dialogs(Sub() click(tkchart(0).icTLP.GetControlFromPosition(0, 3))))
+            Assert.Equal("基本版不支援自訂指標模組", msgs(Sub() click(tkchart(0).icTLP.GetControlFromPosition(0, 3))))
         End Using
     End Sub
 
@@ -178,7 +158,7 @@ Public Class Issue11Tests
             JalnoTro.KChart_funcs.showCM(kc)
             Dim kMenu = CType(uic.kpcm.Items(0), ToolStripMenuItem).DropDownItems      ' K 線相關
             ' 設定均線: MA1 over 3 bars instead of 5.
-            dialogs(Sub() kMenu(1).PerformClick(), pressOK(New Dictionary(Of String, String) From {{"b0", "3"}}))
+            msgs(Sub() kMenu(1).PerformClick(), onForm:=pressOK(New Dictionary(Of String, String) From {{"b0", "3"}}))
             Assert.Equal(3, CInt(kcLayout(1).kavgLB(0)))
             ' 隱藏均線資訊 / 隱藏"量"資訊
             kMenu(2).PerformClick()
@@ -203,7 +183,7 @@ Public Class Issue11Tests
             ' The pane's 設定參數 (IndicPara with the RSI rows), then 刪除.
             uic.kcind = 1
             Dim cm = kc.pbx(2).ContextMenuStrip                  ' pbx(1) is the volume pane
-            dialogs(Sub() cm.Items(0).PerformClick(), pressOK(New Dictionary(Of String, String) From {{"p0", "4"}}))
+            msgs(Sub() cm.Items(0).PerformClick(), onForm:=pressOK(New Dictionary(Of String, String) From {{"p0", "4"}}))
             Assert.Equal(4, CInt(kcLayout(1).IndiPara(0)(0)))
             cm.Items(1).PerformClick()
             Assert.Equal(indicInd.undefined, kcLayout(1).IndicatorInd(0))
@@ -222,7 +202,7 @@ Public Class Issue11Tests
             Dim noteMenu = CType(uic.kpcm.Items(2), ToolStripMenuItem).DropDownItems     ' 註解相關
             ' While the replay runs notes are refused.
             CType(item(f, "Timer2"), Timer).Enabled = True
-            Assert.Contains("才可加入註解", dialogs(Sub() noteMenu(0).PerformClick()))
+            Assert.Contains("才可加入註解", msgs(Sub() noteMenu(0).PerformClick()))
             CType(item(f, "Timer2"), Timer).Enabled = False
             ' 加註解 on the bar under the cursor (the first, 08:45), 確認.
             noteMenu(0).PerformClick()
@@ -232,7 +212,7 @@ Public Class Issue11Tests
             click(nt.lb(0))
             Assert.Equal({"0845"}, kc.notes.Select(Function(n) n.tagTime))
             Assert.Contains(vbCrLf & "0845,150,100,", JalnoTro.KChart_funcs.getNoteStr(kc))          ' as saved with the result
-            Assert.Contains("已經有註解了", dialogs(Sub() noteMenu(0).PerformClick()))
+            Assert.Contains("已經有註解了", msgs(Sub() noteMenu(0).PerformClick()))
             ' 移除註解
             noteMenu(2).PerformClick()
             Assert.Empty(kc.notes)
@@ -261,7 +241,7 @@ Public Class Issue11Tests
 
     ' Clicks the button while a timer fills the file dialog it opens with path and saves.
     Private Shared Sub saveThrough(b As Action, path As String)
-        dialogs(b, Sub(d)
+        msgs(b, onForm:=Sub(d)
                        If d.GetType.Name <> "DialogForm" Then Exit Sub
                        Dim lb As Label = d.Controls.OfType(Of Label).First(Function(x) x.Text = "File name:")
                        d.Controls.OfType(Of ComboBox).OrderBy(Function(x) Math.Abs(x.Top - lb.Top)).First().Text = path
