@@ -398,8 +398,10 @@ Partial Public Class JalnoTro
                         End If
                     End If
                     While 1
-                        System.Threading.Thread.Sleep(sleepTime)
+                        ' The server answers a Notify only when it has a notice; that reply is read
+                        ' during the sleep and looked at before the next Notify starts a new reader.
                         tcpc.tcpNotifyAlive(userData(0))
+                        System.Threading.Thread.Sleep(sleepTime)
                         If tcpc.readDone Then
                             rByte = tcpc.getDataFromReadBuffer(tcpc.lenSize)
                             rStr = System.Text.Encoding.GetEncoding("Big5").GetString(rByte)
