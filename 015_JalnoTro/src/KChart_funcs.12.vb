@@ -236,6 +236,9 @@ Partial Public Module KChart_funcs
             Using w As New 單次練習成果2(kc, sdpr_w, sdpr_h, mainForm.PanelInfo, mainForm.PanelInfo.BackColor, pm & ":" & d & ":" & dti & ":" & getNowDayStr() & ":", -1, "", "回測結果", True)
                 iniSdindicWhenLoad(-1, 0, 1, w.kc)
                 w.kc.btTranObj = btt
+                ' handleBSobj trades the bars shown: on bars of a period, the whole day after the
+                ' last bar of the day before, on which the day's first cross is read.
+                If pm = "0" Then w.kc.numKBars = w.kc.curDataItemSize.Last() + 1 : w.kc.KGap = (w.kc.pbx(0).Width - 80) / (w.kc.numKBars + 0.5)
                 w.kc.DrawAll(False, Nothing)
                 booked.AddRange(CType(btt(4), Object()).Take(btt(5)).Where(Function(r) Split(r(0), "@")(0) = d))
                 If w.kc.tFVArealInd >= 0 Then lastClose = getKValue(w.kc.tFVArray(w.kc.tFVArealInd), kcFld.close, w.kc.chartType)

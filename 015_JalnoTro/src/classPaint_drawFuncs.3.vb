@@ -56,8 +56,16 @@ Partial Public Module classPaint_drawFuncs
             Dim nowGain2AddLoss As Single
             ' Live mode reads the open position from the labels. The count is the text before "(",
             ' and a leading "0" leaves trancnt at 0. Otherwise the status array supplies a signed
-            ' count where positive is long and negative is short.
-            If mainForm.Timer2.Enabled Then
+            ' count where positive is long and negative is short. A back-test's position is its own
+            ' fills (doBTtrans); as a close takes the oldest, the newest of the side are open.
+            If kc.kcInd = 0 AndAlso kc.btTranObj IsNot Nothing Then
+                Dim bt() As Object = kc.btTranObj
+                trancnt = bt(1) - bt(3)
+                Dim side As Integer = If(trancnt > 0, 0, 2)
+                For i = bt(side + 1) - Math.Abs(trancnt) To bt(side + 1) - 1
+                    nowGain2AddLoss += (a0 - bt(side)(i)(2)) * Math.Sign(trancnt) / miscDLL.miscFuncs.MinTick(kc.dTind)
+                Next
+            ElseIf mainForm.Timer2.Enabled Then
                 tstr = mainForm.unclosedtransLabel.Text.Trim
                 If tstr(0) <> "0" Then
                     trancnt = Mid(tstr, 1, InStr(tstr, "(") - 1)
