@@ -119,7 +119,7 @@ Public Class 損益記錄
             phdata(UBound(phdata)) = New Object() {"000000", 0}
         Else
             PracHisTophData(parts)
-            checkDGAPMaxMin(Math.Floor(pbx.Width / phdata.Length) - Dgap)
+            checkDGAPMaxMin(Math.Floor((pbx.Width - 5) / phdata.Length) - Dgap)
             drawPbx()
         End If
         If Not bEnough Then miscDLL.miscFuncs.setForeColorWhenBackColorTooDark(bPanel, True)

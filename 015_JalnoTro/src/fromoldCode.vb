@@ -192,7 +192,7 @@ Public Class 學習歷程2
             phdata(UBound(phdata)) = {"000000", 0}
         Else
             PracHisTophData(pracHis)
-            checkDGAPMaxMin(Math.Floor(pbx.Width / (phdata.Length)) - Dgap)
+            checkDGAPMaxMin(Math.Floor((pbx.Width - 5) / (phdata.Length)) - Dgap)
         End If
         zoomchart()
 

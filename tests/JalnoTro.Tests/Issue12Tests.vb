@@ -205,6 +205,7 @@ Public Class Issue12Tests
             Assert.Equal((recs.Length + 1) \ 2, res.glrc.phdata.Length)
             Assert.Equal(CSng(res.Controls.Find("gain1Label", True)(0).Text), res.glrc.phdata.Sum(Function(p) CSng(p(1))))
             Assert.NotEqual(0, res.glrc.phdata.Sum(Function(p) Math.Abs(CSng(p(1)))))
+            Assert.Equal(res.glrc.phdata.Length, res.glrc.mrPos.Length) ' every point drawn, the last one too
             ' The result shows the first day; a click on the other day's last trade loads that day.
             Dim rt As RichTextBox = res.Controls.Find("RichTextBox1", True)(0)
             rt.Select(rt.GetFirstCharIndexFromLine(recs.Length - 1), 0)
