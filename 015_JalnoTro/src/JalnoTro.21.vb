@@ -303,6 +303,8 @@ exitForLoop:
             newProgressPanel(pb, msg & "...")
             PanelChart.Controls.Add(pb)
         Else
+            ' The last load's stopProgressBar left it stopped, which the loaders read as a cancel.
+            pb.isStopped = False
             pb.updateLblText(msg, sv, True, ss)
         End If
         pb.controls("cancel").visible = enableCancel
