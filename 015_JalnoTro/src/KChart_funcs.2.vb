@@ -506,6 +506,14 @@ Partial Public Module KChart_funcs
             setForeColorWhenBackColorTooDark(自訂版面.sDKC, False)
             自訂版面.sDKC.ShowDialog()
         End Using
+        ' While the dialog is open Mono reads the main form as disabled, so the DrawAll of each chart
+        ' it applied to was skipped; the charts are drawn now.
+        If Not mainForm.Timer2.Enabled Then
+            For Each c As KChart In tkchart
+                c.forceDraw = 1
+                c.DrawAll(False, Nothing)
+            Next
+        End If
     End Sub
     Private Sub cMItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim kcind As Integer

@@ -233,8 +233,7 @@ Partial Public Module KChart_funcs
             If InStr(ttagstr, "notes") <> 0 Then
                 tary = Split(ttagstr, "_")
                 tdtind = CInt(tary(1))
-                ' Only the first character of the chart-type part is compared.
-                smbolt = tary(2)(0)
+                smbolt = Mid(tary(2), 1, tary(2).Length - 1)
                 If tdtind = kc.dTind AndAlso smbolt = kc.chartType Then
                     stext = True
                     Continue For

@@ -1,0 +1,53 @@
+Imports JalnoTro.globalVars
+Imports JalnoTro.globalVarsNFuncs
+
+' Notes on charts of longer periods (issue 23), on a laid-out main form.
+Public Class Issue23Tests
+    ' A laid-out main form whose five charts hold bars closing at the given prices, of period ct.
+    Private Shared Function newForm(closes() As Single, ct As String) As JalnoTro.JalnoTro
+        isMeCreated = False
+        For Each l In kcLayout                                     ' the layouts are shared: fresh slots
+            l.IndicatorInd = {indicInd.undefined, indicInd.undefined, indicInd.undefined, indicInd.undefined}
+            l.IndiPara = New Object(3) {} : l.isShowV = True : l.showStatus = 0
+        Next
+        kchartCnt = 5
+        Dim f As New JalnoTro.JalnoTro()
+        mainForm = f
+        f.doLayout(1)
+        For Each kc In tkchart
+            kc.chartType = ct
+            kc.tFVArray = closes.Select(Function(c, i) New Object() {84500 + i * 1500, c, c + 1, c - 1, c, 10, 0}).ToArray()
+            kc.tFVArealInd = UBound(closes) : kc.curDataItems = {"20091231"} : kc.curDataItemSize = {closes.Length}
+            kc.txdatestr = "20091231"
+        Next
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ANoteOnA15MinuteChartStaysWithThatPeriod()
+        Using f = newForm({10, 11, 12, 13}, "15")
+            Dim kc = tkchart(0)
+            kc.forceDraw = 1
+            kc.DrawAll(False)
+            uic.kcind = 1
+            JalnoTro.KChart_funcs.showCM(kc)
+            CType(uic.kpcm.Items(2), ToolStripMenuItem).DropDownItems(0).PerformClick()   ' 註解相關 → 加註解
+            Dim nt = kc.KVPanel.Controls.OfType(Of JalnoTro.Note)().Single()
+            nt.rt1.Text = "十五分"
+            click(nt.lb(0))                                                                ' 確認
+            ' The chart's notes are rebuilt from its notes text on each layout apply and period switch.
+            applyToKchart(kcLayout(1), 0, kc, 1)
+            Assert.Equal({"0845"}, kc.notes.Select(Function(n) n.tagTime))
+            kc.setdTcTprevdT("1", kc.dTind, kc.dTind)
+            kc.clrNsetNotes()
+            Assert.Empty(kc.notes)
+            kc.setdTcTprevdT("15", kc.dTind, kc.dTind)
+            kc.clrNsetNotes()
+            Assert.Equal({"十五分"}, kc.notes.Select(Function(n) n.rt1.Text))
+        End Using
+    End Sub
+
+    Private Shared Sub click(c As Object)
+        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
+    End Sub
+End Class
