@@ -47,6 +47,23 @@ Public Class Issue23Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LayoutOkDrawsTheChartOnceItsDialogHasClosed()
+        Using f = newForm({10, 11, 12, 13}, "15")
+            Dim kc = tkchart(0)
+            kc.forceDraw = 1
+            kc.DrawAll(False)
+            ' Mono holds the owner of a modal dialog disabled (pbx(0) with it) until the dialog has closed.
+            msgs(Sub() JalnoTro.KChart_funcs.cMItem8Clicked(kc), onForm:=Sub(d)
+                                                                   f.Enabled = False
+                                                                   AddHandler d.FormClosed, Sub() f.Enabled = True
+                                                                   CType(d.Controls.Find("Button_ok", True)(0), Button).PerformClick()  ' 確定
+                                                               End Sub)
+            Assert.NotEmpty(kc.priceLab(0).Where(Function(l) l.Text <> ""))               ' the price axis
+            Assert.NotEmpty(kc.tInfoLabel(0).Where(Function(l) l.Text <> ""))             ' the info labels
+        End Using
+    End Sub
+
     Private Shared Sub click(c As Object)
         c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
     End Sub
