@@ -15,12 +15,12 @@ Public Class Issue11Tests
     Private Shared Function item(f As Form, name As String) As Object
         Return f.GetType().GetProperty(name, NP).GetValue(f)
     End Function
-    Private Shared Sub click(c As Object)
+    Friend Shared Sub click(c As Object)
         c.GetType().GetMethod("OnClick", NP, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
     End Sub
 
-    ' A laid-out main form whose five charts hold one-minute bars closing at the given prices.
-    Private Shared Function newForm(closes() As Single) As JalnoTro.JalnoTro
+    ' A laid-out main form whose five charts hold bars of period ct (gap apart) closing at the given prices.
+    Friend Shared Function newForm(closes() As Single, Optional ct As String = "1", Optional gap As Integer = 100) As JalnoTro.JalnoTro
         isMeCreated = False
         For Each l In kcLayout                                     ' the layouts are shared: fresh slots
             l.IndicatorInd = {indicInd.undefined, indicInd.undefined, indicInd.undefined, indicInd.undefined}
@@ -31,8 +31,8 @@ Public Class Issue11Tests
         mainForm = f
         f.doLayout(1)
         For Each kc In tkchart
-            kc.chartType = "1"
-            kc.tFVArray = closes.Select(Function(c, i) New Object() {84500 + i * 100, c, c + 1, c - 1, c, 10, 0}).ToArray()
+            kc.chartType = ct
+            kc.tFVArray = closes.Select(Function(c, i) New Object() {84500 + i * gap, c, c + 1, c - 1, c, 10, 0}).ToArray()
             kc.tFVArealInd = UBound(closes) : kc.curDataItems = {"20091231"} : kc.curDataItemSize = {closes.Length}
             kc.txdatestr = "20091231"
         Next

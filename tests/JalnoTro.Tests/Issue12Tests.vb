@@ -6,15 +6,15 @@ Imports JalnoTro.globalVars
 ' and what its 套用 hands back to the chart.
 Public Class Issue12Tests
     Implements IClassFixture(Of ServerStubFixture)
-    Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+    Friend Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     Private Shared Function run(f As Object, name As String, ParamArray args() As Object) As Object
         Return f.GetType().GetMethod(name, NP).Invoke(f, args)
     End Function
-    Private Shared Sub click(c As Control)
+    Friend Shared Sub click(c As Control)
         GetType(Control).GetMethod("OnClick", NP).Invoke(c, {EventArgs.Empty})
     End Sub
-    Private Shared Function ctl(Of T As Control)(f As Form, name As String) As T
+    Friend Shared Function ctl(Of T As Control)(f As Form, name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 

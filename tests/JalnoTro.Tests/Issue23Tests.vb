@@ -1,31 +1,12 @@
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
+Imports Tests.Issue11Tests
 
 ' Notes on charts of longer periods (issue 23), on a laid-out main form.
 Public Class Issue23Tests
-    ' A laid-out main form whose five charts hold bars closing at the given prices, of period ct.
-    Private Shared Function newForm(closes() As Single, ct As String) As JalnoTro.JalnoTro
-        isMeCreated = False
-        For Each l In kcLayout                                     ' the layouts are shared: fresh slots
-            l.IndicatorInd = {indicInd.undefined, indicInd.undefined, indicInd.undefined, indicInd.undefined}
-            l.IndiPara = New Object(3) {} : l.isShowV = True : l.showStatus = 0
-        Next
-        kchartCnt = 5
-        Dim f As New JalnoTro.JalnoTro()
-        mainForm = f
-        f.doLayout(1)
-        For Each kc In tkchart
-            kc.chartType = ct
-            kc.tFVArray = closes.Select(Function(c, i) New Object() {84500 + i * 1500, c, c + 1, c - 1, c, 10, 0}).ToArray()
-            kc.tFVArealInd = UBound(closes) : kc.curDataItems = {"20091231"} : kc.curDataItemSize = {closes.Length}
-            kc.txdatestr = "20091231"
-        Next
-        Return f
-    End Function
-
     <Fact>
     Public Sub ANoteOnA15MinuteChartStaysWithThatPeriod()
-        Using f = newForm({10, 11, 12, 13}, "15")
+        Using f = newForm({10, 11, 12, 13}, "15", 1500)
             Dim kc = tkchart(0)
             kc.forceDraw = 1
             kc.DrawAll(False)
@@ -49,7 +30,7 @@ Public Class Issue23Tests
 
     <Fact>
     Public Sub LayoutOkDrawsTheChartOnceItsDialogHasClosed()
-        Using f = newForm({10, 11, 12, 13}, "15")
+        Using f = newForm({10, 11, 12, 13}, "15", 1500)
             Dim kc = tkchart(0)
             kc.forceDraw = 1
             kc.DrawAll(False)
@@ -62,9 +43,5 @@ Public Class Issue23Tests
             Assert.NotEmpty(kc.priceLab(0).Where(Function(l) l.Text <> ""))               ' the price axis
             Assert.NotEmpty(kc.tInfoLabel(0).Where(Function(l) l.Text <> ""))             ' the info labels
         End Using
-    End Sub
-
-    Private Shared Sub click(c As Object)
-        c.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(c, {EventArgs.Empty})
     End Sub
 End Class

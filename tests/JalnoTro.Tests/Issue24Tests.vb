@@ -1,18 +1,11 @@
 Imports System.Reflection
 Imports sDIndicDLL
 Imports JalnoTro.globalVars
+Imports Tests.Issue12Tests
 
 ' 策略回測 on one day of one-minute bars: buy at ma5 ucross ma10, sell at ma5 dcross ma10.
 Public Class Issue24Tests
     Implements IClassFixture(Of ServerStubFixture)
-    Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-
-    Private Shared Sub click(c As Control)
-        GetType(Control).GetMethod("OnClick", NP).Invoke(c, {EventArgs.Empty})
-    End Sub
-    Private Shared Function ctl(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
 
     ' Runs the back-test over 2009/12/30 as a user sets it up, with the reverse boxes as given.
     ' Returns the fills, one per contract, and the day's crosses {time, side} counted from the
