@@ -45,11 +45,12 @@ Public Class baseNote
             If txt IsNot Nothing AndAlso txt <> "" Then
                 .Text = txt
             Else
-                ' A tag containing "/" is shown as is; any other tag gets the prefix.
+                ' A tag containing "/" is shown as is; any other tag gets the prefix. The heading ends in a
+                ' line feed, as a RichTextBox keeps its lines: a CR LF would split the saved note record.
                 If InStr(tagTime, "/") <> 0 Then
-                    .Text = "【" & tagTime & "】" & vbCrLf
+                    .Text = "【" & tagTime & "】" & vbLf
                 Else
-                    .Text = "【" & "註解@" & tagTime & "】" & vbCrLf
+                    .Text = "【" & "註解@" & tagTime & "】" & vbLf
                 End If
             End If
             .EnableAutoDragDrop = True

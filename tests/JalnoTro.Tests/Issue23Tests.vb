@@ -14,7 +14,8 @@ Public Class Issue23Tests
             JalnoTro.KChart_funcs.showCM(kc)
             CType(uic.kpcm.Items(2), ToolStripMenuItem).DropDownItems(0).PerformClick()   ' 註解相關 → 加註解
             Dim nt = kc.KVPanel.Controls.OfType(Of JalnoTro.Note)().Single()
-            nt.rt1.Text = "十五分"
+            nt.rt1.AppendText("十五分")                                                   ' typed under its heading
+            Dim typed As String = nt.rt1.Text
             click(nt.lb(0))                                                                ' 確認
             ' The chart's notes are rebuilt from its notes text on each layout apply and period switch.
             applyToKchart(kcLayout(1), 0, kc, 1)
@@ -24,7 +25,7 @@ Public Class Issue23Tests
             Assert.Empty(kc.notes)
             kc.setdTcTprevdT("15", kc.dTind, kc.dTind)
             kc.clrNsetNotes()
-            Assert.Equal({"十五分"}, kc.notes.Select(Function(n) n.rt1.Text))
+            Assert.Equal({typed}, kc.notes.Select(Function(n) n.rt1.Text))
         End Using
     End Sub
 
