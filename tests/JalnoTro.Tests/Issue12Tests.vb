@@ -172,30 +172,38 @@ Public Class Issue12Tests
         System.IO.File.Delete(path)
     End Sub
 
+    ' 策略回測 from chart 1's 自訂指標 as the demo user, whose days the server serves (2009/11-12): the formulas
+    ' entered, a buy at the first yes/no one and a sell at the second (reverse boxes as given), run on 台指期
+    ' bars of the period over the days. Returns the result window; the editor is sdform(1).
+    Friend Shared Function backTestOn(mf As JalnoTro.JalnoTro, period As String, fromD As Date, toD As Date, reverse As Boolean, ParamArray formulas() As String) As JalnoTro.單次練習成果2
+        chart(mf, {10, 9, 8})
+        dTselectedInd = 0 : tryoutDate = "2009/12/31" : userData = Enumerable.Repeat("test123", 21).ToArray()
+        decDir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName & IO.Path.DirectorySeparatorChar
+        JalnoTro.KChart_funcs.createSDIndic(1, -1)
+        Dim f As sDIndicForm = sdform(1)
+        newObjs(f, formulas)
+        click(f.Button3)
+        ctl(Of CheckedListBox)(f, "CLBbuy").SetItemChecked(0, True)
+        ctl(Of CheckedListBox)(f, "CLBsell").SetItemChecked(1, True)
+        ctl(Of CheckBox)(f, "buyRevSell").Checked = reverse : ctl(Of CheckBox)(f, "sellRevBuy").Checked = reverse
+        click(ctl(Of Button)(f, "Button9"))
+        GetType(sDIndicForm).GetField("isOverPbx", NP).SetValue(f, 2)
+        run(f, "doMouseClick", 0)
+        click(f.Button4)
+        ctl(Of ComboBox)(f, "Product").SelectedIndex = 0 : ctl(Of ComboBox)(f, "Period").Text = period
+        ctl(Of CheckBox)(f, "dBased").Checked = True : ctl(Of RadioButton)(f, "Interval").Checked = True
+        ctl(Of DateTimePicker)(f, "DTP_From").Value = fromD : ctl(Of DateTimePicker)(f, "DTP_To").Value = toD
+        Assert.Equal("", msgs(Sub() click(f.Button26), "|"))
+        Return Application.OpenForms.OfType(Of JalnoTro.單次練習成果2).Single(Function(w) w.Text = "回測結果")
+    End Function
+
     <Fact>
     Public Sub ABackTestRunsTheBuySignalOverThePickedDayIntoItsResult()
         isMeCreated = False
         Using mf As New JalnoTro.JalnoTro()
-            chart(mf, {10, 9, 8})
-            ' The demo user, whose days the server serves: 2009/11-12.
-            dTselectedInd = 0 : tryoutDate = "2009/12/31" : userData = Enumerable.Repeat("test123", 21).ToArray()
-            decDir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName & IO.Path.DirectorySeparatorChar
-            JalnoTro.KChart_funcs.createSDIndic(1, -1)
-            Dim f As sDIndicForm = sdform(1)
-            newObjs(f, "ma2 = SMA(KSrc(1, close, 0), 2)", "ma3 = SMA(KSrc(1, close, 0), 3)", "x = ma2 ucross ma3", "y = ma2 dcross ma3")
-            click(f.Button3)
-            ctl(Of CheckedListBox)(f, "CLBbuy").SetItemChecked(0, True)
-            ctl(Of CheckedListBox)(f, "CLBsell").SetItemChecked(1, True)
-            click(ctl(Of Button)(f, "Button9"))
-            GetType(sDIndicForm).GetField("isOverPbx", NP).SetValue(f, 2)
-            run(f, "doMouseClick", 0)
-            ' 策略回測: 台指期, five-minute bars (the formulas' one-minute sources run on them), 2009/12/29-30.
-            click(f.Button4)
-            ctl(Of ComboBox)(f, "Product").SelectedIndex = 0 : ctl(Of ComboBox)(f, "Period").Text = "5"
-            ctl(Of CheckBox)(f, "dBased").Checked = True : ctl(Of RadioButton)(f, "Interval").Checked = True
-            ctl(Of DateTimePicker)(f, "DTP_From").Value = New Date(2009, 12, 29) : ctl(Of DateTimePicker)(f, "DTP_To").Value = New Date(2009, 12, 30)
-            Assert.Equal("", msgs(Sub() click(f.Button26), "|"))
-            Dim res = Application.OpenForms.OfType(Of JalnoTro.單次練習成果2).Single(Function(w) w.Text = "回測結果")
+            ' Five-minute bars (the formulas' one-minute sources run on them), 2009/12/29-30.
+            Dim res = backTestOn(mf, "5", New Date(2009, 12, 29), New Date(2009, 12, 30), False,
+                                 "ma2 = SMA(KSrc(1, close, 0), 2)", "ma3 = SMA(KSrc(1, close, 0), 3)", "x = ma2 ucross ma3", "y = ma2 dcross ma3")
             Dim recs() As Object = res.kc.DayLongShortRecord
             Assert.NotEmpty(recs)
             ' Each day's fills once, in order, though a day's chart shows the day before too.
@@ -211,7 +219,7 @@ Public Class Issue12Tests
             rt.Select(rt.GetFirstCharIndexFromLine(recs.Length - 1), 0)
             click(rt)
             Assert.Equal({"20091230", "20091230"}, {res.kc.txdatestr, res.kc.curDataItems.Last()})
-            res.glrc.nf.Close() : res.Close() : f.Close()
+            res.glrc.nf.Close() : res.Close() : sdform(1).Close()
         End Using
     End Sub
 End Class
