@@ -4,8 +4,8 @@
 set -o pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
-# Mono's file dialogs start in the desktop folder when they have no last folder, and refuse to save while it is
-# missing (a message box behind the dialog): point it at a folder that exists.
+# Mono's file dialogs fall back to the desktop folder when their last folder (~/.mono/mwf_config) is gone, and
+# refuse to save while that is missing too (a message box behind the dialog): point it at a folder that exists.
 export XDG_DESKTOP_DIR=/tmp
 dotnet build JalnoTro.sln 2>&1 | tail -n 3 || exit 1
 # The tests' App.config points the program's client at 127.0.0.1:8004: a server stand-in answers there, so that a
