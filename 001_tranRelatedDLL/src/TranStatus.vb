@@ -427,7 +427,7 @@ Public Class TranStatus : Inherits TabControl
                             ' The top and bottom labels sit on the plot edges, so grid lines are
                             ' drawn only for the inner ones.
                             If i > 0 AndAlso i < lblcnt - 1 Then
-                                bcp._g.DrawLine(System.Drawing.Pens.Black, 0, y, pbx.Width, y)
+                                bcp._g.DrawLine(System.Drawing.Pens.Black, 0, y - lop1, pbx.Width, y - lop1)
                             End If
                         Next
                         '垂直軸一般性
@@ -441,13 +441,13 @@ Public Class TranStatus : Inherits TabControl
                         midPTsize = PTsize / 2
                         For i = 0 To balpts - 1
                             c2x = i * HT2 + HT2 / 2
-                            c2y = lop1 + (maxG - eH(i)) * HT
+                            c2y = (maxG - eH(i)) * HT
                             ' Dots of one pixel or less are skipped, so long histories draw only
                             ' the connecting line.
-                            If PTsize > 1 Then bcp._g.FillPie(New SolidBrush(Color.Orange), c2x - midPTsize, c2y - midPTsize, PTsize, PTsize, 0, 360)
+                            If PTsize > 1 Then bcp._g.FillPie(Brushes.Orange, c2x - midPTsize, c2y - midPTsize, PTsize, PTsize, 0, 360)
                             If i > 0 Then
                                 c1x = (i - 1) * HT2 + HT2 / 2
-                                c1y = lop1 + (maxG - eH(i - 1)) * HT
+                                c1y = (maxG - eH(i - 1)) * HT
                                 bcp._g.DrawLine(Pens.Orange, c1x, c1y, c2x, c2y)
                             End If
                         Next
@@ -460,10 +460,10 @@ Public Class TranStatus : Inherits TabControl
                         lbl.Text = maxG
                         lbl.Location = New Point(lop2 - lbl.Width - 1, lbl.Location.Y)
                         c2x = pbx.Width / 2
-                        c2y = lop1 + lbl.Location.Y
+                        c2y = lbl.Location.Y - lop1
                         PTsize = pbx.Width / 4
                         midPTsize = PTsize / 2
-                        bcp._g.FillPie(New SolidBrush(Color.Orange), c2x - midPTsize, c2y - midPTsize, PTsize, PTsize, 0, 360)
+                        bcp._g.FillPie(Brushes.Orange, c2x - midPTsize, c2y - midPTsize, PTsize, PTsize, 0, 360)
                     End If
                     drawAxis()
                     pbx.Refresh()
@@ -807,9 +807,9 @@ Public Class TranStatus : Inherits TabControl
                                     ElseIf dgv_index = 1 Then
                                         g.Item(4, m).Value = x(5)
                                     ElseIf dgv_index = 2 Then
-                                        ' Quantity per tab: x(4) on tab 0, x(5) on tab 1, x(4) -
+                                        ' Quantity per tab: x(4) on tab 0, x(5) on tab 1, x(5) -
                                         ' x(6) on tab 2.
-                                        g.Item(4, m).Value = x(4) - x(6)
+                                        g.Item(4, m).Value = x(5) - x(6)
                                     End If
                                     If dgv_index = 1 Then
                                         ' Fee and tax use the shared dtind rates, not the row's
