@@ -234,6 +234,7 @@ Public Class PatternSearch
             startx = e.X
             starty = e.Y
         End If
+        g.Dispose()
         pb.Refresh()
     End Sub
     ' 按下滑鼠
@@ -377,7 +378,7 @@ Public Class PatternSearch
         initVLbls()
         drawAxis()
         ' 繪0刻度
-        Dim yy As Integer = vLbl(2).Location.Y
+        Dim yy As Integer = vLbl(2).Location.Y - PictureBox2.Location.Y + vLbl(2).Height / 2
         bcp._g.DrawLine(Pens.Gray, 0, yy, PictureBox2.Width, yy)
         PictureBox2.Refresh()
     End Sub
@@ -408,9 +409,9 @@ Public Class PatternSearch
                 hLbl(i).AutoSize = True
                 hLbl(i).TextAlign = ContentAlignment.MiddleCenter
             End If
-            If i = 2 Then vLbl(i).Text = "0"
             hLbl(i).Text = i + 1
             vLbl(i).Text = i + 1
+            If i = 2 Then vLbl(i).Text = "0"
             If i = UBound(vLbl) Then
                 vLbl(i).Location = New Point(xx - vLbl(i).Width - 2, yy2 - vLbl(i).Height / 2)
             Else
@@ -479,7 +480,7 @@ Public Class PatternSearch
                 ty = (max - diff(i)) * trate
                 ' Dots appear only when the slot is wider than 2 px; denser series show the line
                 ' alone.
-                If dw > 1 Then bcp._g.FillPie(New SolidBrush(Color.Orange), tx - dh, ty - dh, dw, dw, 0, 360)
+                If dw > 1 Then bcp._g.FillPie(Brushes.Orange, tx - dh, ty - dh, dw, dw, 0, 360)
                 If i > 0 Then
                     prex = (i - 1) * ttx + ttx / 2      ' circle的x,y
                     prey = (max - diff(i - 1)) * trate
@@ -493,9 +494,9 @@ Public Class PatternSearch
             clbl.Text = max
             clbl.Location = New Point(xx - clbl.Width - 1, clbl.Location.Y)
             tx = PictureBox2.Width / 2
-            ty = clbl.Location.Y
+            ty = clbl.Location.Y - yy + clbl.Height / 2
             dw = PictureBox2.Width / 4 : dh = dw / 2
-            bcp._g.FillPie(New SolidBrush(Color.Orange), tx - dh, ty - dh, dw, dw, 0, 360)
+            bcp._g.FillPie(Brushes.Orange, tx - dh, ty - dh, dw, dw, 0, 360)
         End If
         ' bcp.Clear erased the axes, so they are redrawn last.
         drawAxis()
