@@ -255,9 +255,11 @@ Public Module dataAnalysisModule
         With daIns
             For i = 0 To UBound(.hLab)
                 .hPanel.Controls.Remove(.hLab(i))
+                If .hLab(i) IsNot Nothing Then .hLab(i).Dispose()
             Next
             For j = 0 To UBound(.vLab)
                 .vPanel.Controls.Remove(.vLab(j))
+                If .vLab(j) IsNot Nothing Then .vLab(j).Dispose()
             Next
             ' Left as empty arrays rather than Nothing, so UBound gives -1 and later loops over
             ' them do nothing.
