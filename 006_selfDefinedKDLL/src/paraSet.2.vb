@@ -56,9 +56,7 @@ Partial Public Class paraSet
         InitializeComponent()
         ' Set after InitializeComponent so the dialog stays above other windows while open.
         Me.TopMost = True
-        Using ft As New Font("微軟正黑體", 9)
-            Me.MenuStrip1.Font = ft
-        End Using
+        Me.MenuStrip1.Font = New Font("微軟正黑體", 9)
     End Sub
     ''' <summary>
     ''' Index 0 shows the date picker and index 1 shows the text box. Any other index hides both,
