@@ -13,12 +13,12 @@ Public Class selfDefinedKC
 
     ''' <summary>
     ''' Late-bound, so it works on any item with BackColor and ForeColor. Text turns white only when
-    ''' both the background and the current text have brightness under 0.4. Otherwise it turns
+    ''' the background has brightness under 0.4. Otherwise it turns
     ''' black.
     ''' </summary>
     Private Sub doChangeBC(ByRef sender)
         Dim luminosity As Single = 0.4
-        If sender.BackColor.GetBrightness < luminosity AndAlso sender.ForeColor.GetBrightness < luminosity Then
+        If sender.BackColor.GetBrightness < luminosity Then
             sender.ForeColor = Color.White
         Else
             sender.ForeColor = Color.Black
@@ -38,7 +38,9 @@ Public Class selfDefinedKC
     Private Sub ToolStripTextBoxScale_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ToolStripTextBoxScale.KeyUp
         Dim obj As ToolStripTextBox = sender
         ' IsNumeric runs first so that OrElse stops before CDbl can throw on text that isn't a
-        ' number. Out-of-range input is reset to 0.5 on every key release.
+        ' number. Out-of-range input is reset to 0.5 on every key release; an empty box or a lone
+        ' decimal point is left alone while the user is still typing.
+        If obj.Text = "" OrElse obj.Text = "." Then Exit Sub
         If Not IsNumeric(obj.Text) OrElse CDbl(obj.Text) > 1 OrElse CDbl(obj.Text) < 0 Then
             MsgBox("輸入的數值必須為 0 < n <= 1")
             obj.Text = 0.5
