@@ -113,15 +113,15 @@ Partial Public Class sDIndicForm
                 ElseIf hopType = tOStr.numeric Then
                     ' AndAlso binds tighter than OrElse. A number must follow an operator, a
                     ' resolvant or a root. The second part rejects a number followed by a
-                    ' resolvant when the newest rslvant entry is neither array nor double.
+                    ' resolvant when that resolvant is neither array nor double.
                     If ttmp <> "" AndAlso pretts <> tOStr.arithBiop AndAlso pretts <> tOStr.compBiop AndAlso _
                     pretts <> tOStr.aNlBiop AndAlso pretts <> tOStr.condOp AndAlso _
                     pretts <> tOStr.assignOp AndAlso pretts <> tOStr.rslvt AndAlso pretts <> tOStr.root OrElse
                     ttmpsu <> "" AndAlso sufftts <> tOStr.arithBiop AndAlso _
                     sufftts <> tOStr.compBiop AndAlso sufftts <> tOStr.aNlBiop AndAlso _
                     sufftts <> tOStr.root AndAlso sufftts = tOStr.rslvt AndAlso _
-                    rslvant(UBound(rslvant)).equS <> equStatus.isArrayValue AndAlso _
-                    rslvant(UBound(rslvant)).equS <> equStatus.isDoubleValue Then
+                    rslvant(CInt(VB.Mid(ttmpsu, 6))).equS <> equStatus.isArrayValue AndAlso _
+                    rslvant(CInt(VB.Mid(ttmpsu, 6))).equS <> equStatus.isDoubleValue Then
                         MsgBox(emsgtmp1)
                         Return -1
                     End If
@@ -294,6 +294,7 @@ Partial Public Class sDIndicForm
             Next
             ttmp = ex.ToString + "=>" + ttsx
             sendLogStrToServer(ttmp, False, False)
+            Return -1
         End Try
         doResolveUnhops = 0
     End Function
@@ -320,6 +321,7 @@ Partial Public Class sDIndicForm
                 ElseIf Not LCase(unhops(0)) = "not" Then
                     ttmp = "Unknown rslvt: " & unhops(0) & " " & unhops(1)
                     sendLogStrToServer(ttmp, False, False)
+                    Exit Sub
                 Else
                     akstr = unhops(0) & " " & unhops(1)
                     uhs1 = equStatus.isLogicValue
@@ -394,7 +396,7 @@ Partial Public Class sDIndicForm
     Private Function getObjIndFromStr(ByRef curstr As String, ByRef objstr As String, ByRef i As Integer)
         Dim j As Integer
         Dim oid As String
-        If InStr(LCase(curstr), "obj") Then
+        If InStr(LCase(curstr), "obj") = 1 Then
             ' Digits start right after position i. Mid is 1-based, so Mid(objstr, i+2, j-i-1)
             ' covers the 0-based positions i+1 to j-1. For example, in "Obj12+" with i=2, j stops
             ' at 5 and oid is "12".
