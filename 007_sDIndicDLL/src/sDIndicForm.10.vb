@@ -96,10 +96,10 @@ Partial Public Class sDIndicForm
 
                 Case tOStr.obj
                     Dim objInd As Integer
-                    ' A name containing "obj" in any case and longer than 3 characters is looked
+                    ' A name starting with "obj" in any case and followed by a numeric id is looked
                     ' up by the numeric id after its first three characters. For example, "Obj12"
                     ' gives id 12. Any other name is looked up by name.
-                    If InStr(LCase(lastOp), "obj") <> 0 AndAlso lastOp.Length > 3 Then
+                    If InStr(LCase(lastOp), "obj") = 1 AndAlso lastOp.Length > 3 AndAlso IsNumeric(Mid(lastOp, 4)) Then
                         objInd = getObjIndFromId(objArray, CInt(Mid(lastOp, 4)))
                     Else
                         objInd = getObjIndFromName(objArray, lastOp)
@@ -314,7 +314,7 @@ Partial Public Class sDIndicForm
                                     ' gives 3. Only array-valued resolvants are accepted as the
                                     ' first argument here.
                                     Dim shftInd As Integer = CInt(Val(Mid(unhops(i + 1), 6)))
-                                    If rslvant(shftInd).equS <> equStatus.isArrayValue Then
+                                    If tosa(i + 1) <> tOStr.rslvt OrElse rslvant(shftInd).equS <> equStatus.isArrayValue Then
                                         MsgBox("目前只支援 array-type 元件的 Shft 操作", MsgBoxStyle.OkOnly)
                                         Return -1
                                     End If
@@ -498,6 +498,7 @@ Partial Public Class sDIndicForm
                 opsStr = opsStr & unhops(idx) & ","
             Next
             sendLogStrToServer(ex.ToString() & "=>" & opsStr, False, False)
+            Return -1
         End Try
         Return 0
     End Function
