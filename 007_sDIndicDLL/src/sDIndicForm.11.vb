@@ -90,7 +90,7 @@ TheCase:
                         TLP2TSMI0_0_0.Text = newOpstr
                         tosType = tOStr.obj
                         GoTo TheCase
-                    ElseIf i = lastAnchor OrElse _
+                    ElseIf (i = lastAnchor AndAlso i <> objstr.Length - 1) OrElse _
                        (newOpstr(lastAnchor) <> " " AndAlso i <> objstr.Length - 1) Then
                         Continue For
                     Else
@@ -135,7 +135,7 @@ TheCase:
                             Return -1
                         End If
                         If objArray(ind).isDeleted Then
-                            MsgBox("元件 Obj" & nm & " 已經被刪除")
+                            MsgBox("元件 " & newOpstr & " 已經被刪除")
                             Return -1
                         End If
                     End If
@@ -191,8 +191,10 @@ TheCase:
                             newOpstr = ">="
                             i += 1
                         ElseIf newOpstr = "-" AndAlso (i + 1 < objstr.Length AndAlso
-                                                        IsNumeric(objstr(i + 1))) Then
+                                                        IsNumeric(objstr(i + 1))) AndAlso
+                                                        (CLBOptype.Length = 0 OrElse CLBOptype(UBound(CLBOptype)) <> tOStr.rightClosure AndAlso CLBOptype(UBound(CLBOptype)) <> tOStr.rslvt AndAlso CLBOptype(UBound(CLBOptype)) <> tOStr.numeric) Then
                             While i + 1 < objstr.Length AndAlso
+                                objstr(i + 1) <> "," AndAlso
                                 IsNumeric(newOpstr & objstr(i + 1))
                                 newOpstr = newOpstr & objstr(i + 1)
                                 i += 1
@@ -293,9 +295,9 @@ TheCase:
                 equs = rslvant(UBound(rslvant)).equS
             End If
         Catch ex As Exception
-            ' The exception is logged and the function still returns 0, the same value as a passed
-            ' check.
+            ' The exception is logged and the check fails.
             sendLogStrToServer(ex.ToString & "=>" & objstr, False, False)
+            Return -1
         End Try
         Return 0
     End Function
