@@ -115,9 +115,9 @@ Partial Public Class sDIndicForm
                     Dim ilvl As Integer = -1, ih(-1) As Integer, il As Integer = focusID(0)
                     ' The object being edited is flagged deleted while checkSyntax2 runs, so
                     ' lookups that skip deleted entries, such as getObjIndFromName, ignore it. The
-                    ' flag is cleared only when the check passes.
+                    ' flag is cleared whether or not the check passes.
                     objArray(il).isDeleted = True
-                    If checkSyntax2(ilvl, ih, equs) = -1 Then Exit Sub
+                    If checkSyntax2(ilvl, ih, equs) = -1 Then objArray(il).isDeleted = False : Exit Sub
                     objArray(il).isDeleted = False
 
                     Dim dObj As dataObj = objArray(il)
@@ -333,20 +333,19 @@ Partial Public Class sDIndicForm
                 .bsAddCond2(0) = buyAddCbx2.Checked
                 .bsAddCond2(1) = sellAddCbx2.Checked
 
-                ' Every box is converted with CInt whether or not its checkbox is ticked. A blank
-                ' or non-numeric box throws, the exception is logged, and the fields after it keep
-                ' their earlier values. CInt rounds, so "0.4" passes the CDbl > 0 check above but
-                ' is stored as 0.
-                .bsAddC1Num(0) = CInt(buyAddTbx1.Text)
-                .bsAddC1Num(1) = CInt(sellAddTbx1.Text)
-                .bsAddC2Num(0) = CInt(buyAddTbx2.Text)
-                .bsAddC2Num(1) = CInt(sellAddTbx2.Text)
+                ' A box is converted with CInt only when it holds a number. Fields not converted
+                ' keep their earlier values. CInt rounds, so "0.4" passes the CDbl > 0 check above
+                ' but is stored as 0.
+                If IsNumeric(buyAddTbx1.Text) Then .bsAddC1Num(0) = CInt(buyAddTbx1.Text)
+                If IsNumeric(sellAddTbx1.Text) Then .bsAddC1Num(1) = CInt(sellAddTbx1.Text)
+                If IsNumeric(buyAddTbx2.Text) Then .bsAddC2Num(0) = CInt(buyAddTbx2.Text)
+                If IsNumeric(sellAddTbx2.Text) Then .bsAddC2Num(1) = CInt(sellAddTbx2.Text)
 
-                .bsAddCtrNum(0) = CInt(buyAddNum.Text)
-                .bsAddCtrNum(1) = CInt(sellAddNum.Text)
+                If IsNumeric(buyAddNum.Text) Then .bsAddCtrNum(0) = CInt(buyAddNum.Text)
+                If IsNumeric(sellAddNum.Text) Then .bsAddCtrNum(1) = CInt(sellAddNum.Text)
 
-                .bsAddTimes(0) = CInt(buyAddTimes.Text)
-                .bsAddTimes(1) = CInt(sellAddTimes.Text)
+                If IsNumeric(buyAddTimes.Text) Then .bsAddTimes(0) = CInt(buyAddTimes.Text)
+                If IsNumeric(sellAddTimes.Text) Then .bsAddTimes(1) = CInt(sellAddTimes.Text)
 
                 .bsEvenCond1(0) = buyEvenCbx1.Checked
                 .bsEvenCond1(1) = sellEvenCbx1.Checked
@@ -355,12 +354,12 @@ Partial Public Class sDIndicForm
                 .bsEvenCond3(0) = buyEvenCbx3.Checked
                 .bsEvenCond3(1) = sellEvenCbx3.Checked
 
-                .bsEvenC1Num(0) = CInt(buyEvenTbx1.Text)
-                .bsEvenC1Num(1) = CInt(sellEvenTbx1.Text)
-                .bsEvenC2Num(0) = CInt(buyEvenTbx2.Text)
-                .bsEvenC2Num(1) = CInt(sellEvenTbx2.Text)
-                .bsEvenC3Num(0) = CInt(buyEvenTbx3.Text)
-                .bsEvenC3Num(1) = CInt(sellEvenTbx3.Text)
+                If IsNumeric(buyEvenTbx1.Text) Then .bsEvenC1Num(0) = CInt(buyEvenTbx1.Text)
+                If IsNumeric(sellEvenTbx1.Text) Then .bsEvenC1Num(1) = CInt(sellEvenTbx1.Text)
+                If IsNumeric(buyEvenTbx2.Text) Then .bsEvenC2Num(0) = CInt(buyEvenTbx2.Text)
+                If IsNumeric(sellEvenTbx2.Text) Then .bsEvenC2Num(1) = CInt(sellEvenTbx2.Text)
+                If IsNumeric(buyEvenTbx3.Text) Then .bsEvenC3Num(0) = CInt(buyEvenTbx3.Text)
+                If IsNumeric(sellEvenTbx3.Text) Then .bsEvenC3Num(1) = CInt(sellEvenTbx3.Text)
 
                 Dim chtxt As String = RichTextBox3.Text.Trim
                 ' The description text is cut when its fifth character is a full-width colon. Mid
