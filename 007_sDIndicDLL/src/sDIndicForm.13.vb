@@ -153,7 +153,7 @@ Partial Public Class sDIndicForm
             hPart = pbx.Height / pbxhparts(pbxind)
             r = wPart / 3
 
-            If nObjs / hPart / pbxhparts(pbxind) > pbxwparts(pbxind) Then
+            If nObjs / pbxhparts(pbxind) > pbxwparts(pbxind) Then
                 pbxwparts(pbxind) += 1
                 pbx.Width = pbxwparts(pbxind) * wPart
                 wPart = pbx.Width / pbxwparts(pbxind)
@@ -332,11 +332,16 @@ Partial Public Class sDIndicForm
                 Dim obx1 As dataObj
                 For i = 0 To obx.inheritFrom.Length - 1
                     ' inheritFrom entries are used directly as objArray indices here.
+                    If obx.inheritFrom(i) = -1 Then
+                        Continue For
+                    End If
                     obx1 = objArray(obx.inheritFrom(i))
                     resu &= "Obj" & obx1.ID & " (" & obx1.name & "), "
                 Next
                 ' Drops the trailing ", ". With no parents, resu stays empty.
-                resu = Mid(resu, 1, resu.Length - 2)
+                If resu.Length > 0 Then
+                    resu = Mid(resu, 1, resu.Length - 2)
+                End If
             End If
             Select Case obx.equs
                 Case equStatus.isArrayValue
@@ -428,10 +433,9 @@ Partial Public Class sDIndicForm
                     For j = 0 To UBound(.bsCondRslvt(i))
                         Dim t As String = .bsCondRslvt(i)(j).equation
                         Dim t2 As String = LCase(t)
-                        ' This is a substring test on the lowercased equation. Any equation
-                        ' containing "and", "or" or "rslvt" anywhere is left out, and only the
-                        ' rest are listed.
-                        If InStr(t2, "and") = 0 AndAlso InStr(t2, "or") = 0 AndAlso InStr(t2, "rslvt") = 0 Then
+                        ' Compound conditions are built as "rslvtA and rslvtB", so an equation
+                        ' that names a resolvant is left out, and only the rest are listed.
+                        If InStr(t2, "rslvt") = 0 Then
                             resu &= t & ","
                         End If
                     Next
@@ -487,7 +491,7 @@ Partial Public Class sDIndicForm
                 For i = 0 To .Length - 1
                     area = objarea_sel(i)
                     ' The hit area is the circle's bounding square, not the circle itself.
-                    If area IsNot Nothing AndAlso e.X >= area(0) AndAlso e.X <= area(0) + cirRadius(0) * 2 AndAlso e.Y >= area(1) AndAlso e.Y <= area(1) + cirRadius(0) * 2 Then
+                    If area IsNot Nothing AndAlso e.X >= area(0) AndAlso e.X <= area(0) + cirRadius(isOverPbx) * 2 AndAlso e.Y >= area(1) AndAlso e.Y <= area(1) + cirRadius(isOverPbx) * 2 Then
                         Select Case isOverPbx
                             Case 0
                                 obx = objArray(area(2))
@@ -528,10 +532,10 @@ Partial Public Class sDIndicForm
                                         Exit For
                                     End If
                                 Next
-                                ' A parent with no drawn circle (a deleted one) ends the loop, so
-                                ' any later parents get no line either.
+                                ' A parent with no drawn circle (a deleted one) is skipped, and
+                                ' later parents still get their lines.
                                 If j = .Length Then
-                                    Exit For
+                                    Continue For
                                 End If
 
                                 'draw line
@@ -566,7 +570,7 @@ Partial Public Class sDIndicForm
         Dim cradius As Integer
         Const ofs As Integer = 5
         Dim errmsg As String
-        Dim p As Pen
+        Dim p As Pen = Nothing
         Try
             cradius = cirRadius(0)
             p = New Pen(Color.Blue)
@@ -614,6 +618,10 @@ Partial Public Class sDIndicForm
         Catch ex As Exception
             errmsg = ex.ToString
             sendLogStrToServer(errmsg, False, False)
+        Finally
+            If p IsNot Nothing Then
+                p.Dispose()
+            End If
         End Try
 
     End Sub
