@@ -205,6 +205,7 @@ Partial Public Class sDIndicForm
         Dim itname As String
         For i = 0 To UBound(objArray)
             tobj = objArray(i)
+            If tobj.isDeleted Then Continue For 'next
             If tobj.name = "" Then itname = "Obj" & tobj.ID Else itname = tobj.name
             Select Case tobj.equs
                 Case equStatus.isDoubleValue
@@ -314,9 +315,9 @@ Partial Public Class sDIndicForm
                     Dim difdays1 As Integer = (d1 - d3).Days
                     Dim difdays2 As Integer = (d2 - d3).Days
                     Dim uM As String = ", 請確認後再按一次 ""執行"""
-                    ' Each end of the range is clamped to the first data day on its own. The
-                    ' function does not return -1 here, so the clamped dates are what get stored
-                    ' below.
+                    ' Each end of the range is clamped to the first data day on its own. After any
+                    ' clamping the function returns -1, so the user must press again before the
+                    ' dates are stored below.
                     If difdays1 < 0 Then
                         MsgBox(combo1items(productNumInd) & "資料只到 " & d3 & ", 區間開始日將自動設為 " & d3 & uM)
                         DTP_From.Value = d3
@@ -325,6 +326,7 @@ Partial Public Class sDIndicForm
                         MsgBox(combo1items(productNumInd) & "資料只到 " & d3 & ", 區間結束日將自動設為 " & d3 & uM)
                         DTP_To.Value = d3
                     End If
+                    If difdays1 < 0 OrElse difdays2 < 0 Then Return -1
 
 
                     .mode = 2
@@ -404,7 +406,11 @@ Partial Public Class sDIndicForm
         setButtonClickUIChange(4)
 
         With btSetting
-            Me.Product.SelectedIndex = .productNum
+            If .productNum >= 3 Then
+                Me.Product.SelectedIndex = .productNum - 2
+            Else
+                Me.Product.SelectedIndex = .productNum
+            End If
             Me.Period.Text = .periodTxt
 
             ' Refreshes the "all data" label for the product just restored from btSetting.
