@@ -434,7 +434,7 @@ Partial Public Class sDIndicForm
                     End If
                 End If
 
-                tindicObj.sKbVnum = CInt(vNum.Text)
+                If IsNumeric(vNum.Text) Then tindicObj.sKbVnum = CInt(vNum.Text)
 
                 nstr = RichTextBox3.Text.Trim
 
@@ -639,10 +639,10 @@ Partial Public Class sDIndicForm
 
                 If (obTSMI025.Checked) Then
                     obTSMI0250.Text = .obssymbol(0)
+                End If
 
-                    If (osTSMI025.Checked) Then
-                        osTSMI0250.Text = .obssymbol(1)
-                    End If
+                If (osTSMI025.Checked) Then
+                    osTSMI0250.Text = .obssymbol(1)
                 End If
 
                 obTSMI030.Text = .obsWidth(0)
