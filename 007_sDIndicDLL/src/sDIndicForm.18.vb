@@ -113,8 +113,9 @@ Partial Public Class sDIndicForm
                              Format(Now.Second, "00")
         With Me
             ' The send is skipped when fewer than 5 steps have passed since the last successful
-            ' send. A result of -1 is also below 5.
-            If getTimeDistance(sendTime, msg1) < 5 Then Return
+            ' send. A result of -1 (the clock has passed midnight) does not skip the send.
+            Dim timeDist As Integer = getTimeDistance(sendTime, msg1)
+            If timeDist >= 0 AndAlso timeDist < 5 Then Return
             ' After the same text has been sent more than once, a message whose first half matches
             ' the previous one is dropped.
             If msgCnt > 1 AndAlso msgStr.Length >= strLen Then
@@ -131,12 +132,12 @@ Partial Public Class sDIndicForm
                 End If
                 ' The string is converted to an Integer here, so "090507" is stored as 90507.
                 sendTime = msg1
-                msgStr = str
                 If Mid(str, 1, strLen) = Mid(msgStr, 1, strLen) Then
                     msgCnt += 1
                 Else
                     msgCnt = 1
                 End If
+                msgStr = str
             End Using
         End With
     End Sub
@@ -291,7 +292,11 @@ Partial Public Class sDIndicForm
     ''' <param name="tcbind">本函數中多半用 0:K1或KP, 1:K2;與輸入框 Key-up 事件者一樣</param>
     Private Sub updateObjByShftNum(ByVal tcbind As Integer)
         ' A shift value other than "0" wraps the source as Shft(name,n). For example, "Obj3" with
-        ' -2 becomes "Shft(Obj3,-2)".
+        ' -2 becomes "Shft(Obj3,-2)". An existing Shft(...,n) wrapper is removed first.
+        Dim tsrc As String = osrc(tcbind) & ""
+        If tsrc.StartsWith("Shft(") AndAlso tsrc.EndsWith(")") AndAlso tsrc.LastIndexOf(",") > 5 Then
+            osrc(tcbind) = tsrc.Substring(5, tsrc.LastIndexOf(",") - 5)
+        End If
         If (tcbind = 0 AndAlso Me.TLP2TSMI1_0.Text.Trim <> "0") OrElse _
            (tcbind = 1 AndAlso Me.TLP9TSMI1_0.Text.Trim <> "0") Then
             '正或負數
