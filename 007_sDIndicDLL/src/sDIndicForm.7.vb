@@ -527,6 +527,7 @@ Partial Public Class sDIndicForm
                             Else
                                 osrc(ind) = objArray(UBound(objArray)).ID + 1
                             End If
+                            oid = CInt(osrc(ind))
                         Else
                             ' Item text has the form "Obj<id>: <name>", so "Obj12: MA" splits at
                             ' ":" to "Obj12", and Mid from position 4 leaves "12".
@@ -547,8 +548,8 @@ Partial Public Class sDIndicForm
                     End If
                 End If
 
-                ' IDs at or beyond the last object's ID are rejected as function input.
-                If osrcID(ind) >= objArray(UBound(objArray)).ID Then
+                ' IDs beyond the last object's ID, or any ID when no objects exist, are rejected as function input.
+                If objArray.Length = 0 OrElse osrcID(ind) > objArray(UBound(objArray)).ID Then
                     showErrMsg(libs(ind), tsmi, "建立新元件為 assignment (＝) type，無法套用函數")
                     Return
                 End If
