@@ -222,6 +222,7 @@ Partial Public Class sDIndicForm
             ' yields "C - O", 6 "O - C", 7 "ABS(C - O)" and 8 "TF(C > O)". Doubled spaces add
             ' empty tokens and shift the indices.
             Dim conds() As String = Split(ddi(1).Text.Trim, " ")
+            If conds.Length < 3 Then ReDim Preserve conds(2)
             Select Case i
                 Case 5 '=
                     indicRight(ind) = conds(0) + " - " + conds(2)
