@@ -55,9 +55,9 @@ Partial Public Class sDIndicForm
     End Sub
 
     Private Function getObjIdFromUnknowStr(ByVal iname As String) As Integer
-        ' A name containing "obj" is parsed as a three-character prefix followed by the numeric
-        ' ID, like the "Obj" & ID label built below. CInt throws if the rest is not numeric.
-        If InStr(LCase(iname), "obj") <> 0 Then
+        ' A name starting with "obj" and followed by digits is parsed as a three-character prefix
+        ' followed by the numeric ID, like the "Obj" & ID label built below.
+        If InStr(LCase(iname), "obj") = 1 AndAlso IsNumeric(Mid(iname, 4)) Then
             Return CInt(Mid(iname, 4))
         Else
             ' Any other text is looked up by display name in objArray.
@@ -143,6 +143,7 @@ Partial Public Class sDIndicForm
                     ' A newly checked line gets default settings and becomes the current line.
                     .nObjParas.Add(tparam)
                     nObjParasInd = .nObjParas.Count - 1
+                    lObjParasInd = -1
                 Else
                     ' Only the first entry with this ID is removed. The indices are reset so that
                     ' no edit targets a shifted list position.
