@@ -156,8 +156,9 @@ Partial Public Class sendMessage
 
 
         Catch ex As Exception
-            ' An exception is only logged. Execution then goes on to close the dialog with OK.
+            ' An exception is logged and the dialog stays open without a result.
             sendLogStrToServer(ex.ToString, False, False)
+            Exit Sub
         End Try
 
         Me.DialogResult = DialogResult.OK
