@@ -98,6 +98,7 @@ Partial Public Class TCPCli
                 prevcnt += readCnt
                 i = UBound(readBuffer) + 1 - prevcnt
                 readCnt = stm.Read(readBuffer, prevcnt, i)
+                If readCnt = 0 Then Exit Do
                 aftrcnt = prevcnt + readCnt
                 Dim tmp As Integer = B2.Length
                 If readNum = 0 Then
@@ -144,7 +145,8 @@ Partial Public Class TCPCli
                     'debug: 這是客戶端呼叫stm.close之後線程發生的, thd.abort會出此問題
                     Exit Do
                 Else
-                    tcpSendException(loginName, ex.ToString)
+                    writeToServer("Exception: " + loginName + "," + ex.ToString)
+                    Exit Do
                 End If
 
             End Try
@@ -160,6 +162,7 @@ resnd:
             Dim B() As Byte
             If hasSize Then
                 strn = strn + "＃＆＊" + hasSize.ToString
+                hasSize = 0
             End If
             If strn Is Nothing Then
                 B = buffer
@@ -253,7 +256,9 @@ resnd:
             If readDone Then
                 If B3.Length > 0 Then
                     If B2.Length <> fileSize Then
+                        Dim keepB3() As Byte = B3, keepB2() As Byte = B2
                         tcpSendException(loginName, "Err@waitTillreadDone 1")
+                        B3 = keepB3 : B2 = keepB2
                     End If
                     Dim l As Integer = B3.Length
                     ReDim Preserve B3(l + B2.Length - 1)
@@ -265,7 +270,7 @@ resnd:
             End If
             a += w
             If a >= waitTime Then
-                If str = Nothing OrElse rC > 500 OrElse B3.Length + B2.Length > totfilesize Then Exit Do
+                If str = Nothing OrElse rC > 500 OrElse B3.Length + B2.Length > totfilesize Then retVal = 1 : Exit Do
                 disconnectToServer() : a = 0
                 rC += 1
                 Dim l As Integer = B3.Length
@@ -436,7 +441,7 @@ resend:
             Dim req As System.Net.WebRequest = System.Net.WebRequest.Create(url)
             req.Timeout = 5000
             req.UseDefaultCredentials = True
-            Dim resp As System.Net.WebResponse = req.GetResponse()
+            Using resp As System.Net.WebResponse = req.GetResponse()
             Dim stm As System.IO.Stream = resp.GetResponseStream()
 
             If enc1 Is Nothing Then
@@ -458,6 +463,7 @@ resend:
             Else
                 Return 0
             End If
+            End Using
 
         Catch ex As Exception
             html = ex.Message
@@ -547,6 +553,7 @@ resnd:
 
             ' If this code is executing, then the file or directory exists.
             bFileOrDirExists = oURLResponse.ContentLength <> 0
+            oURLResponse.Close()
         Catch exCheckFile As Exception
             ' If this code is executing, then the file or directory does not exist.
             bFileOrDirExists = False
@@ -571,7 +578,7 @@ resnd:
             mm = datestr.Substring(4, 2)
             mmO = mm
         End If
-        If Not IsNumeric(CheckAddress(RetStr)) Then
+        If mmO <> "" AndAlso Not CheckAddress(RetStr) Then
             'can't find URL
             If mmO = "01" Then
                 yyyy = yyyy - 1
@@ -580,7 +587,7 @@ resnd:
                 mm = Format(CDbl(mmO) - 1, "00")
             End If
             RetStr = prefix + datestr + "_" & yyyy & mm & ".zip"
-            If Not IsNumeric(CheckAddress(RetStr)) Then
+            If Not CheckAddress(RetStr) Then
                 If mmO = "12" Then
                     yyyy = yyyy + 1
                     mm = "01"
@@ -588,7 +595,7 @@ resnd:
                     mm = Format(CDbl(mmO) + 1, "00")
                 End If
                 RetStr = prefix + datestr + "_" & yyyy & mm & ".zip"
-                If Not IsNumeric(CheckAddress(RetStr)) Then
+                If Not CheckAddress(RetStr) Then
                     MsgBox("getFileURL: " + RetStr)
                 End If
             End If
@@ -880,9 +887,9 @@ resnd:
         If macAddr = "" Then
             For Each thisAddr In Net.Dns.GetHostEntry(Net.Dns.GetHostName()).AddressList
                 myIP = thisAddr.ToString
-                If myIP.Length >= 12 Then
+                If thisAddr.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then
                     Dim arr() As String = Split(myIP, ".")
-                    If arr(0).Length <= 3 AndAlso arr(0).Length <= 3 AndAlso arr(0).Length <= 3 AndAlso arr(0).Length <= 3 Then
+                    If arr(0).Length <= 3 AndAlso arr(1).Length <= 3 AndAlso arr(2).Length <= 3 AndAlso arr(3).Length <= 3 Then
                         return1 = myIP
                     End If
                 End If

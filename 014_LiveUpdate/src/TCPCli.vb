@@ -140,7 +140,8 @@ Public Class TCPCli
                 ElseIf InStr(LCase(str), "thread was being aborted") Then
                     Exit Sub
                 Else
-                    Call tcpSendException(loginName, ex.ToString())
+                    Call writeToServer("Exception: " + loginName + "," + ex.ToString())
+                    Exit Sub
                 End If
             End Try
         Loop
