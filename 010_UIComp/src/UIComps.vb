@@ -33,7 +33,7 @@ Public Class UIComps
         Dim controlObj As ToolStripTextBox = sender
         Dim controlValue As String = controlObj.Text.Trim '取得控制項目的文字
         '測試數值合法性
-        If Not IsNumeric(controlValue) OrElse CInt(controlValue) < 1 OrElse CInt(controlValue) > 86400 Then
+        If Not IsNumeric(controlValue) OrElse Math.Round(CDbl(controlValue)) < 1 OrElse Math.Round(CDbl(controlValue)) > 86400 Then
             MsgBox("數值必須大於 1, 小於 86400")
         Else '數值合法，將文字寫入選項中
             Dim menuItem As ToolStripMenuItem
@@ -57,7 +57,7 @@ Public Class UIComps
         Dim controlObj As ToolStripTextBox = sender
         Dim controlValue As String = controlObj.Text.Trim
         '測試數值合法性
-        If Not IsNumeric(controlValue) OrElse CInt(controlValue) < 2 Then
+        If Not IsNumeric(controlValue) OrElse Math.Round(CDbl(controlValue)) < 2 Then
             MsgBox("數值至少為 2 ")
         End If
     End Sub
