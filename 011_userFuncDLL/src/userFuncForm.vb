@@ -107,7 +107,7 @@ Public Class userFuncForm
         End Select
         ' For every level above zero, the due date is taken from userData(12) instead of being
         ' computed.
-        If CDbl(userData(10)) > 0 Then
+        If CDbl(CStr(userData(10)(0))) > 0 Then
             Dim tStr As String = userData(12)
             ' Accepts "yyyy/MM/dd" or "yyyyMMdd". For example, "20120131" shows as "2012／01／31"
             ' with full-width slashes.
@@ -212,7 +212,7 @@ Public Class userFuncForm
                                 End If
                             End If
                         ElseIf tLine.Substring(j, 2) = "擷圖" AndAlso CStr(tLine(j + 2)) = " " Then
-                            rt1.Select(tpis + j, 2)
+                            rt1.Select(rt1.Text.IndexOf(tLine, StringComparison.Ordinal) + j, 2)
 
                             rt1.SelectionFont = New Font(rt1.Font.Name, rt1.Font.Size, FontStyle.Underline)
                         End If
@@ -1384,6 +1384,7 @@ Public Class userFuncForm
         Else
             putStr &= splitstr & "F"
         End If
+        If tcpc IsNot Nothing Then tcpc.Dispose()
         tcpc = New TCPCli(-1)
         Dim cnt As Integer
         Dim res As String
@@ -1396,7 +1397,7 @@ Public Class userFuncForm
         Loop
         MsgBox(res)
 
-        If addFunc Then
+        If addFunc AndAlso res = "ok" Then
             ' userData(15) is the remaining priority count. The local copy drops by one when
             ' priority was used.
             userData(15) = CStr(CDbl(userData(15)) - 1)
