@@ -88,6 +88,9 @@ Public Class TCPCli
                 prevcnt += readCnt
                 secBlocktmp = UBound(readBuffer) + 1 - prevcnt
                 readCnt = stm.Read(readBuffer, prevcnt, secBlocktmp)
+                If readCnt = 0 Then
+                    Exit Do
+                End If
 
                 aftrcnt = prevcnt + readCnt
                 Dim sizrtuen As Integer = B2.Length
@@ -162,6 +165,7 @@ Public Class TCPCli
             Try
                 If hasSize <> 0 Then
                     strn = strn & "＃＆＊" & hasSize.ToString
+                    hasSize = 0
                 End If
                 Dim writeBuffer() As Byte
                 If strn Is Nothing Then
@@ -218,6 +222,7 @@ Public Class TCPCli
 
         Catch ex As Exception
             MsgBox("無法連接至伺服器，請檢查您的網路連線。")
+            Return 1
         End Try
         Return 0
     End Function
@@ -245,6 +250,7 @@ Public Class TCPCli
             End If
             If actTime >= waitTime Then
                 If str = Nothing OrElse resend > 500 OrElse B3.Length + B2.Length > totfilesize Then
+                    rtn = 1
                     GoTo finish
                 End If
                 Call disconnectToServer()
