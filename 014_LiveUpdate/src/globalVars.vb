@@ -40,8 +40,8 @@ Public Module globalVars
                             For Each entry As ZipEntry In zp2
                                 entry.Extract(ms2)
                                 zipbyte = ms2.ToArray()
-                                ms2.Close()
                             Next
+                            ms2.Close()
                         End Using
                         Exit While
                     Catch ex As Exception
