@@ -66,7 +66,7 @@ Public Class liveupdate
                 Me.Update()
             End If
 
-            tval += 2
+            tval = ProgressBar2.Value + 2
             If tval > 100 Then
                 ProgressBar2.Value = 100
             ElseIf tval > ProgressBar2.Value Then
@@ -106,7 +106,7 @@ Public Class liveupdate
                 curDLfn = TGfn
 
                 Try
-                    My.Computer.Network.DownloadFile(ServURL + Mid(l(i), 1, l(i).LastIndexOf(".")) + ".zip", outDN & "\" & TGfn, "", "", False, 1000 * 10, True)
+                    My.Computer.Network.DownloadFile(ServURL + Mid(TGfn, 1, TGfn.LastIndexOf(".")) + ".zip", outDN & "\" & TGfn, "", "", False, 1000 * 10, True)
 
                     If My.Computer.FileSystem.ReadAllBytes(outDN & "\" & TGfn).Length > 0 Then
                         FLLog(getCurInfo() + ": " + l(i) + " downloaded. ")
@@ -137,6 +137,7 @@ Public Class liveupdate
                         Continue While
                     End If
                 Catch ex As Exception
+                    FLLog(getCurInfo() + ": " + l(i) + " download failed, Ex=" + ex.ToString)
                     tcpc1.disconnectToServer()
                     tcpc1 = New TCPCli(portServ)
                     j += 1
@@ -149,7 +150,7 @@ Public Class liveupdate
 
         tcpc1.disconnectToServer()
 
-        FLLog("\n" + getCurInfo() + ": do file copy")
+        FLLog(vbCrLf + getCurInfo() + ": do file copy")
 
         For i = 0 To UBound(l) '##process update
             Try
@@ -157,19 +158,19 @@ Public Class liveupdate
                 If TGfn = "" Then
                     Continue For
                 End If
-                If LCase(l(i)) = bpname AndAlso Not errflag Then
+                If LCase(TGfn) = bpname AndAlso Not errflag Then
                     Continue For
                 End If
-                If Not My.Computer.FileSystem.FileExists(outDN & l(i)) AndAlso Not errflag Then
+                If Not My.Computer.FileSystem.FileExists(outDN & TGfn) AndAlso Not errflag Then
                     MsgBox("Err@LiveUpdate: " & mainprogname & " not found.")
                 End If
                 If Not errflag Then
-                    FileSystem.FileCopy(outDN & l(i), ccurdir + "\" + l(i))
-                    FLLog(getCurInfo() + ": " + outDN & l(i) + " is copied to " + ccurdir + "\" + l(i))
+                    FileSystem.FileCopy(outDN & TGfn, ccurdir + "\" + TGfn)
+                    FLLog(getCurInfo() + ": " + outDN & TGfn + " is copied to " + ccurdir + "\" + TGfn)
                 End If
-                If My.Computer.FileSystem.FileExists(outDN & l(i)) Then
-                    My.Computer.FileSystem.DeleteFile(outDN & l(i))
-                    FLLog(getCurInfo() + ": " + outDN & l(i) + " is deleted.")
+                If My.Computer.FileSystem.FileExists(outDN & TGfn) Then
+                    My.Computer.FileSystem.DeleteFile(outDN & TGfn)
+                    FLLog(getCurInfo() + ": " + outDN & TGfn + " is deleted.")
                 End If
 
             Catch ex As Exception
