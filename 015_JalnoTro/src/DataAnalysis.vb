@@ -145,7 +145,7 @@ Public Class DataAnalysis
             If rbtn(0).Checked = True Then byd = 0
             If rbtn(1).Checked = True Then byd = 1
 
-            If ltpd <> -1 Then
+            If ltpd >= 2 Then
                 Dim lop$, rop$
                 ' "and" is searched for before "or", so only one combinator is used. The first
                 ' character of each side is the operator and the rest is its number. For example,
@@ -243,6 +243,7 @@ Public Class DataAnalysis
 
                 ind = tarr.Length : ReDim Preserve tarr(ind) : tarr(ind) = ind0
             Next
+            ReDim mArray(-1), matchIndByInterval(-1), indData(-1)
             If tarr.Length <> 0 Then
                 ' Exchange sort into ascending order, with column 2 ordered by absolute value.
                 ' Cost grows with the square of the match count.
@@ -392,24 +393,28 @@ Public Class DataAnalysis
         Dim mah As Integer = pbx.Height, maw As Integer = pbx.Width
         Dim oB As Color, gpen As Color
         If bEnough = True Then gpen = Color.Blue : oB = Color.Black Else oB = Color.White : gpen = Color.Cyan
-        _g.DrawLine(New Pen(gpen), 0, 0, 0, mah)
-        _g.DrawLine(New Pen(gpen), 0, mah - 1, maw - 1, mah - 1)
+        Using tPen As New Pen(gpen)
+            _g.DrawLine(tPen, 0, 0, 0, mah)
+            _g.DrawLine(tPen, 0, mah - 1, maw - 1, mah - 1)
+        End Using
         ' With no data, only a zero line is drawn.
         If UBound(dt) = -1 Then
             ind = mah / 2
-            _g.DrawLine(New Pen(oB), 0, ind, maw - 1, ind)
+            Using tPen As New Pen(oB)
+                _g.DrawLine(tPen, 0, ind, maw - 1, ind)
+            End Using
             Call setPanelLabels({"0"}, New Single() {ind}, vLab, vPanel, pbx, 0)
             Exit Sub
         End If
 
         Dim lld As Single = maw - 5
         For tDGap = DGap To 2 Step -0.5
-            GN = Math.Floor(lld / DGap)
+            GN = Math.Floor(lld / tDGap)
             If GN > UBound(dt) + 1 Then Exit For
         Next
         If GN > UBound(dt) + 1 Then GN = UBound(dt) + 1
         ' One gridline per 50 pixels of height, kept between 2 and 5. A height of 200 gives 4.
-        Dim Tnum As Object = mah / 50
+        Dim Tnum As Object = mah \ 50
         If Tnum > 5 Then
             Tnum = 5
         ElseIf Tnum < 2 Then
@@ -454,7 +459,9 @@ Public Class DataAnalysis
         pbxLabTxts(UBound(pbxLabTxts)) = Format(0, "0")
         tum = Math.Abs(_Max - 0) * yGap + 20
         pbxLabLocs(UBound(pbxLabLocs)) = tum
-        _g.DrawLine(New Pen(oB), 0, tum, lc, tum)
+        Using tPen As New Pen(oB)
+            _g.DrawLine(tPen, 0, tum, lc, tum)
+        End Using
 
         setPanelLabels(pbxLabTxts, pbxLabLocs, vLab, vPanel, pbx, 0)
         ' Rescales to the rounded top label so the points line up with the gridlines rather than
