@@ -19,7 +19,7 @@ Public Class FVAClass
         ind += 1
     End Sub
     Public Function Length() As Object
-        Return ind + 1
+        Return ind
     End Function
     ''' <summary>
     ''' Row -1 returns Nothing; column -1 returns the whole row.
