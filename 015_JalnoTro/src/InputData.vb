@@ -77,17 +77,17 @@ Module InputData
                 Try
                     If IsNumeric(ct_r) Then
                         tfv(0) = rT2
-                        tfv(1) = FVArray(0)(1)
-                        tfv(2) = FVArray(0)(1)
-                        tfv(3) = FVArray(0)(1)
-                        tfv(4) = FVArray(0)(1)
+                        tfv(1) = FVArray(timeTcbCnt)(1)
+                        tfv(2) = FVArray(timeTcbCnt)(1)
+                        tfv(3) = FVArray(timeTcbCnt)(1)
+                        tfv(4) = FVArray(timeTcbCnt)(1)
                         tfv(5) = cvol ' vol
 
                         ' For 1-minute bars, tick bars and second bars seeded from 0, the time is
                         ' the full HHMMSS and slot 6 starts at 0. Multi-minute bars keep HHMM from
                         ' rT2.
                         If CInt(ct_r) = 1 OrElse tickMode OrElse sMlastSec = 0 Then
-                            tfv(0) = FVArray(0)(0)
+                            tfv(0) = FVArray(timeTcbCnt)(0)
                             tfv(6) = 0
                         End If
                         ' sMlastSec = 0 asks for the second-bar clock to be seeded from this first
@@ -541,7 +541,7 @@ Module InputData
         If IsNumeric(txDate) Then
             Return decDir & dT & "\" & tFind
         Else
-            Return decDir & txDate & "\" & tFind
+            Return decDir & "PS\" & txDate & "\" & tFind
         End If
     End Function
     ''' <summary>
