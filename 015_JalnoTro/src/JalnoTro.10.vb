@@ -91,6 +91,10 @@ Partial Public Class JalnoTro
                 sendLogStrToServer(logstr)
                 Return False
             Else
+                If sa Is Nothing Then
+                    showMsgBox("All days are done!")
+                    Return False
+                End If
                 TXdataDate = Split(sa(0), "~")(0)
             End If
         End If
@@ -392,7 +396,7 @@ Partial Public Class JalnoTro
     End Sub
 
     Private Sub setLabel(ByRef lab As Label, ByVal p As Single, ByVal po As Single, ByVal co As Single, ByRef tcBSE() As Color)
-        Dim base As Integer
+        Dim base As Single
         Dim pricepattern As Object
 
         If lab.Name = "daymidLabel" Then
@@ -403,8 +407,7 @@ Partial Public Class JalnoTro
 
         lab.Text = Format(p, pricepattern)
         If po <> 0 Then
-            ' base is an Integer, so the reference is rounded. For example, po 100.4 gives base
-            ' 100, so p 100.2 colors as up. A zero previous close falls back to the open.
+            ' A zero previous close falls back to the open.
             base = po
         Else
             base = co
@@ -507,7 +510,7 @@ Partial Public Class JalnoTro
                 Dim tval As Single
 
                 ' Side 0 fills once close is at or below the order price. On the first update it
-                ' fills at the open. Otherwise it fills at the order price, capped at close + 1,
+                ' fills at the open. Otherwise it fills at the order price, capped at close plus one tick,
                 ' less one tick. For example, with close 100, order 105 and tick 1, the fill is
                 ' 101 - 1 = 100.
                 If vArray(1) = 0 AndAlso vArray(3) >= daycloseval Then
@@ -517,7 +520,7 @@ Partial Public Class JalnoTro
                     Else
                         tval = vArray(3)
                         If tval > daycloseval Then
-                            tval = daycloseval + 1
+                            tval = daycloseval + minTickVal
                         End If
                     End If
                     tval -= minTickVal
@@ -530,7 +533,7 @@ Partial Public Class JalnoTro
                     Else
                         tval = vArray(3)
                         If tval < daycloseval Then
-                            tval = daycloseval - 1
+                            tval = daycloseval - minTickVal
                         End If
                     End If
                     tval += minTickVal
