@@ -19,6 +19,7 @@ Partial Public Class JalnoTro
         Else
             isEntering = 1
         End If
+        Try
         Dim tmpdarray() As Object, t2darray()() As Object
         Dim mainindStarti As Integer = tranDetail_M.tDtcbcnt + 1, mainindEndi As Integer = tcbCnt, refdtdstr As Integer = timeLabel.Text.Replace(":", ""), adatadP As Single = daycloseLabel.Text
         Dim dobreaki As Boolean
@@ -61,7 +62,9 @@ Partial Public Class JalnoTro
                 t2darray = New Object()() {New Object() {refdtdstr, dFVArray(i - 1)(1), dFVArray(i - 1)(2)}, New Object() {refdtdstr, adatadP, tmpdirect}}
             End If
         End If
-        isEntering = 0
+        Finally
+            isEntering = 0
+        End Try
     End Sub
 
     Public Sub addTranToTranStatus(ByRef tobj As Object(), ByRef ttp()() As Object)
@@ -301,7 +304,7 @@ nextFile:
                         End If
                     Else
                         If apdType = "週" Then tnt = 5
-                        If Not (.kcbaseInd < 0 OrElse tFVArealInd < .kcbaseInd) Then
+                        If Not (.kcbaseInd < 0 OrElse .tFVArealInd < .kcbaseInd) Then
                             .prevDayClose = .tFVArray(.kcbaseInd)(tnt)
                         End If
                     End If
