@@ -216,6 +216,9 @@ Partial Public Class JalnoTro
                     isPracticing = False
                     isLoading = False
                 End If
+            Else
+                stopProgressBar(2)
+                Call setKchartComp(True, 0, -1)
             End If
         ElseIf jobname = "TM8" Then
             Dim i As Integer
@@ -393,7 +396,7 @@ Partial Public Class JalnoTro
                     Application.DoEvents()
                     k += 1
                     If k > 100 Then
-                        bw.Dispose()
+                        tkchart(i).bw.Dispose()
                         Exit While
                     End If
                 End While
@@ -583,7 +586,7 @@ Partial Public Class JalnoTro
                     End If
                     ' Only the first record with flag "1" for this product, dated after bb1 and up
                     ' to bb2, is replayed. The sub exits after it.
-                    If Trim(bb4(0)) = "1" AndAlso CInt(bb3) = dTselectedInd AndAlso CInt(Trim(bb4(1))) > CInt(bb1) AndAlso CInt(Trim(bb4(1))) <= CInt(bb2) Then
+                    If Trim(bb4(0)) = "1" AndAlso CInt(bb3) = dTselectedInd AndAlso (bb1 = "" OrElse CInt(Trim(bb4(1))) > CInt(bb1)) AndAlso CInt(Trim(bb4(1))) <= CInt(bb2) Then
                         Dim y3 As String = Trim(bb4(1))
 
                         ' The second part of the first MonInfo entry must appear in DayInfo;
