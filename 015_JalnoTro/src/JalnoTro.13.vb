@@ -280,10 +280,10 @@ Partial Public Class JalnoTro
             countingDownThd = New Thread(AddressOf doShowAll)
             countingDownThd.IsBackground = True
             countingDownThd.Start()
-            ' This keeps pumping UI messages until doShowAll names its thread. It sets the name to
-            ' "ok" only after the whole replay succeeds; its error paths return without setting
-            ' it.
-            Do Until countingDownThd.Name <> ""
+            ' This keeps pumping UI messages until doShowAll names its thread or the thread ends.
+            ' It sets the name to "ok" only after the whole replay succeeds; its error paths
+            ' return without setting it.
+            Do Until countingDownThd.Name <> "" OrElse Not countingDownThd.IsAlive
                 Application.DoEvents()
             Loop
 
@@ -329,7 +329,7 @@ Partial Public Class JalnoTro
                             End If
                         Next
                         temp = i
-                        If temp < dFVArealInd Then
+                        If temp <= dFVArealInd Then
                             For i = temp To dFVArealInd
                                 dFVA2tFVA_mainform(i, "")
                             Next
