@@ -410,18 +410,18 @@ Partial Public Class JalnoTro
             lbl(li).Margin = New Padding(0)
         Next
 
-        ' CLng rounds before comparing: a close of 100.4 against a previous close of 100.2 is
-        ' compared as 100 and shows green.
+        ' Prices are compared with their decimals: a close of 100.4 against a previous close of
+        ' 100.2 shows red.
         For li = 1 To 7 Step 2
-            If CLng(str(li)) > lastdayClose Then
+            If CSng(str(li)) > lastdayClose Then
                 lbl(li).ForeColor = Color.Red
-            ElseIf CLng(str(li)) < lastdayClose Then
+            ElseIf CSng(str(li)) < lastdayClose Then
                 lbl(li).ForeColor = Color.Green
             End If
         Next
-        If CLng(str(7)) > lastdayClose Then
+        If CSng(str(7)) > lastdayClose Then
             lbl(13).ForeColor = Color.Red
-        ElseIf CLng(str(7)) < lastdayClose Then
+        ElseIf CSng(str(7)) < lastdayClose Then
             lbl(13).ForeColor = Color.Green
         End If
 
@@ -465,6 +465,8 @@ Partial Public Class JalnoTro
                 Else
                     lbl1 = CType(.Panel1.Controls("lbl" & li), Label)
                     lbl1.Text = lbl(li).Text.Trim
+                    lbl1.ResetForeColor()
+                    If lbl(li).ForeColor = Color.Red OrElse lbl(li).ForeColor = Color.Green Then lbl1.ForeColor = lbl(li).ForeColor
                 End If
                 lbl1.Font = New Font("新細明體", 10)
                 lbl1.TextAlign = ContentAlignment.MiddleLeft
@@ -544,16 +546,20 @@ Partial Public Class JalnoTro
                 .bPanel.Update()
             End With
 
-            doShowBoardQuery(rt.Lines(lineNumber).Replace("/", "").Trim())
-
+            Try
+                doShowBoardQuery(rt.Lines(lineNumber).Replace("/", "").Trim())
+            Catch ex As Exception
+                sendLogStrToServer(ex.ToString, False, False)
+            Finally
 #Disable Warning
-            pgp.stopProgressBar()
+                pgp.stopProgressBar()
 #Enable Warning
-            pgp.Visible = False
-            boardTypeQuery.bPanel.Controls.Remove(pgp)    '很重要
-            ' With the panel parked outside bPanel, the lookup at the top finds it only while a
-            ' load is running.
-            PanelChart.Controls.Add(pgp)
+                pgp.Visible = False
+                boardTypeQuery.bPanel.Controls.Remove(pgp)    '很重要
+                ' With the panel parked outside bPanel, the lookup at the top finds it only while a
+                ' load is running.
+                PanelChart.Controls.Add(pgp)
+            End Try
         End With
     End Sub
 
