@@ -88,7 +88,7 @@ Partial Public Class JalnoTro
 
                         ' When no range holds the date, the loop ends with midd one past UBound,
                         ' which equals Length: 12 ranges give midd = 12.
-                        If midd = .Length Then GoTo exit_sub
+                        If midd = .Length Then isBTQuery = False : GoTo exit_sub
                         ' Lists the start day of the range that holds the chosen date.
                         tds = Split(ss(0), "~")(0).Trim
                     End With
@@ -183,7 +183,9 @@ exit_sub:
             End If
             .pbx2mcstr = matchStrs
 
-            .bcp._g.DrawLine(New Pen(Color.Blue), e.X, .PictureBox2.Height, e.X, 0)
+            Using bluePen As New Pen(Color.Blue)
+                .bcp._g.DrawLine(bluePen, e.X, .PictureBox2.Height, e.X, 0)
+            End Using
             .PictureBox2.Refresh()
 
             ' A ScrollBar Value must stay within Minimum and Maximum, so the offset of ind bars at
