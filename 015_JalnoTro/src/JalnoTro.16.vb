@@ -274,6 +274,7 @@ Partial Public Class JalnoTro
                             tmpr = tmpr + pskc.curDataItemSize(maxI)
                             maxI = maxI + 1
                         End While
+                        ind = pattern_search.startind
                         Exit For
                     End If
                 Next
@@ -351,7 +352,7 @@ Partial Public Class JalnoTro
             chkNsetLatestDataDay(td1)
             ' Nothing moves once the end date is at or past the latest data day.
             If dd >= td1 Then Exit Sub
-            ds = getDateByOffset(dd, 0)
+            ds = getDateByOffset(dd, -1)
             tdate1 = ""
             tdate = ""
             chkNsetLatestDataDay(tdate)
