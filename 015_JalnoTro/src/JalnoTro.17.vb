@@ -169,9 +169,12 @@ Partial Public Class JalnoTro
         ' Comparing the strings works only while both hold the same number of digits.
         Do Until tday > dend_d
             If CInt(tday) > CInt(DayInfo(0)(0)(0)) Then Exit Do
-            pattern_search.pb.Controls("label").Text = "傳送 " & tday & " 資料中，請稍候..."
-            pattern_search.pb.Controls("label").Location = New Point(pattern_search.pb.Width / 2 - pattern_search.pb.Controls("label").Width / 2, pattern_search.pb.Controls("label").Location.Y)
-            pattern_search.pb.Update()
+            Dim lblMsg As String = "傳送 " & tday & " 資料中，請稍候..."
+            pattern_search.pb.Invoke(New MethodInvoker(Sub()
+                                                           pattern_search.pb.Controls("label").Text = lblMsg
+                                                           pattern_search.pb.Controls("label").Location = New Point(pattern_search.pb.Width / 2 - pattern_search.pb.Controls("label").Width / 2, pattern_search.pb.Controls("label").Location.Y)
+                                                           pattern_search.pb.Update()
+                                                       End Sub))
             dataFile2 = getFileByDate2(pattern_search.pstcpc, ind2dT(dti), CInt(tday), ct, False)
             If dataFile2 Is Nothing Then Exit Do
 
@@ -237,7 +240,7 @@ Partial Public Class JalnoTro
         Dim dfs() As String, curMaxDNo As String, tokD As String
 
         Try
-            If userData(0) = "" OrElse decDir Is Nothing Then sendLogStrToServer("Err@getPS_Files: not login yet?", False, False) : Exit Sub
+            If userData(0) = "" OrElse decDir Is Nothing Then sendLogStrToServer("Err@getPS_Files: not login yet?", False, False) : Thread.CurrentThread.Name = "Err@getPS_Files: not login yet?" : Exit Sub
             checkDayInfoExist(pattern_search.dti, tcpc1)
 
             dti = pattern_search.dti
@@ -299,10 +302,10 @@ Partial Public Class JalnoTro
                             For i = ind To pskc.tFVArealInd
                                 If pskc.tFVArray(i)(0) = Split(dfs(k), "@")(1) Then Exit For
                             Next
+                            p2 = i
                         Else
                             p2 = ind
                         End If
-                        p2 = i
                     End If
                     If k = 0 Then
                         pattern_search.startind = p2
