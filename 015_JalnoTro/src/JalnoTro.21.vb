@@ -433,7 +433,7 @@ exitForLoop:
                     End If
                     thdsToday(tind).Start()
                 Else
-                    If thdsToday(tind).ThreadState <> Threading.ThreadState.Running Then thdsToday(tind).Resume()
+                    If (thdsToday(tind).ThreadState And (Threading.ThreadState.Suspended Or Threading.ThreadState.SuspendRequested)) <> 0 Then thdsToday(tind).Resume()
                     '**************** NOTE!!!!!!!!!!!: 當有 call resume 後, 須有在 触发到 thead triggerfor 的 sub routine UpdateTXTWByTM8() 或有 DoEvents 后才能加入到 background thread queue.
                 End If
                 Exit Do
@@ -505,9 +505,9 @@ exitForLoop:
                         Exit Do
                     End If
                 Loop
-                ' The state must be exactly Background plus Suspended; a suspended thread has to
+                ' Any state carrying the Suspended flag counts; a suspended thread has to
                 ' be resumed before Abort, as the inner comment says.
-                If thdsToday(tind).ThreadState = (Threading.ThreadState.Background Or Threading.ThreadState.Suspended) Then
+                If (thdsToday(tind).ThreadState And (Threading.ThreadState.Suspended Or Threading.ThreadState.SuspendRequested)) <> 0 Then
                     '*** must be resumed before abort
                     thdsToday(tind).Resume()
 
