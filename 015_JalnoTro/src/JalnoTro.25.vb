@@ -217,7 +217,7 @@ Partial Public Class JalnoTro
             ' array.
             dFVA = {}
             If My.Computer.FileSystem.FileExists(realf2) Then
-                Dim objReader As StreamReader = New StreamReader(outdn & tf, System.Text.Encoding.[Default])
+                Using objReader As StreamReader = New StreamReader(outdn & tf, System.Text.Encoding.[Default])
                 ReDim dFVA(2047)
                 Dim Arr() As String, s As String, id As Integer, num As Single, time As Integer, mth As Integer = -1, uboundC As Integer = 2048
                 i = 0
@@ -227,7 +227,7 @@ Partial Public Class JalnoTro
                         Dim cyi As Integer = 0
 #Disable Warning BC42016
                         ' A line with no digit runs past its end and throws. That ends parsing,
-                        ' and the index counter is left unset.
+                        ' and the array and index counter are reset.
                         Do While Not IsNumeric(s(cyi))
                             cyi += 1
                         Loop
@@ -244,7 +244,7 @@ Partial Public Class JalnoTro
                         Dim oldClock2 As Integer = time
                         If mth > -1 Then
                             ' A line equal to the last stored record is skipped.
-                            If CObj(id) = CObj(dFVA(mth)(0)) AndAlso CObj(num) = CObj(dFVA(mth)(1)) AndAlso CObj(time) = CObj(dFVA(mth)(2)) Then
+                            If CObj(id) = CObj(dFVA(mth)(0)) AndAlso CObj(num) = CObj(dFVA(mth)(1)) AndAlso time = oldClock Then
                                 GoTo nextLp1
                             End If
                             ' Times after the first record are stored as the difference from the
@@ -266,23 +266,32 @@ Partial Public Class JalnoTro
 nextLp1:
                 End While
                 ' mth is the last filled index, or -1 when nothing was kept. Which counter
-                ' receives it depends on the chart's own dTind, not on the dTind argument.
+                ' receives it depends on the chart's own dTind and on the dTind argument.
                 If kc Is Nothing Then
                     dFVArealInd = mth
                 Else
-                    If kc.dTind = 2 Then
+                    If kc.dTind = 2 AndAlso dTind = 1 Then
                         kc.dFVA2realInd = mth
                     Else
                         kc.dFVArealInd = mth
                     End If
                 End If
                 objReader.Close()
+                End Using
             Else
                 errc = 998
             End If
         Catch ex As Exception
             Dim tmpstr As String = ex.ToString & "=>tm8loaddataBydTind2:dti:" & dTind & ",dFVA.lens:" & dFVA.Length
             sendLogStrToServer(tmpstr, False, False)
+            dFVA = {}
+            If kc Is Nothing Then
+                dFVArealInd = -1
+            ElseIf kc.dTind = 2 AndAlso dTind = 1 Then
+                kc.dFVA2realInd = -1
+            Else
+                kc.dFVArealInd = -1
+            End If
         End Try
 
         ' Every step above catches and logs its own errors, so the working directory is always
