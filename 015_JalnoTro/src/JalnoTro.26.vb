@@ -76,7 +76,7 @@ Partial Public Class JalnoTro
                     Array.ConstrainedCopy(subArray, 0, dataArray(newRow), 0, subArray.Length)
                 Else ' value match
                     shouldExit = True
-                    ltForm.fTDelOneEntry(mode, value, numCon)
+                    If ltForm IsNot Nothing AndAlso Not ltForm.IsDisposed Then ltForm.fTDelOneEntry(mode, value, numCon)
                     If ((Not isPracticing) AndAlso (Not ltForm Is Nothing)) AndAlso (Not ltForm.IsDisposed) Then updateFastForm(False)
                 End If
             Next
