@@ -26,6 +26,21 @@ Partial Public Class JalnoTro
 
             Dim ltcm = .CM1.Items
             If rchk.Checked Then
+                ' Trailing stop needs a positive distance and a positive contract count
+                ' before the mode changes.
+                If rchk.Name = "移動停損ToolStripMenuItem" Then
+                    If Not (IsNumeric(.tstbValue) AndAlso .tstbValue > 0) Then
+                        rchk.Checked = False
+                        showMsgBox("移動停損點數需為大於 0 的整數", MsgBoxStyle.OkOnly, Nothing)
+                        Exit Sub
+                    End If
+
+                    If Not (IsNumeric(.tstbValue2) AndAlso .tstbValue2 > 0) Then
+                        rchk.Checked = False
+                        showMsgBox("移動停損口數需為大於 0 的整數", MsgBoxStyle.OkOnly, Nothing)
+                        Exit Sub
+                    End If
+                End If
                 For i = 0 To ltcm.Count - 1
                     If ltcm.Item(i).Name <> rchk.Name Then
                         DirectCast(ltcm.Item(i), ToolStripMenuItem).Checked = False
@@ -48,17 +63,6 @@ Partial Public Class JalnoTro
                         .dgv(6, 0).Value = tstring
                         .touchMode = tranMode.pureTouch
                     Case "移動停損ToolStripMenuItem"
-                        ' Trailing stop needs a positive distance and a positive contract count
-                        ' before the mode changes.
-                        If Not (IsNumeric(.tstbValue) AndAlso .tstbValue > 0) Then
-                            showMsgBox("移動停損點數需為大於 0 的整數", MsgBoxStyle.OkOnly, Nothing)
-                            Exit Sub
-                        End If
-
-                        If Not (IsNumeric(.tstbValue2) AndAlso .tstbValue2 > 0) Then
-                            showMsgBox("移動停損口數需為大於 0 的整數", MsgBoxStyle.OkOnly, Nothing)
-                            Exit Sub
-                        End If
                         tstring = "移停"
                         .dgv(0, 0).Value = tstring
                         .dgv(6, 0).Value = tstring
@@ -144,7 +148,7 @@ Partial Public Class JalnoTro
                 Exit For
             End If
         Next
-        tkchart(j).doPbxMouseEnter()
+        If j <= UBound(tkchart) Then tkchart(j).doPbxMouseEnter()
     End Sub
 
     ''' <summary>
@@ -187,20 +191,20 @@ Partial Public Class JalnoTro
 
     ''' <summary>
     ''' A positive position is closed by selling tCont and a negative one by buying -tCont. A flat
-    ''' position of 0 takes the buy branch with zero contracts.
+    ''' position of 0 sends nothing.
     ''' </summary>
     Public Sub doAllEvenTran()
         Dim tCont = tranRelatedDLL.TranStatus.tGA.contractCnt
         If ltForm IsNot Nothing AndAlso Not ltForm.IsDisposed Then
             If tCont > 0 Then
                 market_tran(1, tCont)
-            Else
+            ElseIf tCont < 0 Then
                 market_tran(0, -tCont)
             End If
         Else
             If tCont > 0 Then
                 doEvenTran(0, tCont)
-            Else
+            ElseIf tCont < 0 Then
                 doEvenTran(1, -tCont)
             End If
         End If
@@ -398,8 +402,8 @@ Partial Public Class JalnoTro
                             End If
                         End If
                     Else
-                        getmutexOrWait(fTmutex)
                         Dim tmpPrice As Single = .Item(BcolumnI, curRI).Value
+                        getmutexOrWait(fTmutex)
                         ' In trailing-stop mode, columns 0 and 6 cannot be filled by clicks. Only
                         ' the follow-up stop from market_tran fills them.
                         If Not (touchMode AndAlso (curCI = 0 OrElse curCI = 6)) Then
@@ -447,8 +451,8 @@ Partial Public Class JalnoTro
                     ' then removes the matching line in the status window.
                     Dim tValue = .Item(curCI, curRI).Value
                     If IsNumeric(tValue) Then
-                        getmutexOrWait(fTmutex)
                         tmpPrice = CSng(.Item(BcolumnI, curRI).Value)
+                        getmutexOrWait(fTmutex)
                         tmpNumCont = CInt(tValue)
                         If curCI <= 1 Then
                             If fastTran.buyHash(curCI).Item(tmpPrice) IsNot Nothing Then
@@ -518,7 +522,7 @@ Partial Public Class JalnoTro
             timestr = getDateStrWSlashByNumStr(TXdataDate) & "@" & timestr
         End If
         Dim tmparray() As Object = {dTselectedInd, mode, timestr, tPrice, numCont, 0, 0}
-        addTranToTranStatus(tmparray, tStatus.tArray)
+        inittStatus() : addTranToTranStatus(tmparray, tStatus.tArray)
         ' The ladder is not redrawn during practice. The status grid is refilled either way.
         If Me.isPracticing = False AndAlso (ltForm IsNot Nothing AndAlso Not ltForm.IsDisposed) Then
             updateFastForm(False)
