@@ -46,6 +46,7 @@ Partial Public Class JalnoTro
             End With
         Catch ex As Exception
         End Try
+        dts.Dispose()
     End Sub
 
 
