@@ -264,11 +264,12 @@ Partial Public Class JalnoTro
         'http://www.taifex.com.tw/chinese/4/4_2.htm
         Dim ary() As String
         Dim cs, fs, bd As String
+        Dim wb As WebBrowser = Nothing
         Try
             cs = If(System.Configuration.ConfigurationManager.AppSettings("closingDaysUrl"), "www.taifex.com.tw/chinese/4/4_2.htm")
             fs = LCase("background:#00ccff")
 
-            Dim wb As WebBrowser = New WebBrowser
+            wb = New WebBrowser
             wb.ScriptErrorsSuppressed = True
             wb.Navigate(cs)
             Dim i As Integer
@@ -355,6 +356,7 @@ Partial Public Class JalnoTro
                 sendLogStrToServer("no data for future closing days?", False, False)
             End If
         Catch ex As Exception
+            If wb IsNot Nothing Then wb.Dispose()
         End Try
     End Sub
 
@@ -411,13 +413,13 @@ Partial Public Class JalnoTro
                                 ' Named before the click, so abortNotifyThd leaves this thread
                                 ' alone if the logout reaches it.
                                 Thread.CurrentThread.Name = "waitDone"
-                                Me.Button21.PerformClick()
+                                Me.Invoke(New MethodInvoker(AddressOf Me.Button21.PerformClick))
                                 Exit Sub
                             ElseIf rStr = "logout" Then
                                 w1 = "帳號：" & userData(0) & " 閒置過久，本次使用將自動登出。"
                                 showMsgBox(w1, MsgBoxStyle.OkOnly, Nothing)
                                 Thread.CurrentThread.Name = "waitDone"
-                                Me.Button21.PerformClick()
+                                Me.Invoke(New MethodInvoker(AddressOf Me.Button21.PerformClick))
                                 Exit Sub
                             Else
                                 handleMsgFromServerThd = New Thread(AddressOf Me.handleMsgFromServer)
@@ -448,8 +450,8 @@ Partial Public Class JalnoTro
                                                         If tkchart(j).dTind = 1 OrElse tkchart(j).dTind = 2 Then
                                                             If IsNothing(thdsToday(1)) Then
                                                                 startThdForToday(1)
-                                                            ElseIf thdsToday(1).IsAlive Then
-                                                            ElseIf thdsToday(1).ThreadState = Threading.ThreadState.Suspended Then
+                                                            ElseIf thdsToday(1).IsAlive AndAlso (thdsToday(1).ThreadState And Threading.ThreadState.Suspended) = 0 Then
+                                                            ElseIf (thdsToday(1).ThreadState And Threading.ThreadState.Suspended) <> 0 Then
                                                                 thdsToday(1).Resume()
                                                             ElseIf thdsToday(1).ThreadState = Threading.ThreadState.Unstarted Then
                                                                 thdsToday(1).Start()
