@@ -51,7 +51,7 @@ Partial Public Class JalnoTro
                 If Not tFVA Is Nothing Then
                     FillData4(lastInd, tfvarind, taFVAray, tFVA, i, kc.chartType, dTind, kc.txdatestr, CBool(tickMode), globalVars.kcLayout(kc.kcInd).sMlastSec, "")
                 Else
-                    FillData4(lastInd, kc.tFVArealInd, taFVAray, kc.tFVArray, i, kc.chartType, dTind, CStr(tickMode), globalVars.kcLayout(kcind).sMlastSec <> 0, kc.txdatestr, "")
+                    FillData4(lastInd, kc.tFVArealInd, taFVAray, kc.tFVArray, i, kc.chartType, dTind, kc.txdatestr, CBool(tickMode), globalVars.kcLayout(kc.kcInd).sMlastSec, "")
                 End If
 
                 If Not tdayinfo Is Nothing Then
@@ -77,24 +77,20 @@ Partial Public Class JalnoTro
 
             Loop
 
-            If Not tdayinfo Is Nothing Then
-                FLLog(getCurInfo() & ": " & CStr(tdayinfo(4)) & "," & CStr(tdayinfo(5)))
-            End If
-
-
             ' Only charts with dTind 2 get a second pass, which fills dFVArray2 as chart type "1".
             If kc.dTind = 2 Then
                 taFVAray = kc.dFVArray2
                 i = 0
                 lastInd = kc.dFVA2realInd
                 Do While i <= lastInd
-                    FillData4(lastInd, kc.tFVA2realInd, taFVAray, kc.tFVArray2, i, "1", 1, kc.txdatestr, CBool(tickMode), globalVars.kcLayout(kcind).sMlastSec, "")
+                    FillData4(lastInd, kc.tFVA2realInd, taFVAray, kc.tFVArray2, i, "1", 1, kc.txdatestr, CBool(tickMode), globalVars.kcLayout(kc.kcInd).sMlastSec, "")
                     i += 1
                 Loop
             End If
             If Not tdayinfo Is Nothing Then
                 tdayinfo(5) = tdayinfo(3) - tdayinfo(0)
                 tdayinfo(6) = tdayinfo(1) - tdayinfo(2)
+                FLLog(getCurInfo() & ": " & CStr(tdayinfo(4)) & "," & CStr(tdayinfo(5)))
             End If
 
         Catch ex As Exception
@@ -288,6 +284,8 @@ Partial Public Class JalnoTro
             checkNAddOrModifyHash(panel1ButtonTexts, Button21.Name, "登入")
 
         Catch ex As Exception
+            Dim str As String = ex.ToString()
+            sendLogStrToServer(str, False, False)
 
         End Try
 
@@ -295,7 +293,7 @@ Partial Public Class JalnoTro
 
     Private Sub setFontGlobalVariable(ByVal attName As String, ByRef attobj() As Object)
         ' attobj holds name, size, style, unit, charset and vertical flag, in that order.
-        Dim newfont As New Font(CStr(attobj(0)), CInt(attobj(1)), CType(attobj(2), FontStyle), CType(attobj(3), GraphicsUnit), CByte(attobj(4)), CBool(attobj(5)))
+        Dim newfont As New Font(CStr(attobj(0)), CSng(attobj(1)), CType(attobj(2), FontStyle), CType(attobj(3), GraphicsUnit), CByte(attobj(4)), CBool(attobj(5)))
         Dim tind As Integer
 
         If InStr(attName, "tpanelfont") Then
