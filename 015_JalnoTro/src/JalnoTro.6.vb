@@ -491,6 +491,7 @@ Partial Public Class JalnoTro
             ' A failed conversion ends the restore here. Fields already assigned keep their new
             ' values, and the rest keep their previous ones.
             globalVars.practiceMode = globalVars.practiceMode
+            globalVarsNFuncs.sendLogStrToServer("Err@setattribute2: " & ex.Message, False, False)
         End Try
 
     End Sub
