@@ -174,6 +174,7 @@ Partial Public Class JalnoTro
 
         If My.Computer.FileSystem.FileExists(EncFileName) Then
             b = Unzip2(EncFileName, "", "", "")
+            If b Is Nothing Then Exit Sub
             dstr = System.Text.Encoding.GetEncoding("Big5").GetString(b)
         ElseIf My.Computer.FileSystem.FileExists(zipFileName) Then
             dstr = My.Computer.FileSystem.ReadAllText(zipFileName, System.Text.Encoding.GetEncoding("Big5"))
