@@ -119,7 +119,7 @@ Partial Public Class KChart : Implements IDisposable
             SaveFileDialog1.Filter = "Image Files|*.jpg;"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
                 file = SaveFileDialog1.FileName
-                Dim bmp As New Bitmap(basePanel.Width, basePanel.Height)
+                Using bmp As New Bitmap(basePanel.Width, basePanel.Height)
                 Using gImage As Graphics = Graphics.FromImage(bmp)
                     ' This copies screen pixels, not the control's own drawing, so the panel must
                     ' be visible and on top. Whatever overlaps it on screen ends up in the file.
@@ -129,6 +129,7 @@ Partial Public Class KChart : Implements IDisposable
 
                 ' The image is always written as JPEG, whatever extension the chosen name carries.
                 bmp.Save(file, System.Drawing.Imaging.ImageFormat.Jpeg)
+                End Using
             End If
         Catch ex As Exception
             Dim strs As String = "saveFileDialog1: " & ex.ToString
@@ -542,6 +543,10 @@ Partial Public Class KChart : Implements IDisposable
 
             Else
                 Dim i As Integer
+                For j As Integer = 0 To tcm.Items.Count - 1
+                    Dim tsmi As ToolStripMenuItem = tcm.Items(j)
+                    tsmi.Checked = False
+                Next
                 ' The last menu item is excluded from the text match. If nothing matches, i ends
                 ' at Count - 1, and item 6 is checked with the button text placed in its first
                 ' sub-item.
