@@ -126,6 +126,7 @@ Partial Public Class KChart
                             startScrollValue = hScroll.Value
                             checkScrollValue = hScroll.Value
                             RemoveHandler ttimer2.Tick, AddressOf showprogressbar_tick
+                            RemoveHandler ttimer2.Tick, AddressOf ttimer2_Tick
                             AddHandler ttimer2.Tick, AddressOf ttimer2_Tick
                             ttimer2.Start()
                             ' Blocks further scroll events until checkScrollDone runs.
@@ -140,6 +141,7 @@ Partial Public Class KChart
                         scrollToMax = False
                         ttimer2.Interval = 200
                         RemoveHandler ttimer2.Tick, AddressOf showprogressbar_tick
+                        RemoveHandler ttimer2.Tick, AddressOf ttimer2_Tick
                         AddHandler ttimer2.Tick, AddressOf ttimer2_Tick
                         startScrollValue = hScroll.Value
                         checkScrollValue = hScroll.Value
@@ -444,7 +446,7 @@ Partial Public Class KChart
                 Return i + 1
             End If
         Next
-        Return tLab.Length
+        Return 0
     End Function
     ''' <summary>
     ''' Returns 1 when ind is past the last label, 2 when a date label would overlap its neighbour,
@@ -617,8 +619,9 @@ Partial Public Class KChart
             Application.DoEvents()
         Loop
         forceDraw = 1
-        DrawAll(False)
         System.Threading.Interlocked.Decrement(isUseFillData)
+        DrawAll(False)
+        System.Threading.Interlocked.Increment(isUseFillData)
 
     End Sub
 
