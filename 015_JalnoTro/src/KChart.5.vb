@@ -237,6 +237,7 @@ Partial Public Class KChart
             AddHandler nb2.Click, AddressOf nbClick2
             AddHandler nform.FormClosed, AddressOf nfFormClosed
             Console.WriteLine(nform.ShowDialog)
+            nform.Dispose()
         Catch ex As Exception
             sendLogStrToServer(ex.ToString)
         End Try
