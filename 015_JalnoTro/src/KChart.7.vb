@@ -240,7 +240,7 @@ Partial Public Class KChart
             If (paraTLP(0) IsNot Nothing) Then paraTLP(0).Dispose()
             If (paraTLP(1) IsNot Nothing) Then paraTLP(1).Dispose()
             ttimer2.Dispose()
-            tooltip1.Dispose()
+            If (tooltip1 IsNot Nothing) Then tooltip1.Dispose()
         End If
         ' It is set after the block, so a second call does nothing.
         Me.disposedValue = True
@@ -331,6 +331,7 @@ Partial Public Class KChart
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
         ' ComboBox items are added in the same order as notes, so SelectedIndex is used directly
         ' as the notes index.
+        If ComboBox1.SelectedIndex < 0 Then Return
         Dim note As Note = notes(ComboBox1.SelectedIndex)
         doMouseDoubleClick("mouseDoubleClickN")
         ' This waits for the background worker while still pumping messages, so the redraw below
