@@ -165,8 +165,8 @@ Partial Public Module KChart_funcs
                 End If
             Catch ex As Exception
                 sendLogStrToServer(ex.ToString & "=>kcind:" & .kcInd & ",kcLayout.lens:" & kcLayout.Length & ",mode:" & mode &
-                    ",avgLData.len:" & tempavgLData.Length & ",i:" & j & ",fi:" & .curFromInd & ",ti:" & .curToInd &
-                    ",dt3(m).len:" & tempavgLData(i).Length, False, False)
+                    ",avgLData.len:" & If(tempavgLData Is Nothing, -1, tempavgLData.Length) & ",i:" & j & ",fi:" & .curFromInd & ",ti:" & .curToInd &
+                    ",dt3(m).len:" & If(tempavgLData IsNot Nothing AndAlso i <= UBound(tempavgLData) AndAlso tempavgLData(i) IsNot Nothing, tempavgLData(i).Length, -1), False, False)
             End Try
         End With
     End Sub
@@ -182,13 +182,15 @@ Partial Public Module KChart_funcs
             If pind = 0 Then
                 epos = InStr(spos, str, "|") + 1
             Else
-                ' For any later field the loop always leaves spos equal to epos, so only the first
-                ' character of that field is returned. "a|bc|d" with pind 1 gives "b".
-                For i As Integer = 0 To pind - 1
+                ' For any later field the loop leaves spos at the start of that field and epos
+                ' just past its closing "|", or past the end of the string for the last field.
+                ' "a|bc|d" with pind 1 gives "bc".
+                For i As Integer = 0 To pind
                     epos = InStr(spos, str, "|") + 1
                     If i = pind Then Exit For
                     spos = epos
                 Next
+                If epos = 1 Then epos = Len(str) + 2
             End If
             If spos = epos Then
                 substr = Mid(str, spos, 1)
@@ -350,6 +352,9 @@ Partial Public Module KChart_funcs
             ElseIf movingYDist < -CDbl(dropBox.Height) / frameMargin Then
                 dstX = dropTLP.Location.X
                 dstY = 1
+            Else
+                dstX = dropTLP.Location.X
+                dstY = dropTLP.Location.Y
             End If
         End If
         dropTLP.Location = New Point(dstX, dstY)
