@@ -266,7 +266,7 @@ Partial Public Class KChart
 
             Me.inikvInfoLabel()
             ' The ratios are taken from the finished layout.
-            hratioK = Me.scKV.SplitterDistance / Me.scKV.Parent.Height
+            If Me.scKV.Parent.Height > 0 Then hratioK = Me.scKV.SplitterDistance / Me.scKV.Parent.Height
 
             wratiolabelPanel = Me.labelPanel(0).Width / Me.pbx(0).Parent.Width
             wratioinfopanel = Me.infoPanel(0).Width / Me.infoPanel(0).Parent.Width
@@ -385,9 +385,9 @@ Partial Public Class KChart
             tempin = prevdtInd
 
             ' Waits until no draw or load is running and the fill counter is zero, then claims the
-            ' counter; the claim holds only when Interlocked.Increment returns 1. DoEvents keeps
+            ' counter; the claim holds only when Interlocked.CompareExchange finds 0 and sets 1. DoEvents keeps
             ' messages pumping so the running draw or load can finish.
-            Do While Me.isDrawing OrElse Me.isLoading OrElse Me.isUseFillData > 0 OrElse 1 <> Interlocked.Increment(Me.isUseFillData)
+            Do While Me.isDrawing OrElse Me.isLoading OrElse Me.isUseFillData > 0 OrElse 0 <> Interlocked.CompareExchange(Me.isUseFillData, 1, 0)
                 Application.DoEvents()
             Loop
             Me.isLoading = True
