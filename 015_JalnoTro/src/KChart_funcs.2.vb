@@ -56,6 +56,7 @@ Partial Public Module KChart_funcs
             ' passes 72 to getPosInfo.
             ox = getXPosFromValue(kc, pbxind, myPos(0).xind)
             oy = getYPosFromValue(kc, pbxind, myPos(0).yvalue)
+            ox2 = ox : oy2 = oy
             myPos(0) = getPosInfo(kc, pbxind, xdelta + ox, ydelta + oy)
             ' Only the first two anchors are moved; one-anchor objects skip this.
             If myPos.Length > 1 Then
@@ -133,7 +134,7 @@ Partial Public Module KChart_funcs
                         Dim lnRatio = 1 - dataRatioOfDiffMode : Dim Uline = lnRatio
                         max = KC.MBoard(0)._DiflbMax '這時間顯示的實際線條最高點
                         min = KC.MBoard(0)._DifMin
-                        myY = KC.labelPanel(0).Height - gap - ((KC.labelPanel(0).Height - gap - line2P - gap + min) * yval) / (max - min)
+                        myY = KC.labelPanel(0).Height - gap - ((KC.labelPanel(0).Height - gap - line2P - gap) * (yval - min)) / (max - min)
                     Else
                         myY = line2P + gap - line2P * (yval - min) / (max - min)
                     End If
@@ -267,6 +268,9 @@ Partial Public Module KChart_funcs
             If myItem Is Nothing Then
                 myItem = New ToolStripItemCollection(subMenu, Nothing)
             Else
+                For Each oldItem As ToolStripItem In myItem
+                    If TypeOf oldItem Is ToolStripDropDownButton Then CType(oldItem, ToolStripDropDownButton).DropDown.Dispose()
+                Next
                 myItem.Clear()
             End If
 
@@ -361,6 +365,7 @@ Partial Public Module KChart_funcs
         If index > kc.tFVArealInd Then
             index = kc.tFVArealInd
         End If
+        If index = -1 Then Exit Sub
 
         If IsNumeric(kc.chartType) Then
             dateHM = getHM(kc.tFVArray(index)(0)) 'keep HMS
@@ -392,6 +397,7 @@ Partial Public Module KChart_funcs
         If index > kc.tFVArealInd Then
             index = kc.tFVArealInd
         End If
+        If index = -1 Then Exit Sub
         If IsNumeric(kc.chartType) Then
             dateHM = getHM(kc.tFVArray(index)(0)) 'keep HMS
         End If
@@ -570,11 +576,11 @@ Partial Public Module KChart_funcs
                 kcLayout(kcInd).IndicatorInd(dropInd) = indicInd.undefined : kcLayout(kcInd).IndiPara(dropInd) = Nothing
             End If
             ' Indicator labels are reset only for menus whose names start with "pbx".
-            If ss = "pbx" Then tkchart(kcInd - 1).resetAllindiclbl(Val(myCm.Name(3)))
-            applyToKchart(kcLayout(kcInd), kcInd - 1, tkchart(kcInd - 1), 1)
+            If ss = "pbx" AndAlso kcInd > 0 Then tkchart(kcInd - 1).resetAllindiclbl(Val(myCm.Name(3)))
+            If kcInd > 0 Then applyToKchart(kcLayout(kcInd), kcInd - 1, tkchart(kcInd - 1), 1)
         End If
 
-        If mainForm.Timer2.Enabled = False OrElse typeMode <> trendType.today OrElse kcInd = 0 Then tkchart(kcInd - 1).DrawAll(False, Nothing)
+        If kcInd > 0 AndAlso (mainForm.Timer2.Enabled = False OrElse typeMode <> trendType.today OrElse kcInd = 0) Then tkchart(kcInd - 1).DrawAll(False, Nothing)
     End Sub
 #End Region
 
