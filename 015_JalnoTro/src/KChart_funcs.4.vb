@@ -50,8 +50,8 @@ Partial Public Module KChart_funcs
                 pTLP2.Visible = False
             End If
             Dim wid As Integer = 100, hei As Integer = 20, lblIn As Integer
-            ' Slot lblIn is also the column index in the nested panel. Each column style is
-            ' appended in slot order, so the count must equal lblIn when a slot adds one.
+            ' Slot lblIn is also the column index in the nested panel. A slot hidden earlier
+            ' already has its column style (width 0), which is widened instead of adding one.
             For lblIn = 0 To 7
                 para = Split(pstr(lblIn), "|")
                 ' Field 2 of the "|" settings string is 0 for a shown line. Field 3 must convert
@@ -88,7 +88,11 @@ Partial Public Module KChart_funcs
                             label.Height = hei
                             label.AutoSize = False
                             pTLP.Controls.Add(label)
-                            pTLP.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, CSng(label.Width)))
+                            If pTLP.ColumnStyles.Count > lblIn Then
+                                pTLP.ColumnStyles(lblIn).Width = wid
+                            Else
+                                pTLP.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, CSng(label.Width)))
+                            End If
                             If pTLP.RowStyles.Count = 0 Then
                                 pTLP.RowStyles.Add(New RowStyle(SizeType.Absolute, CSng(label.Height)))
                             End If
@@ -318,7 +322,7 @@ Partial Public Module KChart_funcs
                 setIndicLblNshow(kc, New Integer(4) {2, 5, 7, 9, 11}, pObj, withinKCnt, psingle, 0, plinc)
             End If
         Catch ex As Exception
-            Dim toStr As String = "updateKinfoLabelForTB:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & CStr(pObj.Length)
+            Dim toStr As String = "updateKinfoLabelForTB:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & If(pObj Is Nothing, -1, pObj.Length)
             If psingle IsNot Nothing Then toStr &= ",psingle.lens=" & CStr(psingle.Length) & ",tkind=" & CStr(tkind) Else toStr &= ",psingle is nothing"
             sendLogStrToServer(toStr, False, False)
         End Try
@@ -358,7 +362,7 @@ Partial Public Module KChart_funcs
 
             End If
         Catch ex As Exception
-            Dim toStr As String = "updateKinfoLabelForBB:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & CStr(pObj.Length)
+            Dim toStr As String = "updateKinfoLabelForBB:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & If(pObj Is Nothing, -1, pObj.Length)
             If psingle IsNot Nothing Then toStr &= ",psingle.lens=" & CStr(psingle.Length) & ",tkind=" & CStr(tkind) Else toStr &= ",psingle is nothing"
             sendLogStrToServer(toStr, False, False)
         End Try
@@ -394,7 +398,7 @@ Partial Public Module KChart_funcs
                 End If
             End With
         Catch ex As Exception
-            Dim toStr As String = "updateKinfoLabelForSAR:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & CStr(pObj.Length)
+            Dim toStr As String = "updateKinfoLabelForSAR:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & If(pObj Is Nothing, -1, pObj.Length)
             If psingle IsNot Nothing Then toStr &= ",psingle.lens=" & CStr(psingle.Length) & ",tkind=" & CStr(tkind) Else toStr &= "psingle is nothing"
             sendLogStrToServer(toStr, False, False)
         End Try
@@ -429,7 +433,7 @@ Partial Public Module KChart_funcs
                 setIndicLblNshow(kc, New Integer(1) {4, 5}, pObj, withinKCnt, psingle, 2, Nothing)
             End If
         Catch ex As Exception
-            Dim toStr As String = "updateKinfoLabelForPC:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & CStr(pObj.Length)
+            Dim toStr As String = "updateKinfoLabelForPC:" & ex.ToString() & "=>kinfoLbl.lens=" & CStr(kinfoLabel.Length) & ",pObj.lens=" & If(pObj Is Nothing, -1, pObj.Length)
             If psingle IsNot Nothing Then toStr &= ",psingle.lens=" & CStr(psingle.Length) & ",tkind=" & CStr(tkind) Else toStr &= ",psingle is nothing"
             sendLogStrToServer(toStr, False, False)
         End Try
