@@ -86,11 +86,12 @@ Partial Public Module KChart_funcs
             ' The daily-close label only overrides the close when this chart is not chart 0 and
             ' its period matches the selected one (period 2 counts as matching selection 0).
             If kcInd <> 0 AndAlso (dtInd = dTselectedInd OrElse (dtInd = 2 AndAlso dTselectedInd = 0)) Then
-                ' CInt rounds the label text to a whole number, and non-numeric text throws into
-                ' the catch below, skipping the rest of this block.
-                Dim d3Label As Single = CInt(mainForm.daycloseLabel.Text)
+                ' CInt rounds the label text to a whole number, and empty or non-numeric text
+                ' leaves d3Label at 0, so the bar's own close is used.
+                Dim d3Label As Single = 0
+                If IsNumeric(mainForm.daycloseLabel.Text) Then d3Label = CInt(mainForm.daycloseLabel.Text)
                 If Not IsNumeric(ct) Then
-                    If dayMatch(kc, ct, txByDataArray, kTime, -1) Then
+                    If d3Label <> 0 AndAlso dayMatch(kc, ct, txByDataArray, kTime, -1) Then
                         kv = d3Label
                     Else
                         kv = closeV
