@@ -189,7 +189,7 @@ public sub updateIinfoLabel(byref kc as kchart, ind as int32)
                         Dim tobj = CType(lbinfos(7), String)
                         getStrByPosNDelit(tobj, 3, strFromPosD)
                         lbinfos(7) = tobj
-                        iniIndicLblNShow(kc, ic, ti, format(tiains(0), strbak), clr, strFromPosD)
+                        iniIndicLblNShow(kc, ic, 0, format(tiains(0), strbak), clr, strFromPosD)
                     ElseIf tinda(i) = globalVars.indicInd.CCI Then
                         tiains = ia(idx)
                         ' Each CCI line takes four parameter slots: period, an unused slot here,
@@ -223,7 +223,7 @@ public sub updateIinfoLabel(byref kc as kchart, ind as int32)
                         Dim tobj = CType(lbinfos(3), String)
                         getStrByPosNDelit(tobj, 3, strFromPosD)
                         lbinfos(3) = tobj
-                        iniIndicLblNShow(kc, ic, ti, format(tiains(3), strbak), clr, strFromPosD)
+                        iniIndicLblNShow(kc, ic, 0, format(tiains(3), strbak), clr, strFromPosD)
                     ElseIf tinda(i) = globalVars.indicInd.FI Then
                         Dim clr As Color = CType(lbinfos(1), Color)
                         tiains = ia(idx)
@@ -237,7 +237,7 @@ public sub updateIinfoLabel(byref kc as kchart, ind as int32)
                         Dim tobj = CType(lbinfos(2), String) '3rd para is pos
                         getStrByPosNDelit(tobj, 3, strFromPosD)
                         lbinfos(2) = tobj
-                        iniIndicLblNShow(kc, ic, ti, format(tiains(1), strbak), clr, strFromPosD)
+                        iniIndicLblNShow(kc, ic, 0, format(tiains(1), strbak), clr, strFromPosD)
                     ElseIf tinda(i) = globalVars.indicInd.PVI OrElse tinda(i) = globalVars.indicInd.NVI Then
                         tiains = ia(idx)
                         Dim m As single = tiains(1)
@@ -340,7 +340,7 @@ public sub updateIinfoLabel(byref kc as kchart, ind as int32)
     Catch ex As Exception
         ' Failures are logged and not rethrown. Groups filled before the failure keep their new
         ' text, and later groups are not updated.
-        sendLogStrToServer("updateIinfoLabel:" + ex.ToString + "=>indicCnt:" + CType(tn, String) + ",dtind:" + CType(kc.dTind, String) + ",tia(i):" + CType(CInt(tinda(i)), String) + ",indic().lens:" + CType(kc.indic(CInt(tinda(i))).Length, String) + ",tind:" + CType(idx, String) + ",paracnt:" + CType(parCnt, String) + ",tcnt:" + CType(ic, String) + "tobj.lens:" + CType(lbinfos.Length, String) + ",kcInd:" + CType(index, String) + ",i:" + CType(i, String), False, False)
+        sendLogStrToServer("updateIinfoLabel:" + ex.ToString + "=>indicCnt:" + CType(tn, String) + ",dtind:" + CType(kc.dTind, String) + ",tia(i):" + If(tinda Is Nothing, "", CType(CInt(tinda(i)), String)) + ",indic().lens:" + If(tinda Is Nothing OrElse kc.indic Is Nothing OrElse CInt(tinda(i)) < 0 OrElse CInt(tinda(i)) >= kc.indic.Length OrElse kc.indic(CInt(tinda(i))) Is Nothing, "", CType(kc.indic(CInt(tinda(i))).Length, String)) + ",tind:" + CType(idx, String) + ",paracnt:" + CType(parCnt, String) + ",tcnt:" + CType(ic, String) + "tobj.lens:" + If(lbinfos Is Nothing, "", CType(lbinfos.Length, String)) + ",kcInd:" + CType(index, String) + ",i:" + CType(i, String), False, False)
     End Try
 End sub
     
