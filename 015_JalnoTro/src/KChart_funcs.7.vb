@@ -24,6 +24,7 @@ Partial Public Module KChart_funcs
         Dim para_b() As Object
         Dim tFVAb() As Integer
         Dim ind2 As Integer, nobj As nObjPara
+        Dim bInd As Integer
         Dim dObjs() As dataObj
         Dim sdis As indicObj
         Dim t_c
@@ -103,7 +104,8 @@ Partial Public Module KChart_funcs
                                     If tFVAb(ind2) = nobj.nObjID Then Exit For
                                 Next
 
-                                ct_oarr = para_b(ind2)
+                                bInd = ind2
+                                ct_oarr = para_b(bInd)
                                 If ct_oarr Is Nothing OrElse ct_oarr.Length = 0 OrElse
                                              ct_oarr(UBound(ct_oarr)) Is Nothing Then Continue For
                                 t_c = ct_oarr(UBound(ct_oarr))
@@ -116,9 +118,9 @@ Partial Public Module KChart_funcs
                                 ' getCtNdataArray instead.
                                 If ind2 = ct_oarr.Length Then
                                     getCtNdataArray(paraObj(0), ct_d, ct_c, nobj.nObjID, para_b, tFVAb)
-                                    ' This leaves the whole routine, so the legend arrays stay
-                                    ' unsorted and the cache is not stored back into paraObj(7).
-                                    If ct_d Is Nothing Then Exit Sub
+                                    ' This skips only this entry, which stays in the legend
+                                    ' with a value of 0.
+                                    If ct_d Is Nothing Then Continue For
                                 Else
                                     ct_d = ct_oarr(ind2)(1)(0)
                                     ct_c = ct_oarr(ind2)(0)
@@ -126,7 +128,7 @@ Partial Public Module KChart_funcs
                                 ' Cached as {index, chart type, object data} per object ID and
                                 ' handed back through paraObj(7), so later calls for the same
                                 ' object skip the search above.
-                                ct_objs(nobj.nObjID) = {ind2, ct_d, ct_c}
+                                ct_objs(nobj.nObjID) = {bInd, ct_d, ct_c}
                             Else
                                 ct_inds = ct_objs(nobj.nObjID)
                                 ind2 = ct_inds(0)
@@ -142,7 +144,7 @@ Partial Public Module KChart_funcs
                                 ' Same chart type (or a sd indicator) means the bars line up, so
                                 ' the offset from the first visible bar is enough; otherwise the
                                 ' bar's time is looked up in the object's own data.
-                                If isSdindicI(indictype) OrElse para_os.ct = ct_d Then
+                                If isSdindicI(indictype) OrElse kc.chartType = ct_d Then
                                     ind3 = ind - kc.curFromInd
                                 Else
                                     ttype = getIndTimeFromTfva2(kc, kc.tFVArray, ind, kc.chartType, 0)
