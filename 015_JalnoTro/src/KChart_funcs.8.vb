@@ -141,9 +141,9 @@ Partial Public Module KChart_funcs
                             Do While (bKeepPrevDayInfo = True OrElse bKeepPrevDayInfo2 = True) AndAlso yr >= minYr AndAlso bKeepPrevDayInfo3
                                 tfpointer = InputData.getFileByDate2(.ktcpc, resarr(i), CStr(yr), i_dtype, False)
                                 If tfpointer Is Nothing Then
-                                    ' A missing earlier year jumps past Label2, so tFVArray is not
-                                    ' rebuilt from this pass's data.
-                                    GoTo Label1
+                                    ' A missing earlier year ends the loop; the years loaded so far
+                                    ' go on to Label2.
+                                    Exit Do
                                 End If
                                 ReDim Preserve .curDataItems(0 To UBound(.curDataItems, 1) + 1)
                                 ReDim Preserve .curDataItemSize(0 To .curDataItemSize.Length)
@@ -307,7 +307,7 @@ Label1:
                 ' Capacity grows in 1024 steps. Example: a last index of 1500 gives a length of
                 ' 2048, with entries past 1500 left as Nothing.
                 Dim ii As Integer = 1024
-                Do While ii < .tFVArealInd
+                Do While ii <= .tFVArealInd
                     ii += 1024
                 Loop
                 ReDim Preserve .tFVArray(0 To ii - 1)
@@ -315,8 +315,9 @@ Label1:
         Catch ex As Exception
             Dim str As String = "getLatestdataFromDay3: " & ex.ToString & "=>curdaystr=" & curdaystr & ",ct=" & ct
             sendLogStrToServer(str, False, False)
+            retCode = -1
         End Try
-        ' Exceptions are only logged, so a failed load still returns retCode.
+        ' Exceptions are logged and the load returns -1.
         Return retCode 'errCode 0 =>success, -1 =>user cancels
     End Function
     Public Function getLatestdata(ByRef kc As KChart, Optional ByVal baseValue As Integer = -999) As Integer
@@ -352,9 +353,10 @@ Label1:
                         End If
                     End If
                     tdate = Format(dummyDt.Year, "0000") & Format(dummyDt.Month, "00") & Format(dummyDt.Day, "00")
-                    ' Message boxes are hidden here; each failure steps back one more day, and -1
-                    ' comes after 21 retries.
+                    ' Message boxes are hidden here; each failure other than a cancel steps back one
+                    ' more day, and -1 comes after 21 retries.
                     If getLatestdataFromDay(kc, tdate, Nothing, baseValue, False, True) <> 0 Then
+                        If isLoadCancelled(kc) Then Return -1
                         If icounter < 21 Then
                             icounter = icounter + 1
                             dummyDt = dummyDt.AddDays(-1)
@@ -401,5 +403,12 @@ Label1:
         ' Returns 0 even when the step above logs an exception; -1 only comes from the load
         ' failing.
         Return 0
+    End Function
+    Private Function isLoadCancelled(ByRef kc As KChart) As Boolean
+        Dim tPCC As miscDLL.progressPanel = DirectCast(mainForm.PanelChart.Controls("tempPB"), miscDLL.progressPanel)
+        Dim pnlPC As miscDLL.progressPanel = DirectCast(kc.basePanel.Controls("tempPB"), miscDLL.progressPanel)
+        If tPCC IsNot Nothing AndAlso tPCC.Visible AndAlso tPCC.isStopped Then Return True
+        If pnlPC IsNot Nothing AndAlso pnlPC.Visible AndAlso pnlPC.isStopped Then Return True
+        Return False
     End Function
 End Module
