@@ -36,7 +36,7 @@ Partial Public Module KChart_funcs
                     Dim t As String = getDateStrWSlashByNumStr(.txdatestr)
                     ' Weekly rows have seven fields and monthly rows six. The month comes from
                     ' characters 5-6 of txdatestr.
-                    tFVA(tfvarind) = {tFVA(UBound(tFVA) - 1)(0) + 1, t + "~" + t, 0, 0, 0, 0, 0}
+                    tFVA(tfvarind) = {tFVA(tfvarind - 1)(0) + 1, t + "~" + t, 0, 0, 0, 0, 0}
                 Else
                     tFVA(tfvarind) = {Mid(.txdatestr, 5, 2), 0, 0, 0, 0, 0}
                 End If
