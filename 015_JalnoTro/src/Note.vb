@@ -69,6 +69,7 @@ Public Class Note
             Case "大小"
                 Dim setWS As setWindowSize = New setWindowSize(Me)
                 setWS.ShowDialog()
+                setWS.Dispose()
         End Select
     End Sub
 
