@@ -167,11 +167,10 @@ Public Class 自訂版面
     End Sub
 
     Private Sub formClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
-        ' Only OK and Cancel may close the form; any other result, such as No from a failed
-        ' preview, cancels the close.
-        If sDKC.DialogResult <> DialogResult.OK AndAlso sDKC.DialogResult <> DialogResult.Cancel Then
+        ' Only the No set by a failed preview cancels the close, so the dialog stays open for
+        ' correction.
+        If sDKC.DialogResult = DialogResult.No Then
             e.Cancel = True
-            sDKC.Dispose()
         End If
     End Sub
 
@@ -230,9 +229,8 @@ Public Class 自訂版面
             ' The volume pane is shown only when volume is not drawn over the candles.
             .isShowV = sDKC.Tsmi_showvol.Checked AndAlso Not .VoverlapK
             .VoKColor = sDKC.顏色ToolStripMenuItem.BackColor
-            ' The scale must lie in (0, 1]; anything else is reset to 0.5. CDbl throws on
-            ' non-numeric text.
-            If CDbl(sDKC.ToolStripTextBoxScale.Text) <= 0 OrElse CDbl(sDKC.ToolStripTextBoxScale.Text) > 1 Then sDKC.ToolStripTextBoxScale.Text = 0.5
+            ' Non-numeric text, or anything outside (0, 1], is reset to 0.5.
+            If Not IsNumeric(sDKC.ToolStripTextBoxScale.Text) OrElse CDbl(sDKC.ToolStripTextBoxScale.Text) <= 0 OrElse CDbl(sDKC.ToolStripTextBoxScale.Text) > 1 Then sDKC.ToolStripTextBoxScale.Text = 0.5
             .VoKScale = CSng(sDKC.ToolStripTextBoxScale.Text)
 
             ' CInt throws on non-numeric text; preview checks this text first.
@@ -421,6 +419,7 @@ Public Class 自訂版面
 
     Private Sub Button_ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' OK applies the settings through the preview path, then closes with OK.
+        If checkInput() < 0 Then Exit Sub
         sDKC.Button_preview.PerformClick()
         sDKC.DialogResult = DialogResult.OK
         sDKC.Close()
@@ -441,11 +440,10 @@ Public Class 自訂版面
                 Dim limitBright As Single = 0.4
                 sender.BackColor = saveDlg.Color
 
-                ' The text turns white only when both the new back colour and the current text
-                ' colour have brightness under 0.4; otherwise it turns black. Example: picking
+                ' The text turns white when the new back colour has brightness under 0.4;
+                ' otherwise it turns black. Example: picking
                 ' navy on a button with black text gives white text.
-                If sender.BackColor.GetBrightness < limitBright AndAlso _
-                    sender.ForeColor.GetBrightness < limitBright Then '防止顏色看不到
+                If sender.BackColor.GetBrightness < limitBright Then '防止顏色看不到
                     sender.ForeColor = Color.White
                 Else
                     sender.ForeColor = Color.Black
