@@ -368,7 +368,7 @@ Partial Public Module classPaint_drawFuncs
             yPos = sa2(0) + (adjv * RH1)
 
             For i = 1 To parts
-                sa(i) = Format(Math.Round(tickv), sPattern)
+                sa(i) = Format(If(pUnit = 0, Math.Round(tickv), tickv), sPattern)
                 sa2(i) = yPos
                 yPos += (adjv * RH1)
                 tickv -= adjv
