@@ -212,8 +212,9 @@ Partial Public Module classPaint_drawFuncs
                     Exit Sub
                 End If
             Catch ex As Exception
-                Dim msg As String = "DrawVLines4_2: " & ex.ToString & "=> tFVA.lens:" & tFVA.Length & ",i:" & i & ",dt(i).lens:" & curData(i).Length & ",ind1:" & pcH & ",ind2:" & pcL & ",ct:" & ct & ",txdate:" & .txdatestr
+                Dim msg As String = "DrawVLines4_2: " & ex.ToString & "=> tFVA.lens:" & tFVA.Length & ",i:" & i & ",ind1:" & pcH & ",ind2:" & pcL & ",ct:" & ct & ",txdate:" & .txdatestr
                 If i <= UBound(curData) AndAlso curData(i) IsNot Nothing Then
+                    msg &= ",dt(i).lens:" & curData(i).Length
                     msg &= ",dt(i)(0~):" & curData(i)(0) & "," & curData(i)(1) & "," & curData(i)(2) & "," & curData(i)(3) & "," & curData(i)(4) & "," & curData(i)(5)
                 End If
                 globalVarsNFuncs.sendLogStrToServer(msg, False, False)
