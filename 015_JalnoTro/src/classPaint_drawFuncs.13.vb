@@ -151,7 +151,7 @@ Partial Public Module classPaint_drawFuncs
                 Next
             End If
         Catch ex As Exception
-            sendLogStrToServer("DrawDIFLines1: " & ex.ToString & "=> tFVA.lens:" & tFVA.Length & ",tFVA2.lens:" & tFVA2.Length & ",tFVA3.lens:" & tFVA3.Length & ", i:" & i, False, False)
+            sendLogStrToServer("DrawDIFLines1: " & ex.ToString & "=> tFVA.lens:" & tFVA.Length & ",tFVA2.lens:" & If(tFVA2 Is Nothing, 0, tFVA2.Length) & ",tFVA3.lens:" & tFVA3.Length & ", i:" & i, False, False)
             Exit Sub
         End Try
 
@@ -224,7 +224,11 @@ Partial Public Module classPaint_drawFuncs
                     Exit Sub
                 End If
             Catch ex As Exception
-                sendLogStrToServer("DrawDIFLines2: " & ex.ToString & "=> tFVA.lens:" & tFVA.Length & ",tFVA3.lens:" & tFVA3.Length & ",i:" & i & ",dt(i).lens:" & BOdev2(i).Length & ",ind1:" & p3 & ",ind2:" & p2 & ",sind:" & l1 & ",ct:" & cktype & ",dt(i)(0~):" & BOdev2(i)(0) & "," & BOdev2(i)(1) & "," & BOdev2(i)(2) & "," & BOdev2(i)(3) & "," & BOdev2(i)(4) & "," & BOdev2(i)(5) & ",dt(0)(0~):" & BOdev2(0)(0) & "," & BOdev2(0)(1) & "," & BOdev2(0)(2) & "," & BOdev2(0)(3) & "," & BOdev2(0)(4) & "," & BOdev2(0)(5) & ",txdate:" & kc.txdatestr, False, False)
+                Try
+                    sendLogStrToServer("DrawDIFLines2: " & ex.ToString & "=> tFVA.lens:" & tFVA.Length & ",tFVA3.lens:" & tFVA3.Length & ",i:" & i & ",dt(i).lens:" & BOdev2(i).Length & ",ind1:" & p3 & ",ind2:" & p2 & ",sind:" & l1 & ",ct:" & cktype & ",dt(i)(0~):" & BOdev2(i)(0) & "," & BOdev2(i)(1) & "," & BOdev2(i)(2) & "," & BOdev2(i)(3) & "," & BOdev2(i)(4) & "," & BOdev2(i)(5) & ",dt(0)(0~):" & BOdev2(0)(0) & "," & BOdev2(0)(1) & "," & BOdev2(0)(2) & "," & BOdev2(0)(3) & "," & BOdev2(0)(4) & "," & BOdev2(0)(5) & ",txdate:" & kc.txdatestr, False, False)
+                Catch
+                    sendLogStrToServer("DrawDIFLines2: " & ex.ToString & "=> tFVA.lens:" & tFVA.Length & ",tFVA3.lens:" & tFVA3.Length & ",i:" & i & ",ind1:" & p3 & ",ind2:" & p2 & ",sind:" & l1 & ",ct:" & cktype & ",txdate:" & kc.txdatestr, False, False)
+                End Try
                 Exit Sub
             End Try
 
@@ -569,7 +573,7 @@ Partial Public Module classPaint_drawFuncs
                         labelDis = up4Max / parts
                     Else
                         Y03 = yTop
-
+                        labelDis = up4Max / parts
                     End If
 
                     kslen = UBound(difa2)
@@ -607,7 +611,7 @@ Partial Public Module classPaint_drawFuncs
                         Else
                             cp.lastbarOnly = False
                             kc.forceDraw = 1
-
+                            SIC = 0
                             Continue Do
                         End If
 
