@@ -283,7 +283,7 @@ Partial Public Module classPaint_drawFuncs    'all inside module classPaint
                                 startj1 = totalbar1
                                 For i = 0 To tbc - 1
                                     If indics(startj1 + i) Is Nothing Then
-                                        tbc = i + 1 : Exit For
+                                        tbc = i : Exit For
                                     Else : indics(i) = indics(startj1 + i)
                                     End If
                                 Next
@@ -355,7 +355,7 @@ Partial Public Module classPaint_drawFuncs    'all inside module classPaint
                 If tN < 2 Then tN = 2
                 top = heightUsed * usableRatio
 
-                h = top * (1 - usableRatio) / 2
+                h = heightUsed * (1 - usableRatio) / 2
                 bH = top / tN
                 fY = h
                 diff = prevMaxV - prevMinV
