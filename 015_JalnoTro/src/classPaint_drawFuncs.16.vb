@@ -104,7 +104,7 @@ Partial Public Module classPaint_drawFuncs
                     If a(3) < tMin Then
                         tMin = a(3)
                     End If
-                    If a(2) < tMax Then '這個先取低的,價格線必大於成交量
+                    If a(2) > tMax Then '這個先取低的,價格線必大於成交量
                         tMax = a(2)
                     End If
                 End If
@@ -321,6 +321,7 @@ LABEL_TOGGLE_DRAWAGAIN:
 
             If pattern_search.pbx2mcstr <> "" Then
                 Dim datestr As String = pattern_search.pbx2mcstr
+                i = -1
                 If IsNumeric(cdType) Then
                     mainStr = Split(datestr, "@")
                     If chkNgetDatestr(kc, ind) = mainStr(0) AndAlso CInt(dr(0)) = CInt(mainStr(1)) Then
@@ -545,9 +546,10 @@ LABEL_TOGGLE_DRAWAGAIN:
                                                 sbrush.Color = cdKPara.condKColor(0)
                                                 _g.DrawRectangle(bsPen, _
                                                                  x - tkfGap / 2, maxH, tkfGap, rectH1 / 2)
-                                                sbrush.Color = tClr1
+                                                bsPen.Color = tClr1
                                                 _g.DrawRectangle(bsPen, _
                                                                  x - tkfGap / 2, maxH + (rectH1 / 2), tkfGap, rectH1 / 2)
+                                                bsPen.Color = cdKPara.condKColor(0)
                                             End If
                                         Else
                                             If cdKPara.condKStyle = 0 Then
