@@ -109,6 +109,7 @@ Partial Public Module classPaint_drawFuncs
 
             For i = 0 To icc.Count - 1
                 nobj = icc.Item(i)
+                needShift = False
 
                 If nobj.nlineHide = False Then
 
@@ -142,6 +143,7 @@ Partial Public Module classPaint_drawFuncs
 
                     Catch ex As Exception
                         globalVarsNFuncs.sendLogStrToServer("drawLineByIndicObj_0: " & ex.ToString, False, False)
+                        Continue For
                     End Try
 
 
@@ -155,7 +157,7 @@ Partial Public Module classPaint_drawFuncs
                             ' Same-contract and sd indicators index by bar offset in the
                             ' window, with endi as the previous bar. Other contracts are
                             ' matched by bar time instead.
-                            If globalVars.isSdindicI(indtype) OrElse iPara.ct = ctname Then
+                            If globalVars.isSdindicI(indtype) OrElse paras.ct = ctname Then
                                 sti = paras.ind - paras.tstarti
                                 endi = sti - 1
 
@@ -182,6 +184,7 @@ Partial Public Module classPaint_drawFuncs
                                     sti += l1
                                     endi = getIndOfObjDataByTime(ctObj, indtimestr2) + l1
                                     sti -= iPara.tstarti
+                                    endi -= iPara.tstarti
                                 End If
                             End If
 
@@ -276,6 +279,7 @@ Partial Public Module classPaint_drawFuncs
 
 
                             If globalVars.isSdindicI(indtype) OrElse paras.ct = ctname Then
+                                sti = paras.ind - paras.tstarti
                                 endi = sti - 1
 
                                 If ctname = "tick" Then
@@ -436,6 +440,7 @@ skipDrawLine:
                                         ' therefore line up with the line's series.
                                         bv_sure = CType(tmpAry(UBound(tmpAry)), Boolean())(sti)
                                     Catch ex As Exception
+                                        bv_sure = False
                                         globalVarsNFuncs.sendLogStrToServer("drawLineByIndicObj_7: " & ex.ToString, False, False)
                                     End Try
 
