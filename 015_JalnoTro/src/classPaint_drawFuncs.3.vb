@@ -146,8 +146,8 @@ Partial Public Module classPaint_drawFuncs
                                         Dim equation As String
                                         equation = tbsObj.bsCondRslvt(k)(i).equation.Trim
                                         loc123 = LCase(equation)
-                                        Dim hasAnd As Boolean = InStr(loc123, "and") <> 0
-                                        Dim hasOr As Boolean = InStr(loc123, "or") <> 0
+                                        Dim hasAnd As Boolean = loc123.StartsWith("rslvt") AndAlso InStr(loc123, "and") <> 0
+                                        Dim hasOr As Boolean = loc123.StartsWith("rslvt") AndAlso InStr(loc123, "or") <> 0
                                         If hasAnd OrElse hasOr Then
                                             If hasAnd Then
                                                 tokens = Split(loc123, "and")
@@ -432,7 +432,7 @@ Partial Public Module classPaint_drawFuncs
         If tlen + numCPT - 1 > UBound(btTranObj(4)) Then
             ReDim Preserve btTranObj(4)(UBound(btTranObj(4)) + 512)
         End If
-        tArr = {trantime, isBuyInt, nbopen, buyMode.sDToBuy}
+        tArr = {trantime, isBuyInt, nbopen, bM}
         ' Each contract is stored as its own record, and all records share the same tArr instance.
         ' isBuyInt is 0 for buy and 1 for sell.
         For i = 0 To numCPT - 1
