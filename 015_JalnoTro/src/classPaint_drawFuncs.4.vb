@@ -25,7 +25,7 @@ Partial Public Module classPaint_drawFuncs
         Dim ind As Integer
         Select Case LCase(tal(0))
             Case "not" 'judgeEquation中加上count代碼后確認不用
-                ind = Mid(tal(1), 6)
+                If InStr(tal(1), "rslvt") <> 0 Then ind = Mid(tal(1), 6)
                 If InStr(tal(1), "rslvt") <> 0 Then
                     ind = Mid(tal(1), 6)
                     ' A Boolean result (for example a trend-line result) has no per-bar array, so
@@ -164,7 +164,7 @@ Partial Public Module classPaint_drawFuncs
 
         ' For times at or after 1345, the preceding bar is used when it is already past 1344.
         If CDbl(timestr) >= 1345 Then
-            If dfva(i - 1)(0) > 1344 Then
+            If i > fi AndAlso dfva(i - 1)(0) > 1344 Then
                 i -= 1
             End If
         End If
@@ -190,9 +190,10 @@ Partial Public Module classPaint_drawFuncs
             fi += curdiss(i)
         Next
 
-        ' When the year is missing, i is left at curdis.Length. It is not set to -1.
+        ' When the year is missing, i is set to -1.
         If i = curdis.Length Then
             showMsgBox("findIndInYearData: not found " & datestr, MsgBoxStyle.OkOnly, Nothing)
+            i = -1
         End If
 
     End Sub
