@@ -56,9 +56,9 @@ Partial Public Module classPaint_drawFuncs
                                     Exit Sub
                                 Else
                                     ' The left slot and this resolvant's own slot both receive the
-                                    ' index j, not the object held in arrs(j).
-                                    arrs(i) = j
-                                    arrs(rslvtInd) = j
+                                    ' object held in arrs(j).
+                                    arrs(i) = arrs(j)
+                                    arrs(rslvtInd) = arrs(j)
                                 End If
                             ElseIf IsNumeric(tal(2)) Then
                                 arrs(i) = CSng(tal(2))
@@ -165,6 +165,12 @@ Partial Public Module classPaint_drawFuncs
                                         tobj(tind) = tbv
                                     Else
                                         tobj = tbv
+                                        If paras.prevVarAssignOp <> -1 Then
+                                            ar(UBound(ar)) = tbv
+                                            arrs(i) = ar(UBound(ar))
+                                        Else
+                                            arrs(i) = tbv
+                                        End If
 
                                     End If
                                 End If
@@ -276,6 +282,7 @@ Partial Public Module classPaint_drawFuncs
                                         Exit Sub
                                     End If
                                 End If
+                                tbvs(k / 2) = (LCase(tal(k)) = "true")
                             End If
                             k += 2
                         Loop Until k > 2
@@ -341,7 +348,9 @@ Partial Public Module classPaint_drawFuncs
                                         If paras.prevVarAssignOp <> -1 Then
                                             tobj = rslvts(paras.prevVarAssignOp)(UBound(rslvts(paras.prevVarAssignOp)))
                                             If TypeOf tobj Is Boolean Then
-                                                v3c = tobj
+                                                tbv = CBool(tobj)
+                                            ElseIf TypeOf tobj Is Boolean() Then
+                                                tbv = tobj(tind)
                                             Else
                                                 v3c = tobj(tind)
                                             End If
