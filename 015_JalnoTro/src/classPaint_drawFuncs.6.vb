@@ -25,16 +25,18 @@ Partial Public Module classPaint_drawFuncs
                 Dim ct As String = ""
                 ' exponent op is used, currently only for pow op under future_learning mode, e.g op involve Kvalue will be multiply in doTalCnt3.
                 If TypeOf rA(rr) Is Single()() OrElse TypeOf rA(rr) Is Object()() Then
-                    rslvtArray(rslvtInd) = New Single(UBound(rA(rr)))() {}
+                    If rslvtArray(rslvtInd) Is Nothing Then
+                        rslvtArray(rslvtInd) = New Single(UBound(rA(rr)))() {}
+                    End If
                     ' pretxt1 is the root degree, e.g. a value of 27 with pretxt1 "3" gives 27 ^
                     ' (1/3) = 3.
                     kValue = CDbl(rA(rr)(ti)(0)) ^ (1 / CDbl(pretxt1))
-                ElseIf TypeOf rA(rr) Is Single OrElse TypeOf rA(rr) Is Object Then
+                ElseIf TypeOf rA(rr) Is Single OrElse (TypeOf rA(rr) Is Object AndAlso Not TypeOf rA(rr) Is indicCal.indicCal.para_struct) Then
                     'convert kvalue. obj should be just precided
                     Dim cpo = rA(rr)
                     ' A two-element entry holds a series in cpo(0) and, in cpo(1), a type string,
                     ' a mode string and a relative bar offset.
-                    If cpo.length = 2 Then
+                    If TypeOf cpo Is Object() AndAlso cpo.length = 2 Then
                         Dim sarr() As String = cpo(1)
                         ct = getCtFromStr(sarr(0))
                         Dim tim As String = getModeFromStr(LCase(sarr(1)))
@@ -63,7 +65,7 @@ Partial Public Module classPaint_drawFuncs
                         kValue = para.indic(ti)(0)
                     End If
 
-                    rslvtArray(rslvtInd)(ti)(0) = kValue
+                    kValue = kValue ^ (1 / CDbl(pretxt1))
                 End If
                 ' ei is the last bar offset, so a new array gets ei + 1 slots; a ti past the end
                 ' is pulled back to the last slot.
@@ -143,7 +145,7 @@ Partial Public Module classPaint_drawFuncs
 
                 If InStr(tmpstr2, "rslvt") = 0 Then
                     Dim tai As Object() 'target array is
-                    If InStr(tmpstr2, "obj") <> 0 Then
+                    If InStr(tmpstr2, "obj") = 1 AndAlso IsNumeric(Mid(tmpstr2, 4)) Then
                         ' "obj12" yields object id 12, which is then mapped to its result index.
                         resInd = CInt(Mid(tmpstr2, 4))   ' find obj1 up. actually not necessary, the last line will convert
                         resInd = objId2Rslvt(resInd, objAncestors)
