@@ -32,7 +32,8 @@ Partial Public Module classPaint_drawFuncs
                 ReDim originalDtIndexes(tParaAry(UBound(tParaAry)).id)
             End If
             ' The source index is the number after "rslvt" in ifstr(1); "rslvt3" gives 3.
-            ' Non-numeric text throws, is logged as calRslvant1, and the second block still runs.
+            ' Non-numeric text throws, is logged as calRslvant1, and nothing is stored for this
+            ' resolvant.
             ts = CInt(Mid(ifstr(1), InStr(ifstr(1), "rslvt") + 5))
             tobj = trs(ts)
             ' The first call builds the resolvant state from the source's type. Later calls reuse
@@ -111,6 +112,7 @@ Partial Public Module classPaint_drawFuncs
             End If
         Catch ex As Exception
             sendLogStrToServer("calRslvant1: " & ex.ToString, False, False)
+            Exit Function
         End Try
 
 
@@ -297,13 +299,13 @@ Partial Public Module classPaint_drawFuncs
             If tparas.indicSrc IsNot Nothing Then
                 keyValue = tparas.indicSrc(keyValueInd)(tparas.indicSrcVI)
             Else
-                ' With no indicator source, the raw price at tparas.ind is read for the given mode
-                ' and ct.
-                keyValue = globalVars.getKValue(tparas.dt(tparas.ind), tparas.mode, tparas.ct)
+                ' With no indicator source, the raw price at the shifted bar is read for the given
+                ' mode and ct.
+                keyValue = globalVars.getKValue(tparas.dt(tparas.tstarti + keyValueInd), tparas.mode, tparas.ct)
             End If
 
             If tparas.indic Is Nothing OrElse UBound(tparas.indic) < checkInd Then
-                ReDim tparas.indic(UBound(tparas.indicSrc))
+                ReDim Preserve tparas.indic(checkInd)
             End If
             ' An existing slot is overwritten in place. An empty slot gets a new one-element
             ' array.
