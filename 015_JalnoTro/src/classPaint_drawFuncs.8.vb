@@ -110,7 +110,7 @@ Partial Public Module classPaint_drawFuncs
             Else
                 If indicdt(prei) Is Nothing Then
                     ReDim indicdt(prei)(5)
-                    calSingleDMI(paras, cInd)
+                    calSingleDMI(paras, cInd - 1)
                     aArr = indicdt(prei)
                 Else
                     aArr = indicdt(prei)
@@ -282,7 +282,7 @@ Partial Public Module classPaint_drawFuncs
             indicdt = paras.indic
             If indicdt(ind) Is Nothing Then '清除
                 For i = ind To 0 Step -1
-                    If indicdt(ind) Is Nothing Then indicdt(i) = New Single() {-1, -1, -1, -1, -1} Else Exit For
+                    If indicdt(i) Is Nothing Then indicdt(i) = New Single() {-1, -1, -1, -1, -1} Else Exit For
                 Next
             End If
             calSingleTB(paras, cInd)
