@@ -147,7 +147,7 @@ Partial Public Module classPaint_drawFuncs
             End With
         Catch ex As Exception
             miscDLL.miscFuncs.FLLog(miscDLL.miscFuncs.getCurInfo() & ": DrawAvgLine 1 - x:" & x & ",ind:" & ind & ",uPriceHeight:" & uPriceHeight & ",k:" & k)
-            Dim logstr As String = ex.ToString & "=> DrawAvgLine 1 - x:" & x & ",ind:" & ind & ",uPriceHeight:" & uPriceHeight & ",k:" & k & ",dt.lens:" & kc.tFVArealInd + 1 & ",m:" & m & ",tdt3.lens:" & tdt3.Length & ",tsarti:" & tstarti
+            Dim logstr As String = ex.ToString & "=> DrawAvgLine 1 - x:" & x & ",ind:" & ind & ",uPriceHeight:" & uPriceHeight & ",k:" & k & ",dt.lens:" & kc.tFVArealInd + 1 & ",m:" & m & ",tdt3.lens:" & If(tdt3 Is Nothing, 0, tdt3.Length) & ",tsarti:" & tstarti
             sendLogStrToServer(logstr, False, False)
         End Try
     End Sub
@@ -289,6 +289,7 @@ Partial Public Module classPaint_drawFuncs
                         ' bottom. Left is offset by curFromInd*width, so it is in whole-chart x.
                         ' With curFromInd 100, width 4 and x_s 50, left is 450 and right 455,
                         ' because the width is raised to at least 6 pixels.
+                        If isRecLong OrElse bCLDay Then
                         ReDim Preserve .mrPos(UBound(.mrPos) + 1)
                         .mrPos(UBound(.mrPos)) = New Integer(3) {}
                         Dim posArr() As Integer = .mrPos(UBound(.mrPos))
@@ -308,6 +309,7 @@ Partial Public Module classPaint_drawFuncs
                             posArr(1) = cpStart
                         End If
                         posArr(3) = cpStart + srFont.Size * 1.5 * showRecordNum
+                        End If
 
                     End With
 
