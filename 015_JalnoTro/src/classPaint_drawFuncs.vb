@@ -334,7 +334,11 @@ Partial Public Module classPaint_drawFuncs
             calSingleRSI(indepInd, paras, unR, dnR)
             ' calRSI writes two values into indic(tDays), so a missing row is given two slots
             ' first.
-            If tDays >= indic.Length OrElse indic(tDays) Is Nothing Then
+            If tDays >= indic.Length Then
+                ReDim Preserve indic(tDays)
+                paras.indic = indic
+            End If
+            If indic(tDays) Is Nothing Then
                 ReDim indic(tDays)(1)
             End If
             calRSI(indepInd, tDays, paras, unR, dnR)
@@ -627,6 +631,7 @@ noLatestData:
                             If ct IsNot Nothing Then
                                 Exit Sub
                             End If
+                            Continue For
                         End If
                         ct = dataK(indx)(1)(0)
                         da = dataK(indx)(0)
