@@ -167,6 +167,9 @@ Public Class 學習歷程2
 
             nf.BringToFront()
             cbbox(0).SelectedIndex = 3
+            dtp(0).Enabled = True
+            dtp(1).Enabled = True
+            btn.Enabled = True
             btn.PerformClick()
         End If
     End Sub
@@ -195,6 +198,9 @@ Public Class 學習歷程2
             checkDGAPMaxMin(Math.Floor((pbx.Width - 5) / (phdata.Length)) - Dgap)
         End If
         zoomchart()
+        If cbbox(0).SelectedIndex = 3 Then
+            filterNreDraw()
+        End If
 
         If bEnough = False Then
             setForeColorWhenBackColorTooDark(bPanel, True)
@@ -264,6 +270,7 @@ Public Class 學習歷程2
                             "單筆損益: " & dt(i)(1) & vbCrLf &
                             "累計損益: " & vTotCapital
 
+                RemoveHandler hLab(i).Click, AddressOf hLab_Click
                 AddHandler hLab(i).Click, AddressOf hLab_Click
             Else
                 Dim datestr() As String = Split(dt(i)(0), "|")
@@ -295,6 +302,8 @@ Public Class 學習歷程2
             End If
 
             labx.Location = New Point(vPanel.Width + 5 + DGap * i - hLab(i).Width / 2, 1)
+            RemoveHandler hLab(i).MouseEnter, AddressOf hLab_MouseEnter
+            RemoveHandler hLab(i).MouseLeave, AddressOf hLab_MouseLeave
             AddHandler hLab(i).MouseEnter, AddressOf hLab_MouseEnter
             AddHandler hLab(i).MouseLeave, AddressOf hLab_MouseLeave
 
@@ -499,9 +508,9 @@ Public Class 學習歷程2
                 ' history never passes.
                 If InStr(tstr, ":") <> 0 Then
                     strArr = Split(tstr, ":")
-                    ' A record passes when its type equals pm. With pm 3, every type except 2
-                    ' passes.
-                    If cb1sel > 0 AndAlso (pm <> Val(strArr(0))) AndAlso (pm <> 3 OrElse Val(strArr(0)) = 2) Then
+                    ' A record passes when its type equals pm. With pm 2, types 2 and 3 pass,
+                    ' and with pm 3, only types 0 and 1 pass.
+                    If cb1sel > 0 AndAlso ((pm < 3 AndAlso pm <> Val(strArr(0)) AndAlso Not (pm = 2 AndAlso Val(strArr(0)) = 3)) OrElse (pm = 3 AndAlso Val(strArr(0)) >= 2)) Then
                         Continue For
                     End If
                     If cb2sel > 0 AndAlso (combo1Val <> Val(strArr(2))) _
@@ -735,6 +744,9 @@ Public Class 學習歷程2
         ElseIf cmd = 1 Then
             '刪除此紀錄
             If CInt(showMsgBox("確定要刪除記錄嗎？", MsgBoxStyle.YesNo, Nothing)) = 6 Then
+                If UBound(sdpr) < UBound(pracHis) Then
+                    ReDim Preserve sdpr(UBound(pracHis))
+                End If
                 If phind < UBound(pracHis) Then
                     For i = phind To UBound(pracHis) - 1
                         pracHis(i) = pracHis(i + 1)
