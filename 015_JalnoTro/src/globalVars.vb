@@ -617,7 +617,7 @@ Public Module globalVars
 
     ''' <summary>
     ''' Reads stm into B in 4096-byte chunks; B starts empty on every call. Returns 0 once a read
-    ''' returns fewer bytes than the buffer size, or -1 after logging any exception.
+    ''' returns no bytes, or -1 after logging any exception.
     ''' </summary>
     Function Read2End(ByRef stm As IO.Stream, ByRef B() As Byte) As Integer
         Dim rcnt As Integer = 0
@@ -630,14 +630,14 @@ Public Module globalVars
         Do
             Try
                 rcnt += getcnt
-                tsize = UBound(BT) + 1 - rcnt
-                getcnt = stm.Read(BT, rcnt, tsize)
+                tsize = UBound(BT) + 1
+                getcnt = stm.Read(BT, 0, tsize)
                 Dim curEnd As Integer = rcnt + getcnt
                 getC = B.Length
                 ReDim Preserve B(getC + getcnt - 1)
-                Array.ConstrainedCopy(BT, rcnt, B, getC, getcnt)
+                Array.ConstrainedCopy(BT, 0, B, getC, getcnt)
                 t1 += 1
-                If getcnt < BT.Length Then
+                If getcnt = 0 Then
                     Exit Do
                 End If
             Catch ex As Exception
@@ -649,8 +649,8 @@ Public Module globalVars
         Return 0
     End Function
     ''' <summary>
-    ''' Detects a byte-order mark: EF BB BF gives UTF8, FE FF gives Encoding.Unicode, 00 00 FE FF
-    ''' gives UTF32 and 2B 2F 76 gives UTF7. Returns Nothing when no mark matches. B must hold at
+    ''' Detects a byte-order mark: EF BB BF gives UTF8, FE FF gives Encoding.BigEndianUnicode, 00 00
+    ''' FE FF gives big-endian UTF-32 and 2B 2F 76 gives UTF7. Returns Nothing when no mark matches. B must hold at
     ''' least three bytes, four for the UTF-32 test.
     ''' </summary>
     Function getEncType(ByRef B() As Byte) As Encoding
@@ -658,15 +658,16 @@ Public Module globalVars
         If B(0) = &HEF AndAlso B(1) = &HBB AndAlso B(2) = &HBF Then
             TT = Encoding.UTF8
         ElseIf B(0) = &HFE AndAlso B(1) = &HFF Then
-            TT = Encoding.Unicode
+            TT = Encoding.BigEndianUnicode
         ElseIf B(0) = 0 AndAlso B(1) = 0 AndAlso B(2) = &HFE AndAlso B(3) = &HFF Then
-            TT = Encoding.UTF32
+            TT = New UTF32Encoding(True, True)
         ElseIf B(0) = &H2B AndAlso B(1) = &H2F AndAlso B(2) = &H76 Then
             TT = Encoding.UTF7
         End If
         Return TT
     End Function
     Function RealGetHtml(ByRef url As String, ByRef html As String, Optional ByVal enc1 As String = Nothing) As Integer
+        Dim response As System.Net.WebResponse = Nothing
         Try
             Dim enc As String = ""
             Dim addr1 As String = url
@@ -679,7 +680,7 @@ Public Module globalVars
             ' Timeout is in milliseconds, here 4 seconds.
             req.Timeout = 4000
             req.UseDefaultCredentials = True
-            Dim response As System.Net.WebResponse = req.GetResponse
+            response = req.GetResponse
             Dim stream As System.IO.Stream = response.GetResponseStream
             ' enc1 overrides everything. Without it, the Content-Type charset is used, and Big5
             ' when the header has none.
@@ -704,6 +705,7 @@ Public Module globalVars
         Catch ex As Exception
             html = ex.Message
             '>>@RealGetHtml1: The operation has timed out/作業逾時
+            If response IsNot Nothing Then response.Close()
             If InStr(ex.Message, "作業逾時") <> 0 Then
                 Return 1
             Else
@@ -731,10 +733,10 @@ Public Module globalVars
             ' SecurityProtocol is process-wide. This assignment replaces the one above, leaving
             ' only TLS 1.2 enabled for every later request in the application.
             System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
+check1:
             Dim req = System.Net.WebRequest.Create(addr1)
             req.Timeout = 5000
             req.UseDefaultCredentials = True
-check1:
             Dim response As System.Net.WebResponse = req.GetResponse
             Dim stream As System.IO.Stream = response.GetResponseStream
 
@@ -770,19 +772,21 @@ check1:
             End If
 
             ' The page's own charset= is looked for only when UTF-8 was a guess. If it names
-            ' another encoding, the request is read once more with that encoding, and retryCnt
+            ' another encoding, the page is requested once more with that encoding, and retryCnt
             ' allows a single retry.
             If isUtf8 Then
                 Dim tt1 As Integer = InStr(html, "charset=")
                 If tt1 <> 0 Then
                     ' Takes ten characters after charset=, drops a leading quote and cuts at the
-                    ' next quote, so the value must be quoted and close within that span.
+                    ' next quote; without a quote in that span the page is kept as decoded.
                     Dim tt2 As String = Mid(html, tt1 + 8, 10).TrimStart("""")
                     tt1 = InStr(tt2, """")
-                    enc1 = Mid(tt2, 1, tt1 - 1)
-                    If enc1.ToLower <> enc.ToLower And retryCnt < 1 Then
-                        retryCnt += 1
-                        GoTo check1
+                    If tt1 <> 0 Then
+                        enc1 = Mid(tt2, 1, tt1 - 1)
+                        If enc1.ToLower <> enc.ToLower And retryCnt < 1 Then
+                            retryCnt += 1
+                            GoTo check1
+                        End If
                     End If
                 End If
             End If
@@ -1297,7 +1301,7 @@ check1:
                         x = 0
                         y = 0
                         Dim t_endS1 As String = Mid(Trim(Split(t_endS, "~")(0)), 1, 4)
-                        shName = Mid(Trim(Split(t_endS, "~")(1)), 1, 4)
+                        shName = Mid(Trim(Split(t_endS, "~")(UBound(Split(t_endS, "~")))), 1, 4)
                         If t_endS1 < firstDT Then x = -1
                         If shName > lastDT Then y = 1
                     ElseIf t_end3 = "日" OrElse t_end3 = "月" Then
@@ -1454,10 +1458,11 @@ check1:
                             If tvar(t)(1) = seektime Then Exit For
                         Next
                     End If
-                    If t = tvar.Length Then
+                    If t > eInd Then
                         showMsgBox("Err@getIndOfDailyDataByTime1")
+                    Else
+                        rind = t
                     End If
-                    rind = t
                 Catch ex As Exception
                     Dim msg As String = "getIndOfDailyDataByTime6:" & ex.ToString
                     sendLogStrToServer(msg, False, False)
@@ -1476,10 +1481,11 @@ check1:
                             If CInt(tvar(t)(0)) = CInt(monStr) AndAlso kc.getYear(t) = yearStr Then Exit For
                         Next
                     End If
-                    If t = tvar.Length Then
+                    If t > eInd Then
                         showMsgBox("Err@getIndOfDailyDataByTime2")
+                    Else
+                        rind = t
                     End If
-                    rind = t
                 Catch ex As Exception
                     Dim msg As String = "getIndOfDailyDataByTime7:" & ex.ToString
                     sendLogStrToServer(msg, False, False)
@@ -1617,7 +1623,7 @@ check1:
             addH += 1
             rShft += 60
         Loop
-        rShft = addH * -noteHeight + rShft
+        rShft = addH * -60 + rShft
         Dim rH1 As Integer = targ
         Dim rM1 As Integer = rShft
         Dim base As Single = 1
@@ -2052,7 +2058,7 @@ check1:
                 tstr = Mid(tstr, 2)
             End If
             If Format(CInt(tstr), "0").Length > 6 Then
-                i = str.Length - InStr(tstr, ".") - 3
+                i = If(InStr(str, ".") = 0, str.Length, InStr(str, ".") - 1) - 3
                 Do While i >= 1
                     retS = "," & Mid(str, i + 1, 3) & retS
                     i -= 3
@@ -2060,7 +2066,7 @@ check1:
                 If i < 1 Then
                     retS = "," & Mid(str, 1, 3 + i) & retS
                 End If
-                Return Mid(retS, 2)
+                Return Mid(retS, 2) & If(InStr(str, ".") = 0, "", Mid(str, InStr(str, ".")))
             End If
         End If
         Return str
@@ -2355,7 +2361,7 @@ check1:
                     j = .IndiPara(i).length
                     ' The parameter array is reallocated only when its length differs; otherwise
                     ' the values are copied into the existing one.
-                    If j <> tkcto.IndiPara(t1).length Then
+                    If tkcto.IndiPara(t1) Is Nothing OrElse j <> tkcto.IndiPara(t1).length Then
                         tkcto.IndiPara(t1) = New Object(j - 1) {}
                     End If
                     Array.ConstrainedCopy(.IndiPara(i), 0, tkcto.IndiPara(t1), 0, j)
