@@ -47,7 +47,8 @@ Public Module globalVarsNFuncs
         Dim sameMsgChkLen As Integer = CInt(str.Length / 2)
         ' The current time is packed as an HHMMSS integer, so 09:05:07 becomes 90507.
         Dim dtStr As String = Format(Now.Hour, "00") + Format(Now.Minute, "00") + Format(Now.Second, "00")
-        If globalVars.getTimeDistance(sendTime, CInt(dtStr)) < 5 Then Exit Sub
+        Dim timeDist As Integer = globalVars.getTimeDistance(sendTime, CInt(dtStr))
+        If timeDist >= 0 AndAlso timeDist < 5 Then Exit Sub
         ' A message is dropped once its first half matches the previous message and that prefix
         ' has already been sent more than once in a row. Only a string at least as long as that
         ' half-length is compared.
@@ -129,9 +130,9 @@ Public Module globalVarsNFuncs
             Next
             ' When no month range contains the date, infoInd ends equal to mia.Length and MMdate2
             ' still holds the last range's end. Only a date after that end falls back to the last
-            ' month.
+            ' month; any other date has no month type.
             If infoInd = mia.Length Then
-                If (sDate - MMdate2).Days > 0 Then infoInd = mia.Length - 1
+                If (sDate - MMdate2).Days > 0 Then infoInd = mia.Length - 1 Else Return ""
             End If
             tempStr = getTypeStrFromTypeInd(getInfoType(1, dtind, infoInd))
         End If
@@ -592,7 +593,7 @@ regularInfo:
         Dim rN, n1, i, j As Integer
         Dim retAStr() As String
         Dim RandStart As Integer = 0
-        n1 = UBound(A1)
+        n1 = A1.Length
         If n1 <= 0 Then n1 = 1
         RandStart = CInt(Now.Ticks Mod n1)
         ReDim retAStr(-1)
@@ -638,9 +639,9 @@ regularInfo:
                     If intD(1) > 999999 Then
                         eDate = intD(1)
                     ElseIf intD(1) > 9999 Then
-                        eDate = intD(1) * 100
+                        eDate = intD(1) * 100 + 31
                     Else
-                        eDate = intD(1) * 10000
+                        eDate = intD(1) * 10000 + 1231
                     End If
                 End If
                 Dim waCA As Object
@@ -659,7 +660,7 @@ regularInfo:
                         If retAStr.Length = 1 Then
                             retAStr = waCA(retAStr(0))
                         Else
-                            retAStr = waCA(retAStr(CInt(Now.Ticks Mod UBound(retAStr))))
+                            retAStr = waCA(retAStr(CInt(Now.Ticks Mod retAStr.Length)))
                         End If
                     End If
                 Else
@@ -676,7 +677,7 @@ regularInfo:
                         If retAStr.Length = 1 Then
                             retAStr = waCA(retAStr(0))
                         Else
-                            retAStr = waCA(retAStr(CInt(Now.Ticks Mod UBound(retAStr))))
+                            retAStr = waCA(retAStr(CInt(Now.Ticks Mod retAStr.Length)))
                         End If
                     End If
                 End If
@@ -894,7 +895,8 @@ nextDay:
                             End If
                         End If
                     End If
-
+                    ReDim DayInfo(dtInd)(-1)
+                    If MonInfo IsNot Nothing AndAlso UBound(MonInfo) >= dtInd Then MonInfo(dtInd) = Nothing
                 End If
             End If
             If DayClosing Is Nothing Then DayClosing = New Hashtable
@@ -956,13 +958,14 @@ nextDay:
 
             tt1 = tnotes(i1).tagTime
             For i2 = i1 + 1 To UBound(tnotes)
+                needswap = False
                 jj = InStr(tnotes(i2).tagTime, "@")
                 tt2 = tnotes(i2).tagTime
                 If tnotes(i2).dtInd = tnotes(i1).dtInd AndAlso tnotes(i2).ct = tnotes(i1).ct Then
                     If j <> 0 AndAlso jj <> 0 Then
-                        tt11 = Mid(tt1, j - 1)
+                        tt11 = Mid(tt1, 1, j - 1)
                         tt12 = Mid(tt1, j + 1)
-                        tt21 = Mid(tt2, jj - 1)
+                        tt21 = Mid(tt2, 1, jj - 1)
                         tt22 = Mid(tt2, jj + 1)
                         If tt21.Length < 8 OrElse InStr(tt21, "~") <> 0 OrElse
                     CInt(tt21) < CInt(tt11) OrElse
@@ -979,6 +982,8 @@ nextDay:
                         ttn = tnotes(i2)
                         tnotes(i2) = tnotes(i1)
                         tnotes(i1) = ttn
+                        tt1 = tt2
+                        j = jj
                     End If
 
                 End If
