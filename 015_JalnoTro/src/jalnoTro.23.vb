@@ -146,6 +146,7 @@ Partial Public Class JalnoTro
                             Continue For
                         End If
 
+                        nowtime = Now.Hour * 10000 + Now.Minute * 100 + Now.Second
                         If nowtime < 90000 Then
                             Continue For
                         End If
@@ -210,11 +211,11 @@ Partial Public Class JalnoTro
                             End If
 
                             For ii As Integer = 0 To 4
-                                ' The Increment result is 1 only for the caller that claims the
+                                ' The CompareExchange succeeds only for the caller that claims the
                                 ' chart, so two threads never fill the same chart at once. It is
                                 ' paired with the Decrement below.
                                 If kcLayout(ii + 1).showStatus <> 1 AndAlso Not tkchart(ii).isLoading AndAlso tkchart(ii).doFillData AndAlso
-                                    tkchart(ii).isUseFillData <= 0 AndAlso 1 = Interlocked.Increment(tkchart(ii).isUseFillData) Then
+                                    tkchart(ii).isUseFillData <= 0 AndAlso Interlocked.CompareExchange(tkchart(ii).isUseFillData, 1, 0) = 0 Then
                                     realdate = tmpP
                                     ' Charts on the selected contract were fed above and are
                                     ' skipped here so the tick is not appended twice. A dTind 2
@@ -261,6 +262,15 @@ Partial Public Class JalnoTro
                         Continue For
                     End Try
 
+                    ' The last values change once the tick has been recorded, so the same tick
+                    ' is not appended again on the next poll.
+                    lasttime(i) = nowtime
+                    lastprice(i) = np
+                    lastvol(i) = tv
+                    ' This keeps the raw cumulative volume so the next tick can subtract
+                    ' it.
+                    prevorivol(i) = tmpP
+
                     Try
                         If Not isfinish Then
                             tstr = nowtime & "," & np & "," & tv
@@ -273,15 +283,6 @@ Partial Public Class JalnoTro
                                 My.Computer.FileSystem.CreateDirectory(tstr2)
                             End If
                             writeTM8files(str, tstr, True)
-
-                            ' The last values change only after the file write succeeds, so a
-                            ' failed write lets the same tick be tried again.
-                            lasttime(i) = nowtime
-                            lastprice(i) = np
-                            lastvol(i) = tv
-                            ' This keeps the raw cumulative volume so the next tick can subtract
-                            ' it.
-                            prevorivol(i) = tmpP
                         End If
                     Catch ex As Exception
                         sendLogStrToServer("getprice6: " & ex.ToString, False, False)
