@@ -98,16 +98,16 @@ Public Class showMatchList
             ' Indexes 1, 3, 5 and 7 hold open, high, low and close; each is red above the previous
             ' close and green below it.
             For i As Integer = 1 To 7 Step 2
-                If CLng(s(i)) > dayCl Then
+                If CDbl(s(i)) > dayCl Then
                     rL(i).ForeColor = Color.Red
-                ElseIf CLng(s(i)) < dayCl Then
+                ElseIf CDbl(s(i)) < dayCl Then
                     rL(i).ForeColor = Color.Green
                 End If
             Next
             ' The change label follows the close's colour.
-            If CLng(s(7)) > dayCl Then
+            If CDbl(s(7)) > dayCl Then
                 rL(13).ForeColor = Color.Red
-            ElseIf CLng(s(7)) < dayCl Then
+            ElseIf CDbl(s(7)) < dayCl Then
                 rL(13).ForeColor = Color.Green
             End If
             sdpr(eRi) = New 顯示盤勢(sdpr_w, sdpr_h, _
@@ -129,6 +129,7 @@ Public Class showMatchList
             Dim t2 As Object = New Threading.Thread(AddressOf doDgvCellClick)
             t2.IsBackground = True
             Dim pb As progressPanel
+            dgv.Enabled = False
             t2.Start()
             pb = startprogress()
             ' The worker reports back through its thread name, which stays empty until it
@@ -137,6 +138,7 @@ Public Class showMatchList
             Do While t2.Name = ""
                 Application.DoEvents()
             Loop
+            dgv.Enabled = True
             stopprogress(pb)
             If t2.Name <> "ok" Then
                 If InStr(t2.Name, "執行緒已經中止") Then
