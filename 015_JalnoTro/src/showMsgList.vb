@@ -1,6 +1,6 @@
 Public Class showMsgList : Inherits miscfuncsDLL.baseSimpleFormClass
     Dim asA(-1)() As String, sender As String = "", delimiter As String = "＃"
-    Dim font1 As New Font("Times New Roman", 9), font2 As New Font("Arial", 10, FontStyle.Bold)
+    Dim font1 As New Font("Times New Roman", 9), font2 As New Font("Arial", 10, FontStyle.Bold), fts As New Font("Times New Roman", 10, FontStyle.Regular)
     Public Sub New(tsender As String)
         MyBase.New(700, 600, "收發訊息")
         sender = tsender
@@ -94,7 +94,7 @@ Public Class showMsgList : Inherits miscfuncsDLL.baseSimpleFormClass
             .Columns(0).Width = CInt(cw * 1.5)
             .Columns(1).Width = CInt(cw * 2 / 3)
             .Columns(2).Width = cw
-            .Columns(3).Width = .Width - (.Columns(0).Width + .Columns(1).Width + .Columns(2).Width + .Columns(3).Width)
+            .Columns(3).Width = .Width - (.Columns(0).Width + .Columns(1).Width + .Columns(2).Width + .Columns(4).Width)
             .Dock = DockStyle.Fill
             AddHandler .CellClick, AddressOf dgv_CellClick
             ' Sorts on the time text, so the order is lexical.
@@ -139,7 +139,12 @@ Public Class showMsgList : Inherits miscfuncsDLL.baseSimpleFormClass
             If e.ColumnIndex = 4 Then
                 If dgv(4, e.RowIndex).Value = "◎" Then
                     ' asA's field 4 is the attachment text, not the title shown in column 2.
-                    Dim sa1() As String = asA(e.RowIndex), ttitle As String = sa1(4)
+                    Dim ri As Integer
+                    For ri = 0 To asA.Length - 1
+                        If asA(ri)(0) = CStr(dgv(0, e.RowIndex).Value) Then Exit For
+                    Next
+                    If ri > UBound(asA) Then Exit Sub
+                    Dim sa1() As String = asA(ri), ttitle As String = sa1(4)
                     Dim tp1 As Integer = InStr(ttitle, "["), tp2 As Integer = InStr(ttitle, "]")
                     ' The date is the text between the first "[" and the first "]". For "x[abc]",
                     ' tp1=2 and tp2=6, so Mid(ttitle, 3, 3) = "abc".
@@ -150,7 +155,6 @@ Public Class showMsgList : Inherits miscfuncsDLL.baseSimpleFormClass
             Else
                 Dim o As New DataGridViewCellStyle() With {.Font = font1}
                 With CType(Controls("rt1"), RichTextBox)
-                    Dim fts As Font = New Font("Times New Roman", 10, FontStyle.Regular)
                     .Text = CStr(CType(sender, DataGridView)(3, e.RowIndex).Value)
                     .SelectAll() : .BackColor = Color.White : .ForeColor = Color.Black
                     .SelectionBackColor = Color.White : .SelectionColor = Color.Black : .SelectionFont = fts
@@ -243,7 +247,7 @@ Public Class showMsgList : Inherits miscfuncsDLL.baseSimpleFormClass
         '寫信
         If sb1.Text = "回覆" Then
             Dim dgv As DataGridView = CType(Controls("dgv"), DataGridView)
-            If rt1.Text = "" OrElse dgv.CurrentRow.Cells(0).Value Is Nothing Then
+            If rt1.Text = "" OrElse dgv.CurrentRow Is Nothing OrElse dgv.CurrentRow.Cells(0).Value Is Nothing Then
                 showMsgBox("尚未選擇訊息或目前無訊息可回覆。", MsgBoxStyle.OkOnly, Nothing)
             Else
                 ' Normalizes line ends so every line of the shown message gets a "> " prefix.
@@ -270,7 +274,7 @@ Public Class showMsgList : Inherits miscfuncsDLL.baseSimpleFormClass
                 End If
             End With
         ElseIf sb1.Text = "新訊息" OrElse sb1.Text = "系統管理員" Then
-            If rt1.Text.Trim <> "" AndAlso rt1.Text.Trim <> mExampleBody Then
+            If rt1.Text.Trim <> "" AndAlso rt1.Text.Trim <> mExampleBody.Trim Then
                 If CInt(showMsgBox("訊息匣裡已經有文字, 是否先傳送？", MsgBoxStyle.YesNo, Nothing)) = MsgBoxResult.Yes Then
                     doSendMsg(sender, rt1.Text.Trim)
                 End If
@@ -317,7 +321,7 @@ Public Class showMsgList : Inherits miscfuncsDLL.baseSimpleFormClass
         Try
             dgv = CType(Controls("dgv"), DataGridView)
             Dim ts1 As String = "", ts2() As String = {"", ""}, usModule() As String = {sender, "readdone"}
-            If dgv Is Nothing OrElse dgv.Rows.Count = 0 Then Exit Sub
+            If dgv Is Nothing OrElse (dgv.Rows.Count = 0 AndAlso asA.Length = 0) Then Exit Sub
             For f As Integer = 0 To dgv.Rows.Count - 1
                 If Trim(CStr(dgv.Rows(f).Cells(0).Value)) <> "" Then
                     For a = 0 To asA.Length - 1
