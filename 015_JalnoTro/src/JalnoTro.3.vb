@@ -103,8 +103,8 @@ Partial Public Class JalnoTro
             For i = 0 To hhc.Count - 5
                 stmi = hhc.Item(i)
                 thevs = CType(hhc.Item(i), ToolStripMenuItem).DropDownItems(0).Text
-                If IsNumeric(thevs) AndAlso CInt(thevs) >= 1 Then
-                    tspd = CInt(thevs)
+                If IsNumeric(thevs) AndAlso Math.Round(CDbl(thevs)) >= 1 Then
+                    tspd = Math.Round(CDbl(thevs))
                     If practiceSpeed = tspd AndAlso ibak = False Then
                         stmi.Checked = True : ibak = True
                     End If
@@ -133,8 +133,8 @@ Partial Public Class JalnoTro
         With uic
             For i = 0 To hhc.Count - 5
                 thevs = CType(hhc.Item(i), ToolStripMenuItem).DropDownItems(0).Text
-                If IsNumeric(thevs) AndAlso CInt(thevs) >= 1 Then
-                    tspd = CInt(thevs)
+                If IsNumeric(thevs) AndAlso Math.Round(CDbl(thevs)) >= 1 Then
+                    tspd = Math.Round(CDbl(thevs))
                 End If
                 ' A text that is not a number of at least 1 leaves tspd unchanged, so that
                 ' slot repeats the previous item's speed, or 0 for the first item.
