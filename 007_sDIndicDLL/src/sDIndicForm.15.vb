@@ -286,6 +286,7 @@ Partial Public Class sDIndicForm
 
                 With btSetting
                     .productNum = CInt(sa(i))
+                    If .productNum >= 1 Then .productNum += 2
                     i = i + 1
 
                     .timeBased = CInt(sa(i))
@@ -324,7 +325,7 @@ Partial Public Class sDIndicForm
 
                     ' Throws if productNum is outside Product's items; everything below is then
                     ' skipped.
-                    Product.SelectedIndex = .productNum
+                    Product.SelectedIndex = If(.productNum >= 3, .productNum - 2, .productNum)
 
                     If .timeBased = 0 Then
                         dBased.Checked = True
