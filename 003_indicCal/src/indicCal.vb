@@ -15,8 +15,9 @@ Public Module indicCal
         ' HHMMSS as one number for getTimeDistance; 09:05:07 becomes 90507.
         Dim nowStr As String = Format(Now.Hour, "00") & Format(Now.Minute, "00") & Format(Now.Second, "00")
         ' Calls less than 5 apart, as getTimeDistance measures from the last successful send,
-        ' are dropped without logging.
-        If miscFuncs.getTimeDistance(sendTime, CInt(nowStr)) < 5 Then Exit Sub
+        ' are dropped without logging; its -1 past midnight is not.
+        Dim timeDist As Integer = miscFuncs.getTimeDistance(sendTime, CInt(nowStr))
+        If timeDist >= 0 AndAlso timeDist < 5 Then Exit Sub
         ' msgCnt <= 1 must stay first: OrElse stops there before msgStr.Length is read, and
         ' msgStr is Nothing until the first successful send. After that, a message whose first
         ' half matches the last one sent is not sent again.
@@ -29,12 +30,13 @@ Public Module indicCal
                 If cli.tcpSendException("indicCalDLL", str) Then
                     MsgBox("無法連至伺服器, 請檢查您的網路或是伺服器目前無回應。")
                 Else
-                    sendTime = CInt(nowStr) : msgStr = str
+                    sendTime = CInt(nowStr)
                     If Mid(str, 1, compareLen) = Mid(msgStr, 1, compareLen) Then
                         msgCnt += 1
                     Else
                         msgCnt = 1
                     End If
+                    msgStr = str
                 End If
             End Using
         End If
