@@ -5,7 +5,7 @@ Partial Public Module classPaint_drawFuncs
     ''' last such one; -1 when none has it.
     ''' </summary>
     Public Function getObjIdFromUnknowStr(ByVal obja() As sDIndicDLL.dataObj, ByVal iname As String) As Integer
-        If InStr(LCase(iname), "obj") <> 0 Then Return CInt(Mid(iname, 4))
+        If InStr(LCase(iname), "obj") = 1 AndAlso IsNumeric(Mid(iname, 4)) Then Return CInt(Mid(iname, 4))
         For ic As Integer = UBound(obja) To 0 Step -1
             If obja(ic).name = iname AndAlso Not obja(ic).isDeleted Then Return obja(ic).ID
         Next
