@@ -197,7 +197,8 @@ Public Module indicCal
             Next
             ' The outer array is shared with paras.indic, so a new one-slot row is seen by the
             ' caller.
-            If tind >= indic.Length OrElse indic(tind) Is Nothing Then ReDim indic(tind)(0)
+            If tind >= indic.Length Then ReDim Preserve paras.indic(tind) : indic = paras.indic
+            If indic(tind) Is Nothing Then ReDim indic(tind)(0)
             ' A flat range or a missing current bar stores the midpoint default: -50 for %R,
             ' 50 for RSV.
             If maxV = minV OrElse ind > UBound(dt) OrElse dt(ind) Is Nothing Then
@@ -232,7 +233,8 @@ Public Module indicCal
                 If wTrinH > maxV Then maxV = wTrinH
                 If wTrinH < minV Then minV = wTrinH
             Next
-            If tind >= indic.Length OrElse indic(tind) Is Nothing Then ReDim indic(tind)(0)
+            If tind >= indic.Length Then ReDim Preserve paras.indic(tind) : indic = paras.indic
+            If indic(tind) Is Nothing Then ReDim indic(tind)(0)
             wrIndic = indic(tind)
             If maxV = minV Then
                 Dim defaultv As Single = -50
