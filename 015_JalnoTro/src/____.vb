@@ -178,11 +178,15 @@ Public Class 損益記錄
                 labBckColor = Color.White : lcolor = Color.Cyan
             End If
             ' Set axis
-            _g.DrawLine(New Pen(lcolor), 0, 0, 0, ChartHeight)
-            _g.DrawLine(New Pen(lcolor), 0, ChartHeight - 1, ChartWidth - 1, ChartHeight - 1)
+            Using tPen As New Pen(lcolor)
+                _g.DrawLine(tPen, 0, 0, 0, ChartHeight)
+                _g.DrawLine(tPen, 0, ChartHeight - 1, ChartWidth - 1, ChartHeight - 1)
+            End Using
             If UBound(dt) = -1 Then
                 y = ChartHeight / 2
-                _g.DrawLine(New Pen(labBckColor), 0, y, ChartWidth - 1, y)
+                Using tPen As New Pen(labBckColor)
+                    _g.DrawLine(tPen, 0, y, ChartWidth - 1, y)
+                End Using
                 setPanelLabels(New String() {"0"}, New Single() {y}, vLab, vPanel, pbx, 0)
                 Exit Sub
             End If
@@ -252,7 +256,9 @@ Public Class 損益記錄
             tinyvar = System.Math.Abs(_Max - 0) * unity_y + 10
             vLabelheights(UBound(vLabelheights)) = tinyvar
             ' draw x-axis 
-            _g.DrawLine(New Pen(labBckColor), 0, tinyvar, maxX, tinyvar)
+            Using tPen As New Pen(labBckColor)
+                _g.DrawLine(tPen, 0, tinyvar, maxX, tinyvar)
+            End Using
             ' draw label
             setPanelLabels(vLabels, vLabelheights, vLab, vPanel, pbx, 0)
         Catch ex As Exception
@@ -281,8 +287,8 @@ Public Class 損益記錄
                         ' its own gain is taken back off the running total.
                         If showCrossPos Mod 2 = 0 AndAlso y > 0 Then ty -= dt(y)(1)
                         Dim tvpos As Single : tvpos = (_Max - ty) * unity_y + 10
-                        _g.DrawLine(New Pen(Color.Gray), 0, tvpos, CType(pbx.Width, Single), tvpos)
-                        _g.DrawLine(New Pen(Color.Gray), lposX, 0, lposX, CType(pbx.Height, Single))
+                        _g.DrawLine(Pens.Gray, 0, tvpos, CType(pbx.Width, Single), tvpos)
+                        _g.DrawLine(Pens.Gray, lposX, 0, lposX, CType(pbx.Height, Single))
                         cLabel.Text = getNumStr(ty.ToString)
                         vPanel.Controls.Add(cLabel)
                         cLabel.Location = New Point(vPanel.Width - cLabel.Width, tvpos)
@@ -326,6 +332,7 @@ Public Class 損益記錄
                     Dim recPart0 As String = parts(0) : datei = parts(1) : Dim recPart2 As String = parts(2) : Dim recPart3 As String = parts(3) : Dim recPart4 As String = parts(4)
                     hLab(i).Name = "資料日期: " & getDateStrWSlashByNumStr(datei) & vbCrLf &
                                 "單筆損益: " & dt(i)(1) & vbCrLf & "累計損益: " & totsum
+                    RemoveHandler hLab(i).Click, AddressOf hLab_Click
                     AddHandler hLab(i).Click, AddressOf hLab_Click
                 Else
                     Dim parts() As String = Split(dt(i)(0), "|")
@@ -339,6 +346,8 @@ Public Class 損益記錄
                 ' hPanel also spans under vPanel, so labels are shifted by its width and centred
                 ' under the point at 5 + DGap * i.
                 hLab(i).Location = New Point((vPanel.Width + 5 + DGap * i - hLab(i).Width / 2), 1)
+                RemoveHandler hLab(i).MouseEnter, AddressOf hLab_MouseEnter
+                RemoveHandler hLab(i).MouseLeave, AddressOf hLab_MouseLeave
                 AddHandler hLab(i).MouseEnter, AddressOf hLab_MouseEnter
                 AddHandler hLab(i).MouseLeave, AddressOf hLab_MouseLeave
                 If step0 > 1 AndAlso i Mod step0 <> 0 Then hLab(i).Visible = False
