@@ -84,7 +84,7 @@ Partial Public Class JalnoTro
                 Exit Function
             End If
 
-            tprice = CLng(Me.TextBox2.Text)       ' 掛單價格
+            tprice = CSng(Me.TextBox2.Text)       ' 掛單價格
             tempStr = Format(Now.Hour, "00") & Format(Now.Minute, "00") & Format(Now.Second, "00")
             If practiceMode = 1 Then
                 tempStr = getDateStrWSlashByNumStr(TXdataDate) & "@" & tempStr

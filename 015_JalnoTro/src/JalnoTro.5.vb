@@ -34,7 +34,7 @@ Partial Public Class JalnoTro
     ''' </summary>
     Public Sub handletoday(ByRef kc As KChart, Optional ByRef tdayinfo As Single() = Nothing, Optional ByVal dTind As Integer = 0, Optional ByRef tFVA As Object()() = Nothing, Optional ByRef tfvarind As Integer = Nothing)
         Dim i As Integer = 0
-        Dim j As Long
+        Dim j As Single
         Dim taFVAray(-1)() As Object
         Try
 
@@ -55,7 +55,7 @@ Partial Public Class JalnoTro
                 End If
 
                 If Not tdayinfo Is Nothing Then
-                    j = CLng(taFVAray(0)(1))
+                    j = CSng(taFVAray(0)(1))
 
                     ' The first row seeds open, high, low and last from the same price. For prices
                     ' 100, 105, 98, 102 the result is 0=100, 1=105, 2=98, 3=102, 5=2, 6=7.
@@ -66,9 +66,9 @@ Partial Public Class JalnoTro
                         tdayinfo(3) = j
                         tdayinfo(4) = CLng(taFVAray(0)(2))
                     Else
-                        If CLng(taFVAray(i)(1)) > tdayinfo(1) Then tdayinfo(1) = CLng(taFVAray(i)(1))
-                        If CLng(taFVAray(i)(1)) < tdayinfo(2) Then tdayinfo(2) = CLng(taFVAray(i)(1))
-                        tdayinfo(3) = CLng(taFVAray(i)(1))
+                        If CSng(taFVAray(i)(1)) > tdayinfo(1) Then tdayinfo(1) = CSng(taFVAray(i)(1))
+                        If CSng(taFVAray(i)(1)) < tdayinfo(2) Then tdayinfo(2) = CSng(taFVAray(i)(1))
+                        tdayinfo(3) = CSng(taFVAray(i)(1))
                         tdayinfo(4) += CLng(taFVAray(i)(2))
                     End If
                 End If
