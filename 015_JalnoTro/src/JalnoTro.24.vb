@@ -158,10 +158,10 @@ Partial Public Class JalnoTro
                                 appendNewObj(dFVArealInd, dFVArray, New Object() {tstimei, tsprc, tsvol}, 2048)
                             End If
                             For cind = 0 To 4
-                                ' The increment returning 1 works as a try-lock: only the caller
-                                ' that moved the counter from 0 fills this chart, and the
+                                ' CompareExchange from 0 to 1 works as a try-lock: only the
+                                ' caller that moved the counter from 0 fills this chart, and the
                                 ' decrement below releases it.
-                                If kcLayout(cind + 1).showStatus <> kcShowStatus.isHidden AndAlso Not tkchart(cind).isLoading AndAlso tkchart(cind).doFillData AndAlso tkchart(cind).isUseFillData <= 0 AndAlso Interlocked.Increment(tkchart(cind).isUseFillData) = 1 Then
+                                If kcLayout(cind + 1).showStatus <> kcShowStatus.isHidden AndAlso Not tkchart(cind).isLoading AndAlso tkchart(cind).doFillData AndAlso tkchart(cind).isUseFillData <= 0 AndAlso Interlocked.CompareExchange(tkchart(cind).isUseFillData, 1, 0) = 0 Then
 
                                     tsvol = pvtsvol
                                     ' The dTind <> dTselectedInd test keeps the selected chart's
@@ -210,6 +210,13 @@ Partial Public Class JalnoTro
                     Catch ex As Exception
                         sendLogStrToServer("getprice5: " + ex.ToString, False, False)
                     End Try
+                    ' These must be updated only after the buffers above are appended, because
+                    ' the deltas there use the previous prevorivol(k); they change whether or not
+                    ' the file write below succeeds, so the same tick is not appended again.
+                    lasttime(k) = tstimei
+                    lastprice(k) = tsprc
+                    lastvol(k) = tsvoli
+                    prevorivol(k) = pvtsvol
 
                     Try
 
@@ -227,14 +234,6 @@ Partial Public Class JalnoTro
                                 My.Computer.FileSystem.CreateDirectory(tmpstr3)
                             End If
                             writeTM8files(tmpstr4, inputstr, True)
-
-                            ' These must be updated only after the buffers above are appended,
-                            ' because the deltas there use the previous prevorivol(k). Once
-                            ' isfinish is set, they stop changing.
-                            lasttime(k) = tstimei
-                            lastprice(k) = tsprc
-                            lastvol(k) = tsvoli
-                            prevorivol(k) = pvtsvol
                         End If
                     Catch ex As Exception
                         sendLogStrToServer("getprice6: " + ex.ToString, False, False)
