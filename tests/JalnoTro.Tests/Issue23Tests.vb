@@ -30,6 +30,13 @@ Public Class Issue23Tests
     End Sub
 
     <Fact>
+    Public Sub AChartsNotesSortByDayThenTime()
+        Dim notes() As JalnoTro.Note = {"20091203@0900", "20091201@0900", "20091202@0900", "20091201@0830"}.Select(Function(s) New JalnoTro.Note(s, 100, 50, 0, Color.Black, Color.White, "Arial", 10)).ToArray()
+        sortNotes(notes)
+        Assert.Equal({"20091201@0830", "20091201@0900", "20091202@0900", "20091203@0900"}, notes.Select(Function(n) n.tagTime))
+    End Sub
+
+    <Fact>
     Public Sub LayoutOkDrawsTheChartOnceItsDialogHasClosed()
         Using f = newForm({10, 11, 12, 13}, "15", 1500)
             Dim kc = tkchart(0)

@@ -143,6 +143,12 @@ Public Class Issue8Tests
             practiceSpeed = 300
             run(f, "Button3_Click", f, EventArgs.Empty)
             Assert.Equal(300, practiceSpeed)
+            ' A speed typed too large for an Integer is kept out when the menu opens.
+            Dim box = CType(uic.spcm.Items(0), ToolStripMenuItem).DropDownItems(0)
+            Dim was As String = box.Text
+            box.Text = "99999999999"
+            run(f, "SPCM_Opend", uic.spcm, EventArgs.Empty)
+            box.Text = was
         End Using
     End Sub
 
@@ -227,14 +233,17 @@ Public Class Issue8Tests
             decDir = dir & IO.Path.DirectorySeparatorChar : PracticeHis_FN = decDir & "PracticeHis.txt"
             ' A saved 波段 (pm 1) record of 台指期 after the last settlement day, with one buy open.
             IO.File.WriteAllText(PracticeHis_FN, "[1:20261119:0:20261119:上漲]" & vbCrLf & "transaction: " & vbCrLf & "20261119@084506,0,21910,0,1|" & vbCrLf & "gain: 1,-168,1,600")
-            DayInfo(0) = Nothing : MonInfo(0) = Nothing
-            LoadDayInfo2(0, "h" & vbCrLf & String.Join(vbCrLf, {"20261214,9,1,100,105,96,101,10,0", "20261120,9,1,100,105,96,101,10,0",
-                "20261119,9,1,100,105,96,101,10,0", "20261118,9,1,100,105,96,101,10,1", "20261117,9,1,100,105,96,101,10,0"}))
-            futureTXCloseDay = "20261216" : f.isPracticing = False
-            ctl(f, "timeLabel").Text = "10:00:00" : ctl(f, "daycloseLabel").Text = "22000"
-            run(f, "loadUnclosedContracts")
-            Assert.Single(tkchart(0).DayLongShortRecord)
-            Assert.Equal("+1 (均價: 21910.0)", ctl(f, "unclosedtransLabel").Text)
+            For Each settled In {"1", "0"}                    ' with and without a settlement day before it
+                DayInfo(0) = Nothing : MonInfo(0) = Nothing
+                LoadDayInfo2(0, "h" & vbCrLf & String.Join(vbCrLf, {"20261214,9,1,100,105,96,101,10,0", "20261120,9,1,100,105,96,101,10,0",
+                    "20261119,9,1,100,105,96,101,10,0", "20261118,9,1,100,105,96,101,10,1", "20261117,9,1,100,105,96,101,10,0"}))
+                DayClosing("20261118") = settled
+                futureTXCloseDay = "20261216" : f.isPracticing = False
+                ctl(f, "timeLabel").Text = "10:00:00" : ctl(f, "daycloseLabel").Text = "22000"
+                run(f, "loadUnclosedContracts")
+                Assert.Single(tkchart(0).DayLongShortRecord)
+                Assert.Equal("+1 (均價: 21910.0)", ctl(f, "unclosedtransLabel").Text)
+            Next
             IO.Directory.Delete(dir, True)
         End Using
     End Sub

@@ -70,6 +70,8 @@ Public Class Issue9Tests
             press(Keys.G)
             Assert.Equal(0, TranStatus.tGA.contractCnt)
             Assert.Equal(2, status(f).tArray.Length)
+            press(Keys.G)                                    ' flat: nothing to close
+            Assert.Equal(2, status(f).tArray.Length)
         End Using
     End Sub
 

@@ -32,6 +32,12 @@ Public Class SDIndicTests
 
             Assert.Equal(-1, Check(f, "sma(ksrc(日,close,0)) > 3", msgs))
             Assert.Equal("函數 sma 參數為 2 個，但算式有 1 個", msgs)
+
+            Assert.Equal(-1, Check(f, "abc", msgs))
+            Assert.Equal("abc 是未定義的變數", msgs)
+            Assert.Equal(0, Check(f, "x = sma(ksrc(日,close,0),5) -3", msgs))
+            rs = CType(GetType(sDIndicForm).GetField("rslvant", NP).GetValue(f), resolvant_C())
+            Assert.Equal("rslvt1 - 3", rs(2).equation)
         End Using
     End Sub
 End Class

@@ -13,6 +13,9 @@ Public Class UserFuncTests
             f.fillPersonalData()
             Assert.Equal("付費帳號 (基本版)", f.userLevel.Text)
             Assert.Equal("2012／01／31", f.dueDate.Text)
+            ud(10) = "2 5"                                   ' level 2 with its login limit
+            f.fillPersonalData()
+            Assert.Equal("可重複登入帳號 (上限：5 人)", f.userLevel.Text)
         End Using
     End Sub
 End Class
