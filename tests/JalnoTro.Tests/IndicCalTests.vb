@@ -35,7 +35,7 @@ Public Class IndicCalTests
         calRSI(3, 3, p, up, dn)
         Assert.Equal(66.667, p.indic(3)(0), 3)
         Assert.Equal(77.778, p.indic(3)(1), 3)
-        ' A row past the end of indic is added to the caller's array (issue 11: ReDim without Preserve).
+        ' A row past the end of indic is added to the caller's array (ReDim without Preserve).
         p.indic = New Single(-1)() {}
         calRSI(3, 0, p, up, dn)
         Assert.Equal(66.667, p.indic(0)(0), 3)
@@ -65,10 +65,10 @@ Public Class IndicCalTests
             a.ind = i : calACU(a)
             s.ind = i : calSUM(s, 3)
         Next
-        ' issue 11: ACU left row 0 out of row 1; SUM read row -1 at row 0.
+        ' ACU left row 0 out of row 1; SUM read row -1 at row 0.
         Assert.Equal({4.0F, 11, 16, 24}, a.indic.Select(Function(r) r(0)))
         Assert.Equal({4.0F, 11, 16, 20}, s.indic.Select(Function(r) r(0)))
-        ' MEDIUM of 4, 7, 5 is the middle value once sorted (issue 11).
+        ' MEDIUM of 4, 7, 5 is the middle value once sorted.
         calMEDIUM(m, 3)
         Assert.Equal(5.0F, m.indic(2)(0))
     End Sub

@@ -1,9 +1,9 @@
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
-Imports Tests.Issue11Tests
+Imports Tests.ChartTests
 
-' Notes on charts of longer periods (issue 23), on a laid-out main form.
-Public Class Issue23Tests
+' Notes on charts of longer periods, on a laid-out main form.
+Public Class ChartNoteAndLayoutTests
     <Fact>
     Public Sub ANoteOnA15MinuteChartStaysWithThatPeriod()
         Using f = newForm({10, 11, 12, 13}, "15", 1500)

@@ -1,14 +1,14 @@
 Imports System.IO
 Imports System.Reflection
 
-' Live update, the main program's side (issue 17). The SofVer path itself logs out and ends the
-' process, so it is run by hand (see the issue note); LiveUpdate's side is in LiveUpdateTests.
-Public Class Issue17Tests
+' Live update, the main program's side. The SofVer path itself logs out and ends the
+' process, so it is run by hand; LiveUpdate's side is in LiveUpdateTests.
+Public Class UpdateStartupTests
     ' My/MyApplication.vb Startup: tmp\LiveUpdate.exe replaces LiveUpdate.exe only when newer, and
     ' is deleted either way. Needs MONO_IOMAP=all: the paths are joined with "\".
     <Fact>
     Public Sub StartupCopiesOnlyANewerTmpLiveUpdateAndDeletesTheTmpCopy()
-        Dim d As String = Path.Combine(Path.GetTempPath(), "i17" & Guid.NewGuid().ToString("N")), od As String = CurDir()
+        Dim d As String = Path.Combine(Path.GetTempPath(), "upd" & Guid.NewGuid().ToString("N")), od As String = CurDir()
         Dim cur As String = Path.Combine(d, "LiveUpdate.exe"), tmp As String = Path.Combine(d, "tmp", "LiveUpdate.exe")
         Directory.CreateDirectory(Path.Combine(d, "tmp"))
         File.WriteAllText(Path.Combine(d, "FutureLearning.exe"), "")

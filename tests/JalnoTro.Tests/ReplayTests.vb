@@ -3,9 +3,9 @@ Imports System.Threading
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' Replay practice (issue 8): the day or month a pattern picks, the replay clock, the speed cap,
+' Replay practice: the day or month a pattern picks, the replay clock, the speed cap,
 ' the jump, the settlement-day close and today's file, through the main form's own code.
-Public Class Issue8Tests
+Public Class ReplayTests
     Implements IClassFixture(Of ServerStubFixture), IDisposable
     Private ReadOnly layoutShown As Integer() = Enumerable.Range(1, 5).Select(Function(k) kcLayout(k).showStatus).ToArray()
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -188,9 +188,9 @@ Public Class Issue8Tests
 
     ' A trial account on the fixture's server, a data folder and tcpc1 for the form.
     Private Shared Function account(c As TCPCliDLL.TCPCli) As String
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i8" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "play" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(IO.Path.Combine(dir, "TX"))
-        userData(0) = "i8" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        userData(0) = "play" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Assert.Equal("ok", c.tcpDoCreateAccount({userData(0), "4321", "", "", "", "", userData(0) & "@example.org"}))
         decDir = dir & IO.Path.DirectorySeparatorChar : JalnoTro.JalnoTro.tcpc1 = c
         Return dir
@@ -228,7 +228,7 @@ Public Class Issue8Tests
     <Fact>
     Public Sub TodayInSwingModeResumesTheOpenPosition()
         Using f = newForm()
-            Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i8" & Guid.NewGuid().ToString("N"))
+            Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "play" & Guid.NewGuid().ToString("N"))
             IO.Directory.CreateDirectory(dir)
             decDir = dir & IO.Path.DirectorySeparatorChar : PracticeHis_FN = decDir & "PracticeHis.txt"
             ' A saved 波段 (pm 1) record of 台指期 after the last settlement day, with one buy open.

@@ -2,9 +2,9 @@ Imports System.Reflection
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' The K-line charts' jobs (issue 11) on a laid-out main form, driven through the charts' and the
+' The K-line charts' jobs on a laid-out main form, driven through the charts' and the
 ' main form's own handlers.
-Public Class Issue11Tests
+Public Class ChartTests
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
 
     Private Shared Function run(o As Object, name As String, ParamArray args() As Object) As Object

@@ -4,8 +4,8 @@ Imports TCPCliDLL
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' Notices from the keep-alive (issue 21): NotifyAlive's own loop against the server stand-in.
-Public Class Issue21Tests
+' Notices from the keep-alive: NotifyAlive's own loop against the server stand-in.
+Public Class ServerNoticeTests
     Implements IClassFixture(Of ServerStubFixture)
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 

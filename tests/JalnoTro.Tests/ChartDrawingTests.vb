@@ -4,7 +4,7 @@ Imports JalnoTro.KChart_funcs
 
 ' The drawing tools (GroupBox5) on chart 1 of the main form, through its buttons' and picture's
 ' mouse events.
-Public Class Issue13Tests
+Public Class ChartDrawingTests
     Private Shared Function ctl(f As Form, name As String) As Control
         Return CType(f.GetType().GetProperty(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control)
     End Function

@@ -4,9 +4,9 @@ Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 Imports TCPCliDLL
 
-' Account, messages, personal functions, problem and error reports (issue 15), through the
+' Account, messages, personal functions, problem and error reports, through the
 ' program's own code against the server stand-in. Needs MONO_IOMAP=all: paths are joined with "\".
-Public Class Issue15Tests
+Public Class AccountTests
     Implements IClassFixture(Of ServerStubFixture)
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Private ReadOnly fx As ServerStubFixture, dir As String
@@ -115,7 +115,7 @@ Public Class Issue15Tests
         ' The log is sent at most once in 5 s: start from a quiet period.
         GetType(JalnoTro.globalVarsNFuncs).GetField("sendTime", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, 0)
         userData(0) = uid
-        sendLogStrToServer("Err@Issue15: " & note)
-        Assert.Contains(" " & uid & ",Err@Issue15: " & note, File.ReadAllText(Path.Combine(fx.DataDir, "exceptions.log")))
+        sendLogStrToServer("Err@AccountTests: " & note)
+        Assert.Contains(" " & uid & ",Err@AccountTests: " & note, File.ReadAllText(Path.Combine(fx.DataDir, "exceptions.log")))
     End Sub
 End Class

@@ -4,8 +4,8 @@ Imports tranRelatedDLL
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' Settings (issue 16): Para.enc written by 參數設定 and read back at login, and a fee set in the dialog.
-Public Class Issue16Tests
+' Settings: Para.enc written by 參數設定 and read back at login, and a fee set in the dialog.
+Public Class SettingsTests
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
     Private Shared Function ctl(f As Object, name As String) As Control
@@ -14,7 +14,7 @@ Public Class Issue16Tests
 
     <Fact>
     Public Sub AParaFileReadsBackTheValuesItWasWrittenWith()
-        Dim old As String = CurDir(), tmp As String = Path.Combine(Path.GetTempPath(), "i16" & Guid.NewGuid().ToString("N"))
+        Dim old As String = CurDir(), tmp As String = Path.Combine(Path.GetTempPath(), "set" & Guid.NewGuid().ToString("N"))
         Dim oldLog As String = miscDLL.miscFuncs.FLlogDir    ' FLLog keeps the folder of its first call: tmp's, for this test only
         ' The settings the test changes, set from an Object array in this order.
         Dim put = Sub(v As Object())

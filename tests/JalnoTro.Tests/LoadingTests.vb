@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' Loading (issue 22): each 載入資料 of a session gives the 1-minute charts the loaded day.
-Public Class Issue22Tests
+' Loading: each 載入資料 of a session gives the 1-minute charts the loaded day.
+Public Class LoadingTests
     Implements IClassFixture(Of ServerStubFixture)
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
@@ -36,9 +36,9 @@ Public Class Issue22Tests
             ' Shown, as the loaders only read a visible progress panel; the login dialog is closed.
             msgs(Sub() f.Show(), onForm:=Sub(d) d.Close())
             f.GetType().GetMethod("abortNotifyThd", NP).Invoke(f, Nothing) ' its server pings, as a logout stops them
-            Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "i22" & Guid.NewGuid().ToString("N"))
+            Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "load" & Guid.NewGuid().ToString("N"))
             IO.Directory.CreateDirectory(IO.Path.Combine(dir, "TX"))
-            userData(0) = "i22" & Guid.NewGuid().ToString("N").Substring(0, 8)
+            userData(0) = "load" & Guid.NewGuid().ToString("N").Substring(0, 8)
             Assert.Equal("ok", c.tcpDoCreateAccount({userData(0), "4321", "", "", "", "", userData(0) & "@example.org"}))
             decDir = dir & IO.Path.DirectorySeparatorChar : JalnoTro.JalnoTro.tcpc1 = c : isAuthenticated = 1
             ChDir(dir)

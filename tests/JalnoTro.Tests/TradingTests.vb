@@ -3,8 +3,8 @@ Imports tranRelatedDLL
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' Trading during a replay (issue 9), driven through the main form's own handlers.
-Public Class Issue9Tests
+' Trading during a replay, driven through the main form's own handlers.
+Public Class TradingTests
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
     Private Shared Function ctl(f As Form, name As String) As Control

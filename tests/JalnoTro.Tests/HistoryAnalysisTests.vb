@@ -3,11 +3,11 @@ Imports System.Reflection
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' 歷史資料分析 (issue 14): the statistics and the pattern search on made-up 台指期 data, no server.
-Public Class Issue14Tests
+' 歷史資料分析: the statistics and the pattern search on made-up 台指期 data, no server.
+Public Class HistoryAnalysisTests
     Implements IDisposable
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "i14" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "hist" & Guid.NewGuid().ToString("N"))
 
     Private Shared Function fld(o As Object, name As String) As Object
         Return o.GetType().GetField(name, NP).GetValue(o)
@@ -19,7 +19,7 @@ Public Class Issue14Tests
     ' DayInfo rows (date, H-L, C-O, O, H, L, C, V, settlement) read by the program's own loader.
     Public Sub New()
         Directory.CreateDirectory(dir)
-        decDir = dir & "\" : userData(0) = "i14"
+        decDir = dir & "\" : userData(0) = "hist"
         DayInfo(0) = Nothing
         LoadDayInfo2(0, "date,HL,CO,O,H,L,C,V,S" & vbCrLf & "20091230,160,10,7900,8000,7840,7910,1000,0" & vbCrLf &
                      "20090410,70,5,8000,8040,7970,8005,1000,0" & vbCrLf & "20090302,60,-5,8000,8030,7970,7995,1000,0" & vbCrLf &
@@ -61,12 +61,12 @@ Public Class Issue14Tests
             d = d.AddDays(1)
         Loop
         Directory.CreateDirectory(dir & "/TX") : Directory.CreateDirectory(dir & "/PS/W")
-        miscDLL.miscFuncs.zip(Text.Encoding.ASCII.GetBytes(y2009), dir & "/TX/2009_day.enc", 9, "i14", 0)
+        miscDLL.miscFuncs.zip(Text.Encoding.ASCII.GetBytes(y2009), dir & "/TX/2009_day.enc", 9, "hist", 0)
         miscDLL.miscFuncs.zip(Text.Encoding.ASCII.GetBytes("20100104,,129,130,128,129,1000" & vbCrLf & "20100105,,130,131,129,130,1000" & vbCrLf &
-                              "20100106,,131,132,130,131,1000"), dir & "/TX/2010_day.enc", 9, "i14", 0)
+                              "20100106,,131,132,130,131,1000"), dir & "/TX/2010_day.enc", 9, "hist", 0)
         ' The server's W list: FROM~TO:high:low:bars; the 2010 one lies outside the range.
         miscDLL.miscFuncs.zip(Text.Encoding.ASCII.GetBytes("20090302~20090410:115:99:30" & vbCrLf & "20100104~20100106:132:128:3"),
-                              dir & "/PS/W/TX_day.enc", 9, "i14", 0)
+                              dir & "/PS/W/TX_day.enc", 9, "hist", 0)
         swVerType = 1 : dataAnalysisForm = Nothing
         f.GetType().GetField("maxdays", NP).SetValue(f, 2)                                   ' just the two cached years
         run(f, "Button18_Click", f, EventArgs.Empty)

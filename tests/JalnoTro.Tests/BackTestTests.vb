@@ -1,8 +1,8 @@
 Imports JalnoTro.globalVars
-Imports Tests.Issue12Tests
+Imports Tests.SelfDefinedIndicatorTests
 
 ' 策略回測 on one day of one-minute bars: buy at ma5 ucross ma10, sell at ma5 dcross ma10.
-Public Class Issue24Tests
+Public Class BackTestTests
     Implements IClassFixture(Of ServerStubFixture)
 
     ' Runs the back-test over 2009/12/30 as a user sets it up, with the reverse boxes as given.

@@ -5,8 +5,8 @@ Imports TCPCliDLL
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' The start (issue 7): the main form's Load and the login dialog's answers to the server's Aut replies.
-Public Class Issue7Tests
+' The start: the main form's Load and the login dialog's answers to the server's Aut replies.
+Public Class StartTests
     Implements IClassFixture(Of ServerStubFixture)
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
     Private ReadOnly fx As ServerStubFixture
@@ -24,7 +24,7 @@ Public Class Issue7Tests
     ' FLLog keeps the folder of its first call (CurDir\tmp\), so it starts anew in tmp too.
     Private Shared Function run(act As Action) As String
         Dim seen As String = "", old As String = CurDir(), oldRoot As String = fgRootDir, oldLog As String = miscDLL.miscFuncs.FLlogDir
-        Dim tmp As String = Path.Combine(Path.GetTempPath(), "i7" & Guid.NewGuid().ToString("N"))
+        Dim tmp As String = Path.Combine(Path.GetTempPath(), "start" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(tmp) : ChDir(tmp)
         fgRootDir = tmp & "\" : miscDLL.miscFuncs.FLlogDir = ""
         Using t As New Timer With {.Interval = 100}
@@ -57,7 +57,7 @@ Public Class Issue7Tests
     End Sub
 
     Private Shared Function NewAccount(c As TCPCli) As String
-        Dim uid As String = "i7" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim uid As String = "start" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Assert.Equal("ok", c.tcpDoCreateAccount({uid, "4321", "", "", "", "", uid & "@example.org"}))
         Return uid
     End Function

@@ -4,7 +4,7 @@ Imports JalnoTro.globalVars
 
 ' The self-defined indicator editor (007 sDIndicForm) opened from chart 1 of a laid-out main form,
 ' and what its 套用 hands back to the chart.
-Public Class Issue12Tests
+Public Class SelfDefinedIndicatorTests
     Implements IClassFixture(Of ServerStubFixture)
     Friend Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 

@@ -3,11 +3,11 @@ Imports System.Reflection
 Imports JalnoTro.globalVars
 Imports JalnoTro.globalVarsNFuncs
 
-' Results and learning history (issue 10) in a temp data folder, no server.
-Public Class Issue10Tests
+' Results and learning history in a temp data folder, no server.
+Public Class ResultsTests
     Implements IDisposable
     Private Const NP As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "i10" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "res" & Guid.NewGuid().ToString("N"))
 
     Private Shared Function ctl(f As Form, name As String) As Control
         Return CType(f.GetType().GetProperty(name, NP).GetValue(f), Control)
@@ -15,7 +15,7 @@ Public Class Issue10Tests
 
     Public Sub New()
         Directory.CreateDirectory(dir & "/TX")
-        decDir = dir & "\" : userData(0) = "i10" : practiceMode = 0 : pracHis = {}
+        decDir = dir & "\" : userData(0) = "res" : practiceMode = 0 : pracHis = {}
         DayInfo(0) = Nothing
         LoadDayInfo2(0, "date,HL,CO,O,H,L,C,V,S" & vbCrLf & "20091231,60,10,8000,8040,7980,8010,1000,0" & vbCrLf &
                      "20091230,50,-5,8000,8030,7980,7995,1000,0")
@@ -72,7 +72,7 @@ Public Class Issue10Tests
     Public Sub AnOpenRealLongIsValuedAtTheDaysClose()
         ' The day's 60-minute bars as the server sends them (HHMM,O,H,L,C,V); the close is 8100.
         miscDLL.miscFuncs.zip(Text.Encoding.ASCII.GetBytes("0900,8000,8010,7990,8005,100" & vbCrLf & "1300,8050,8110,8040,8100,100"),
-                              dir & "/TX/20091230_60.enc", 9, "i10", 0)
+                              dir & "/TX/20091230_60.enc", 9, "res", 0)
         isMeCreated = False
         Using f As New JalnoTro.JalnoTro()
             mainForm = f
