@@ -13,9 +13,11 @@ dotnet build JalnoTro.sln 2>&1 | tail -n 3 || exit 1
 srv=$(mktemp -d)
 mono bin/server/JalnoServer.exe "$srv" 18080 >/dev/null 2>&1 &
 trap 'kill $! 2>/dev/null; rm -rf "$srv"' EXIT
-pass=0; fail=0
+pass=0; fail=0; n=99
 for c in $(sed -n 's/^Public Class \([A-Za-z0-9_]*Tests\)\b.*/\1/p' tests/JalnoTro.Tests/*.vb); do
-  out=$(timeout 600 xvfb-run -a dotnet test tests/JalnoTro.Tests --no-build --filter "FullyQualifiedName~Tests.$c." 2>&1)
+  # Each class gets a display number of its own: the previous class's Xvfb may still be exiting on the last one.
+  n=$((n + 1))
+  out=$(timeout 600 xvfb-run -a -n $n dotnet test tests/JalnoTro.Tests --no-build --filter "FullyQualifiedName~Tests.$c." 2>&1)
   line=$(grep -E "(Passed|Failed)! +- " <<<"$out")
   echo "$c: ${line:-no result (hung or crashed)}"
   if [ -z "$line" ]; then fail=$((fail + 1)); echo "$out" | tail -n 30; continue; fi
