@@ -98,16 +98,16 @@ Public Class showMatchList
             ' Indexes 1, 3, 5 and 7 hold open, high, low and close; each is red above the previous
             ' close and green below it.
             For i As Integer = 1 To 7 Step 2
-                If CDbl(s(i)) > dayCl Then
+                If CSng(s(i)) > dayCl Then
                     rL(i).ForeColor = Color.Red
-                ElseIf CDbl(s(i)) < dayCl Then
+                ElseIf CSng(s(i)) < dayCl Then
                     rL(i).ForeColor = Color.Green
                 End If
             Next
             ' The change label follows the close's colour.
-            If CDbl(s(7)) > dayCl Then
+            If CSng(s(7)) > dayCl Then
                 rL(13).ForeColor = Color.Red
-            ElseIf CDbl(s(7)) < dayCl Then
+            ElseIf CSng(s(7)) < dayCl Then
                 rL(13).ForeColor = Color.Green
             End If
             sdpr(eRi) = New 顯示盤勢(sdpr_w, sdpr_h, _
