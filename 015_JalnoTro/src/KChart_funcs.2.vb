@@ -580,7 +580,7 @@ Partial Public Module KChart_funcs
             If kcInd > 0 Then applyToKchart(kcLayout(kcInd), kcInd - 1, tkchart(kcInd - 1), 1)
         End If
 
-        If kcInd > 0 AndAlso (mainForm.Timer2.Enabled = False OrElse typeMode <> trendType.today OrElse kcInd = 0) Then tkchart(kcInd - 1).DrawAll(False, Nothing)
+        If kcInd > 0 AndAlso (mainForm.Timer2.Enabled = False OrElse typeMode <> trendType.today) Then tkchart(kcInd - 1).DrawAll(False, Nothing)
     End Sub
 #End Region
 
