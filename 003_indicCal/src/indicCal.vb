@@ -668,8 +668,8 @@ Public Module indicCal
             ' The previous averages are taken as the plain sums ending at ind-1 divided by the
             ' length, then one Wilder step adds today's move: previous up 1.0, today 2.0,
             ' length 14 gives 1.0714.
-            calSingleRSI(ind - 1, paras, prevSum, prevDnSum)
-            Dim lens() As Integer = {paraObj(1), paraObj(2)}
+            calSingleRSI(If(indicSrc Is Nothing, ind, ind + paras.tstarti) - 1, paras, prevSum, prevDnSum)
+            Dim lens() As Integer = {Math.Min(paraObj(1), paraObj(2)), Math.Max(paraObj(1), paraObj(2))}
             For i = 0 To 1
                 prevUp = prevSum(i) / lens(i)
                 upnD = prevUp + (up - prevUp) / lens(i)
@@ -1129,9 +1129,11 @@ Public Module indicCal
     Public Sub calSinglePB(ByRef paras As para_struct, ByVal ind As Integer)
         Dim dt() As Object, off As Integer, ct As String, bbpbINDIC() As Single, v As Single
         Try
-            ' calSingleBB runs first so slots 0 to 2 are current before %B reads them.
-            calSingleBB(paras, ind) : ct = paras.ct : off = ind - paras.tstarti : dt = paras.dt
+            ' The row gets its four slots before calSingleBB, which would make only three; calSingleBB
+            ' then brings slots 0 to 2 up to date before %B reads them.
+            ct = paras.ct : off = ind - paras.tstarti : dt = paras.dt
             If paras.indic(off) Is Nothing Then ReDim paras.indic(off)(3) : paras.indic(off)(1) = -1 : paras.indic(off)(2) = 9999999 : paras.indic(off)(3) = 9999999
+            calSingleBB(paras, ind)
             bbpbINDIC = paras.indic(off) : v = getKValue(dt(ind), 3, ct)
             ' Upper 110, lower 90 and close 105 give 0.75. Equal bands divide by zero and give
             ' NaN or infinity.

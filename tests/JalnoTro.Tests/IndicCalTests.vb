@@ -39,6 +39,14 @@ Public Class IndicCalTests
         p.indic = New Single(-1)() {}
         calRSI(3, 0, p, up, dn)
         Assert.Equal(66.667, p.indic(0)(0), 3)
+        ' The smoothed lines (pObj(0) 1) are the same with the longer length first, and over a
+        ' source indicator whose rows start at bar tstarti.
+        Dim c = Closes(100, 103, 101, 105, 104, 107), src()() As Single = c.Select(Function(b) New Single() {CSng(CType(b, Object())(4))}).ToArray()
+        Dim a = Paras(c, 5, 0, 6, 1, 2, 3, 0, 0, 0, 0, 0, 0, 0, 3, 3), r = Paras(c, 5, 0, 6, 1, 3, 2, 0, 0, 0, 0, 0, 0, 0, 3, 3)
+        Dim s = Paras(c, 7, 2, 6, 1, 2, 3, 0, 0, 0, 0, 0, 0, 0, 3, 3) : s.indicSrc = src : s.indicSrcVI = 0
+        calRSI(5, 5, a, up, dn) : calRSI(5, 5, r, up, dn) : calRSI(7, 5, s, up, dn)
+        Assert.Equal(a.indic(5), r.indic(5))
+        Assert.Equal(a.indic(5), s.indic(5))
     End Sub
 
     <Fact>
@@ -56,6 +64,10 @@ Public Class IndicCalTests
         Dim p = Paras(Closes(98, 102, 98, 102), 3, 0, 4, 4, 2)
         calSingleBB(p, 3)
         Assert.Equal(New Single() {104, 100, 96}, p.indic(3))
+        ' %B on a new row: close 102 sits 0.75 of the way from 96 to 104.
+        p.indic(3) = Nothing
+        calSinglePB(p, 3)
+        Assert.Equal(0.75F, p.indic(3)(3))
     End Sub
 
     <Fact>
