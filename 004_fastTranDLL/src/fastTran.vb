@@ -824,14 +824,14 @@ Public Class fastTran
     End Sub
 
     ''' <summary>
-    ''' vofs is the price change rounded to an Integer, and fillPrice and fillBuySellVol use it as a
-    ''' row count. It must be taken before fillPrice overwrites curPrice. On the first update
+    ''' vofs is the price change in ticks rounded to an Integer, and fillPrice and fillBuySellVol use it
+    ''' as a row count. It must be taken before fillPrice overwrites curPrice. On the first update
     ''' (curPrice 0) nothing moves.
     ''' </summary>
     Public Sub updateAllInfo(ByVal dayclose As Single, ByVal volDiff As Integer, Optional ByVal isT2Enable As Boolean = True)
         Dim vofs As Integer = 0
         If Me.curPrice <> 0 Then
-            vofs = dayclose - Me.curPrice
+            vofs = (dayclose - Me.curPrice) / Me.tminTick
         End If
         'vofs < 0 往下走, > 0 往上
         Me.fillPrice(dayclose, vofs)
@@ -930,7 +930,7 @@ Public Class fastTran
         fillPrice(tcp, 0)
         If priceRowInd <> Math.Floor(priceRowCnt / 2) OrElse Me.dgv.Item(priceColInd, priceRowInd + 2).Value <> tcp Then
             Me.priceRowInd = Math.Floor(priceRowCnt / 2)
-            Me.dgv.Item(priceColInd, priceRowInd + 2).Value = tcp
+            fillPrice(tcp, 0)
             fillBuySellVol(-999, 0)
             fillColsVolInfo()
         End If
