@@ -167,6 +167,8 @@ Public Class 參數設定
                     .ButtonTKC_font.Font = newFont
                     .ButtonMKC_font.Font = newFont
                     .ButtonBKC_font.Font = newFont
+                    .ButtonDKC_font.Font = newFont
+                    .ButtonUKC_font.Font = newFont
                     .Button6.Font = newFont
                     .ButtonprachisFont.Font = newFont
                     .ButtonsdprFont.Font = newFont
@@ -310,15 +312,15 @@ Public Class 參數設定
                    kcLayout(5).kavgLA(0), kcLayout(5).kavgLA(1), kcLayout(5).kavgLA(2), kcLayout(5).kavgLA(3), kcLayout(5).kavgLA(4),
                    kcLayout(5).kavgLA(5), kcLayout(5).kavgLA(6), kcLayout(5).kavgLA(7),
                    kcLayout(1).vavgLA(0), kcLayout(1).vavgLA(1), kcLayout(1).vavgLA(2), kcLayout(1).vavgLA(3), kcLayout(1).vavgLA(4),
-                   kcLayout(1).vavgLA(4), kcLayout(1).vavgLA(4), kcLayout(1).vavgLA(4),
+                   kcLayout(1).vavgLA(5), kcLayout(1).vavgLA(6), kcLayout(1).vavgLA(7),
                    kcLayout(2).vavgLA(0), kcLayout(2).vavgLA(1), kcLayout(2).vavgLA(2), kcLayout(2).vavgLA(3), kcLayout(2).vavgLA(4),
-                   kcLayout(2).vavgLA(4), kcLayout(2).vavgLA(4), kcLayout(2).vavgLA(4),
+                   kcLayout(2).vavgLA(5), kcLayout(2).vavgLA(6), kcLayout(2).vavgLA(7),
                    kcLayout(3).vavgLA(0), kcLayout(3).vavgLA(1), kcLayout(3).vavgLA(2), kcLayout(3).vavgLA(3), kcLayout(3).vavgLA(4),
-                   kcLayout(3).vavgLA(4), kcLayout(3).vavgLA(4), kcLayout(3).vavgLA(4),
+                   kcLayout(3).vavgLA(5), kcLayout(3).vavgLA(6), kcLayout(3).vavgLA(7),
                    kcLayout(4).vavgLA(0), kcLayout(4).vavgLA(1), kcLayout(4).vavgLA(2), kcLayout(4).vavgLA(3), kcLayout(4).vavgLA(4),
-                   kcLayout(4).vavgLA(4), kcLayout(4).vavgLA(4), kcLayout(4).vavgLA(4),
+                   kcLayout(4).vavgLA(5), kcLayout(4).vavgLA(6), kcLayout(4).vavgLA(7),
                    kcLayout(5).vavgLA(0), kcLayout(5).vavgLA(1), kcLayout(5).vavgLA(2), kcLayout(5).vavgLA(3), kcLayout(5).vavgLA(4),
-                   kcLayout(5).vavgLA(4), kcLayout(5).vavgLA(4), kcLayout(5).vavgLA(4),
+                   kcLayout(5).vavgLA(5), kcLayout(5).vavgLA(6), kcLayout(5).vavgLA(7),
             autoPG, autoPGV(0), autoPGV(1),
                    manuPGV(0), manuPGV(1), manuPGV(2), manuPGV(3), manuPGV(4), manuPGV(5), manuPGV(6),
                    manuPGV(7), manuPGV(8), manuPGV(9), manuPGV(10), manuPGV(11), manuPGV(12), manuPGV(13),

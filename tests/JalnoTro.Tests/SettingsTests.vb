@@ -21,9 +21,10 @@ Public Class SettingsTests
                       transFee(0) = v(0) : transFee(4) = v(1) : buyKey = v(2) : numStopLoss = v(3) : capitalUB = v(4)
                       isTextButton = v(5) : miscDLL.miscFuncs.taxRate = v(6) : speedIncrement = v(7)
                       panelInfoBackColor = v(8) : srFont = v(9) : kcLayout(2).showStatus = v(10) : kcLayout(3).kColorUp = v(11)
+                      kcLayout(4).vavgLA(6) = v(12)
                   End Sub
         Dim was As Object() = {transFee(0), transFee(4), buyKey, numStopLoss, capitalUB, isTextButton, miscDLL.miscFuncs.taxRate,
-                               speedIncrement, panelInfoBackColor, srFont, kcLayout(2).showStatus, kcLayout(3).kColorUp}
+                               speedIncrement, panelInfoBackColor, srFont, kcLayout(2).showStatus, kcLayout(3).kColorUp, kcLayout(4).vavgLA(6)}
         Directory.CreateDirectory(tmp) : ChDir(tmp) : miscDLL.miscFuncs.FLlogDir = ""
         Try
             isMeCreated = False
@@ -32,7 +33,7 @@ Public Class SettingsTests
                 f.doLayout(1)
                 userData(0) = "u16" : SYS_CurrDir = CurDir() : f.setUserFiles()
                 f.TXdataDate = "20091231"                    ' a day was loaded (setattribute2 reads it into DTP1 first)
-                put({55, 33, Asc("Q"), 7, 30, Not isTextButton, 3.0, 4, Color.FromArgb(255, 10, 20, 30), New Font(srFont.FontFamily, 13), 1, Color.Orange})
+                put({55, 33, Asc("Q"), 7, 30, Not isTextButton, 3.0, 4, Color.FromArgb(255, 10, 20, 30), New Font(srFont.FontFamily, 13), 1, Color.Orange, 77})
                 JalnoTro.參數設定.saveParaToConfigFile2()
                 Assert.True(File.Exists(Path.Combine(tmp, "data", "u16", "Para.enc")))
                 put(was)
@@ -45,6 +46,7 @@ Public Class SettingsTests
                 Assert.Equal(13.0F, srFont.Size)
                 Assert.Equal(1, kcLayout(2).showStatus)
                 Assert.Equal(Color.Orange.ToArgb, kcLayout(3).kColorUp.ToArgb)
+                Assert.Equal(77, kcLayout(4).vavgLA(6))
             End Using
         Finally
             ChDir(old) : miscDLL.miscFuncs.FLlogDir = oldLog
@@ -68,8 +70,12 @@ Public Class SettingsTests
             TranStatus.ini_GA_Struct()
             f.loadIntoParasetting()                      ' Button19, without showing the dialog
             parasetting.pSet.TextBox3.Text = "100"       ' 手續費：大台
+            ' 主題字型, OK in the font dialog: its font goes to every chart.
+            msgs(Sub() parasetting.GetType().GetMethod("Button1_Click", NP).Invoke(parasetting, {parasetting.pSet.ButtonDefThemeFont, EventArgs.Empty}), onForm:=Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick())
             parasetting.GetType().GetMethod("Apply_Button_Click", NP).Invoke(parasetting, {Nothing, EventArgs.Empty})
+            Dim theme As Font = parasetting.pSet.ButtonDefThemeFont.Font
             parasetting.pSet.Dispose()
+            Assert.All(Enumerable.Range(1, 5), Sub(i) Assert.Equal(theme, kcLayout(i).tfont))
             ' A market buy of 2 fills at 18000: 100 a contract and the tax Round(18000 / 250) = 72.
             Assert.Equal(18000.0F, f.doTranClick(True, 0, Nothing, Nothing, -1, 2))
             Assert.Equal(200, TranStatus.tGA.totFee)
