@@ -239,11 +239,11 @@ Partial Public Module KChart_funcs
                     Continue For
                 End If
             ElseIf stext Then
-                ' Note text may span several lines, so lines are joined until the record splits
-                ' into at least seven fields.
-                tstr += ttagstr
+                ' Note text may span several lines, so lines are joined, line breaks kept, until the
+                ' record splits into ten fields: the text's closing comma ends it.
+                tstr += ttagstr + vbCrLf
                 tary = Split(tstr, ",")
-                If UBound(tary) < 6 Then
+                If UBound(tary) < 9 Then
                     Continue For
                 End If
                 '+時間, 寬(Width), 高(Height), 在pbx中的y座標(ypos), 前景色, 背景色, 字體名稱, 字體大小, 文字內容
