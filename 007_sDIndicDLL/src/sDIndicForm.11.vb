@@ -322,7 +322,7 @@ TheCase:
 
     ''' <summary>
     ''' Validates up to two source selections and derives the component level. Returns -1 after a
-    ''' message, otherwise 0, including after a logged exception.
+    ''' message or a logged exception, otherwise 0.
     ''' </summary>
     Private Function checkSyntax(ByRef lvl As Integer, _
                                  ByRef inher1 As Integer, _
@@ -431,6 +431,7 @@ TheCase:
 
         Catch ex As Exception
             sendLogStrToServer(ex.ToString & "=>" & objstr, False, False)
+            Return -1
         End Try
         Return 0
     End Function
