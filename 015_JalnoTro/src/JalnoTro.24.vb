@@ -503,7 +503,7 @@ eep1:
                     If aproc IsNot Nothing Then
                         killProcessNWaitDone(aproc)
                     End If
-                    ie = Nothing
+                    ie = Nothing : aproc = Nothing
                 End Try
             Loop
             If aproc IsNot Nothing Then

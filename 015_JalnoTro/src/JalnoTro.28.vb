@@ -146,16 +146,17 @@ Partial Public Class JalnoTro
 
                             End If
                         Next tKey
-                        ' Filled keys are removed only after the loop.
+                    Catch ex As Exception
+                        ' Logged and skipped so the sell pass of the same set still runs.
+                        sendLogStrToServer("updateFastForm: " + ex.ToString(), False, False)
+                    Finally
+                        ' Filled keys are removed only after the loop, also when it failed part way.
                         If (delKeyCnt > 0) Then  'del buy hash
                             For dhn = 0 To delKeyCnt - 1
                                 hash.Remove(delKeyArray(dhn))
                             Next
                             delKeyCnt = 0
                         End If
-                    Catch ex As Exception
-                        ' Logged and skipped so the sell pass of the same set still runs.
-                        sendLogStrToServer("updateFastForm: " + ex.ToString(), False, False)
                     End Try
                     Try
                         shash = fastTran.sellHash(my_n)
@@ -225,14 +226,15 @@ Partial Public Class JalnoTro
                                 End If
                             End If
                         Next tKey
+                    Catch ex As Exception
+                        sendLogStrToServer("updateFastForm: " + ex.ToString(), False, False)
+                    Finally
                         If (delKeyCnt > 0) Then
                             For dhn = 0 To delKeyCnt - 1
                                 shash.Remove(delKeyArray(dhn))
                             Next
                             delKeyCnt = 0
                         End If
-                    Catch ex As Exception
-                        sendLogStrToServer("updateFastForm: " + ex.ToString(), False, False)
                     End Try
 
                 Next my_n

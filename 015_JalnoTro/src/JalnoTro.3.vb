@@ -40,7 +40,7 @@ Partial Public Class JalnoTro
     ''' <summary>
     ''' Four panels and four splitters, indices 0 to 3.
     ''' </summary>
-    Dim vpkpanel(3) As Panel, vpsplitter(3) As SplitContainer
+    Dim vpkpanel(3) As Panel, vpsplitter(2) As SplitContainer
 
     Dim bw As New System.ComponentModel.BackgroundWorker
 
@@ -405,7 +405,7 @@ Partial Public Class JalnoTro
         vppanel.Controls.Add(vpsplitter(0))
 
         For i = 0 To vpsplitter.Length - 1
-            vpsplitter(i).SuspendLayout()
+            vpsplitter(i).ResumeLayout()
         Next
 
         setIniValueToControls()  'Ｍｏｖｅｄ　ｆｒｏｍ　modParameters.　..(ｅｎｄ)

@@ -302,9 +302,8 @@ Partial Public Class JalnoTro
                     If layoutMode = 0 Then
                         tkchart(i).resize()
                     Else
-                        ' tRow / 2 is floating division, and the Integer index rounds half to
-                        ' even. Visible charts 0 to 4 therefore read hinfo rows 0, 0, 1, 2, 2.
-                        tkchart(i).resize(hinfo(tRow / 2))
+                        ' Two charts to a row: visible charts 0 to 4 read hinfo rows 0, 0, 1, 1, 2.
+                        tkchart(i).resize(hinfo(tRow \ 2))
                     End If
                     tRow += 1
                 End If

@@ -744,9 +744,6 @@ check1:
             Dim streamReader = New IO.BinaryReader(stream)
             B = streamReader.ReadBytes(&H100000)
             Dim TT As Encoding = Nothing
-            ' The response is closed right after the bytes are read; its ContentType is still read
-            ' below.
-            response.Close()
             Dim isUtf8 As Boolean = False
             If enc1 Is Nothing Then
                 TT = getEncType(B)
@@ -764,6 +761,8 @@ check1:
             Else
                 enc = enc1
             End If
+            ' Closed once its ContentType has been read: a closed response throws on it.
+            response.Close()
             TT = Encoding.GetEncoding(enc)
             html = TT.GetString(B)
 
