@@ -38,7 +38,7 @@ Partial Public Class JalnoTro
     Dim tFVArealInd As Integer = -1
     Dim dFVA2realInd As Integer = -1
     ''' <summary>
-    ''' Four panels and four splitters, indices 0 to 3.
+    ''' Four panels, indices 0 to 3, and three splitters, indices 0 to 2.
     ''' </summary>
     Dim vpkpanel(3) As Panel, vpsplitter(2) As SplitContainer
 
