@@ -1283,8 +1283,8 @@ Public Module indicCal
                     af = v1 : ChOT = True : v2 = 0
                 End If
             End If
+            If ChOT Then ep = afl
             If sar(tind) Is Nothing Then
-                If ChOT Then ep = afl
                 sar(tind) = {ep, af, v1, v2}
             Else
                 sar(tind)(0) = ep : sar(tind)(1) = af : sar(tind)(2) = v1 : sar(tind)(3) = v2

@@ -249,8 +249,10 @@ Partial Public Class JalnoTro
       Dim ct As Integer = Now.Hour * 100 + Now.Minute
       Dim isamestate As Boolean = (lasttime(i) = timev AndAlso lastprice(i) = pricev AndAlso lastvol(i) = volv)
       ' A tick is dropped if its time runs backwards or jumps more than one hour. "/" is floating
-      ' division here, so last 90000 and new 100001 give 10.0001 - 9 = 1.0001, which is skipped.
+      ' division here, so last 90000 and new 100001 give 10.0001 - 9 = 1.0001, which is skipped;
+      ' a jump clears the last time, so the next tick is taken.
       Dim needjump As Boolean = lasttime(i) > timev OrElse (lasttime(i) <> 0 AndAlso (timev / 10000 - lasttime(i) / 10000) > 1)
+      If needjump AndAlso lasttime(i) < timev Then lasttime(i) = 0
       '判斷要不要跳過的if
       Dim skip As Boolean = timev = 0 OrElse isamestate OrElse needjump
 

@@ -125,8 +125,9 @@ Partial Public Class JalnoTro
                 eachLiveIssame = (lasttime(k) = tstimei AndAlso lastprice(k) = tsprc AndAlso lastvol(k) = tsvoli)
                 ' Uses floating division, so a jump of more than 10000 in HHMMSS counts as
                 ' backward. Example: 091000 then 103000 gives 10.3 - 9.1 = 1.2 > 1, so it is
-                ' rejected.
+                ' rejected, and the last time is cleared so that the next tick starts afresh.
                 eachLiveIsbackward = lasttime(k) > tstimei OrElse (lasttime(k) <> 0 AndAlso (tstimei / 10000 - lasttime(k) / 10000) > 1)
+                If eachLiveIsbackward AndAlso lasttime(k) < tstimei Then lasttime(k) = 0
                 If ((tstimei <> 0) AndAlso Not eachLiveIssame AndAlso Not eachLiveIsbackward) Then
 
                     Try

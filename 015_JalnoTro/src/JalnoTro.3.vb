@@ -147,8 +147,8 @@ Partial Public Class JalnoTro
                 Dim tstrx As String = .TSTB_SK.Text.Trim
                 ' Takes the character after the full-width colon in the key text and stores
                 ' its character code as a string, e.g. "…：A" gives "65". With no colon InStr
-                ' returns 0 and the first character is used; an empty box makes Asc throw.
-                psSMKey = CStr(Val(Asc(Mid(tstrx, InStr(tstrx, "：") + 1))))
+                ' returns 0 and the first character is used; with no character the key stays.
+                If Mid(tstrx, InStr(tstrx, "：") + 1) <> "" Then psSMKey = CStr(Val(Asc(Mid(tstrx, InStr(tstrx, "：") + 1))))
             End If
         End With
     End Sub
@@ -177,7 +177,7 @@ Partial Public Class JalnoTro
                     Case "以日跳動" : practiceSpeed = 86400
                     Case "步進模式" : psStepMode = True
                         Dim tstrx As String = uic.TSTB_SK.Text.Trim
-                        psSMKey = Val(Asc(Mid(tstrx, InStr(tstrx, "：") + 1)))
+                        If Mid(tstrx, InStr(tstrx, "：") + 1) <> "" Then psSMKey = Val(Asc(Mid(tstrx, InStr(tstrx, "：") + 1)))
 
                 End Select
             End If

@@ -525,7 +525,7 @@ Partial Public Class KChart
     ''' clamped at Minimum, which need not be a multiple of KGap.
     ''' </summary>
     Public Sub modifyhScrollValue()
-        If hScroll.InvokeRequired Then hScroll.Invoke(New MethodInvoker(AddressOf modifyhScrollValue)) : Exit Sub ' doZoomChart's thread: under Mono a scroll bar moved off the UI thread hangs
+        If hScroll.InvokeRequired Then hScroll.Invoke(New MethodInvoker(AddressOf modifyhScrollValue)) : Exit Sub ' under Mono a scroll bar moved off the UI thread hangs
         Dim bal As Single = hScroll.Value Mod KGap
         If bal = 0 Then Exit Sub
 
@@ -542,9 +542,11 @@ Partial Public Class KChart
         End If
     End Sub
     ''' <summary>
-    ''' Runs on a worker thread; zoomchart waits until isLoading and isDrawing are both clear.
+    ''' Started on a worker thread, it runs on the UI thread; zoomchart waits until isLoading and
+    ''' isDrawing are both clear.
     ''' </summary>
     Private Sub doZoomChart()
+        If hScroll.InvokeRequired Then hScroll.Invoke(New MethodInvoker(AddressOf doZoomChart)) : Exit Sub ' the chart's controls change on the UI thread, which pumps messages in zoomchart's wait
         Try
             setKGapRelated(Me, KGap)
             modifyhScrollValue()

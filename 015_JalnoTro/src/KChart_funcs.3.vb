@@ -230,7 +230,7 @@ Partial Public Module KChart_funcs
         kc.notes = New Note() {}
         For i = 0 To UBound(x)
             ttagstr = Trim(x(i))
-            If InStr(ttagstr, "notes") <> 0 Then
+            If Not stext AndAlso InStr(ttagstr, "notes_") = 1 Then
                 tary = Split(ttagstr, "_")
                 tdtind = CInt(tary(1))
                 smbolt = Mid(tary(2), 1, tary(2).Length - 1)

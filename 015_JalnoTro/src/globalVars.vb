@@ -1198,7 +1198,7 @@ check1:
             Else
                 kc.scrollToMax = False
             End If
-            Dim hs As HScrollBar = kc.hScroll : hs.Invoke(New MethodInvoker(Sub() hs.Value = tWS)) ' on the UI thread (doZoomChart runs on its own; under Mono a scroll bar moved from there hangs)
+            Dim hs As HScrollBar = kc.hScroll : hs.Invoke(New MethodInvoker(Sub() hs.Value = tWS)) ' on the UI thread (under Mono a scroll bar moved from another thread hangs)
             kc.modifyhScrollValue()
         End If
         Return False

@@ -176,8 +176,10 @@ Partial Public Class JalnoTro
                 Dim getupdate As Boolean = lasttime(i) = nowtime AndAlso lastprice(i) = np AndAlso lastvol(i) = tv
                 ' Any hour value gap above 1 counts as a feed error, along with time going
                 ' backwards. The division here is floating-point, so 093000 to 104500 gives 10.45
-                ' - 9.3 = 1.15 and the tick is rejected.
+                ' - 9.3 = 1.15 and the tick is rejected. A jump clears the last time, so the next
+                ' tick is taken rather than every later one being rejected.
                 Dim urecerr As Boolean = lasttime(i) > nowtime OrElse (lasttime(i) <> 0 AndAlso nowtime / 10000 - lasttime(i) / 10000 > 1)
+                If urecerr AndAlso lasttime(i) < nowtime Then lasttime(i) = 0
                 If nowtime <> 0 AndAlso getupdate = False AndAlso urecerr = False Then
                     Try
                         ' tv is a cumulative volume. The stored volume is the increase since the

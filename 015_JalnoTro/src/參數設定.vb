@@ -893,7 +893,7 @@ Public Class 參數設定
             If kcLayout(i + 1).ct <> ss Then bKChange = 1
         Next
 
-        ' This check comes before any state is changed, so a rejected value leaves the running
+        ' These checks come before any state is changed, so a rejected value leaves the running
         ' settings as they were.
         Dim usablerat = pSet.unUsedRatio.Text
         Dim s0 = "線圖留白百分比必須是 5~50 間數字"
@@ -906,6 +906,17 @@ Public Class 參數設定
             showMsgBox(s0, MsgBoxStyle.OkOnly, Nothing)
             Return -1
         End If
+        If Not IsNumeric(pSet.TextBox13.Text) OrElse CDbl(pSet.TextBox13.Text) <= 0 Then
+            showMsgBox("交易稅率必須是大於 0 的數字。", MsgBoxStyle.OkOnly, Nothing)
+            Return -1
+        End If
+        For Each tb As TextBox In {pSet.TextBox2, pSet.TextBox3, pSet.TextBox9, pSet.TextBox10, pSet.TextBox11, pSet.TextBox4, pSet.TextBoxStopLoss,
+                                   pSet.TextBoxStopGain, pSet.TextBox_increament, pSet.TextBox_CapitalUB, pSet.TextBox_ContractUB, pSet.TextBox12}
+            If Not IsNumeric(tb.Text) Then
+                showMsgBox("數值欄位必須是數字。", MsgBoxStyle.OkOnly, Nothing)
+                Return -1
+            End If
+        Next
 
         If pSet.ComboBoxDT.SelectedIndex <> mainForm.ComboBox3.SelectedIndex OrElse
                 practiceMode <> pSet.ComboBoxPM.SelectedIndex Then bKChange = 1
@@ -1062,10 +1073,6 @@ Public Class 參數設定
                 manipulatedK = 0
             End If
 
-            If Not IsNumeric(.TextBox13.Text) OrElse CDbl(.TextBox13.Text) <= 0 Then
-                showMsgBox("交易稅率必須是大於 0 的數字。", MsgBoxStyle.OkOnly, Nothing)
-                Return -1
-            End If
             miscFuncs.taxRate = CDbl(.TextBox13.Text)
             miscFuncs.setTaxPerTran()
 

@@ -208,12 +208,12 @@ Public Class ChartTests
             noteMenu(0).PerformClick()
             Dim nt = kc.KVPanel.Controls.OfType(Of JalnoTro.Note)().Single()
             Assert.Equal("0845", nt.tagTime)
-            nt.rt1.Text = "開盤" & vbCrLf & "跳空"
+            nt.rt1.Text = "開盤" & vbCrLf & "跳空 notes"                                             ' a text line is no record's header
             click(nt.lb(0))
             Assert.Equal({"0845"}, kc.notes.Select(Function(n) n.tagTime))
             Assert.Contains(vbCrLf & "0845,150,100,", JalnoTro.KChart_funcs.getNoteStr(kc))          ' as saved with the result
             kc.clrNsetNotes()                                                                           ' rebuilt from that text
-            Assert.Equal("開盤" & vbCrLf & "跳空", kc.notes.Single().rt1.Text)
+            Assert.Equal("開盤" & vbCrLf & "跳空 notes", kc.notes.Single().rt1.Text)
             Assert.DoesNotContain("跳空", kc.notestr)
             Assert.Contains("已經有註解了", msgs(Sub() noteMenu(0).PerformClick()))
             ' 移除註解

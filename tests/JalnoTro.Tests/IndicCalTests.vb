@@ -84,4 +84,15 @@ Public Class IndicCalTests
         calMEDIUM(m, 3)
         Assert.Equal(5.0F, m.indic(2)(0))
     End Sub
+
+    <Fact>
+    Public Sub SARFlipsToTheExtremeAndRestartsTheStep()
+        ' Closes 100..105 seed row 5 long at 105; bar 6 (110/90) raises the step to 0.04, the stop
+        ' 105.2 is above the low, so it flips short at 110 and the step starts again at 0.02.
+        Dim p = Paras(Closes(100, 101, 102, 103, 104, 105).Concat({Bar(110, 90, 100)}).ToArray(), 6, 0, 7, 0.02F, 0.2F)
+        For i = 0 To 6 : calSingleSAR(i, p) : Next
+        Assert.Equal(New Single() {0.02, 110, 110, 1}, p.indic(6))
+        calSingleSAR(6, p)                                   ' the same bar again, as each tick of it does
+        Assert.Equal(New Single() {0.02, 110, 110, 1}, p.indic(6))
+    End Sub
 End Class

@@ -153,6 +153,20 @@ Public Class ReplayTests
     End Sub
 
     <Fact>
+    Public Sub StepModeWithNoKeyInItsBoxKeepsTheKey()
+        Using f = newForm()
+            Dim was As Integer = psSMKey, text As String = uic.TSTB_SK.Text
+            uic.TSTB_SK.Text = "步進鍵："
+            uic.TSMI_SM.Checked = True
+            run(f, "TSMI_Clicked", uic.TSMI_SM, EventArgs.Empty)
+            run(f, "SPCM_Closed", uic.spcm, Nothing)          ' the menu closes
+            Assert.True(psStepMode)
+            Assert.Equal(was, psSMKey)
+            uic.TSTB_SK.Text = text : uic.TSMI_SM.Checked = False : psStepMode = False
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub JumpGoesToTheFirstTickAtTheTime()
         Dim wld As Boolean = kbarWithLastDay
         Using f = newForm()
@@ -182,6 +196,23 @@ Public Class ReplayTests
             Assert.Equal(84500, d(0)(0))
             Assert.True(CInt(member(f, "dFVArealInd")) > 1000)
             Assert.Equal(od, CurDir())
+        End Using
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub TodaysFeedGoesOnAfterAnHourWithNoTick()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "feed" & Guid.NewGuid().ToString("N"))
+        Using f = newForm()
+            decDir = dir & IO.Path.DirectorySeparatorChar
+            f.TXdataDate = "20260105"
+            ' The futures page (layout 1): 台指期's row holds the time, price and cumulative volume.
+            Dim page = Function(t As String, p As Integer, v As Integer) "前日結算</tr><tr><td>台指期</td><td>" & t & "</td><td></td><td></td><td>" & p & "</td><td></td><td></td><td></td><td>" & v & "</td></tr>"
+            For Each tick In {page("09:00:00", 18000, 100), page("10:30:00", 18010, 900), page("10:30:05", 18020, 905)}
+                run(f, "getprice_20230619", tick, 0, 1)
+            Next
+            ' The tick an hour and a half on is dropped as a jump, and the next one is recorded.
+            Assert.Equal({"90000,18000,100", "103005,18020,905"}, IO.File.ReadAllLines(IO.Path.Combine(dir, "TX", getNowDayStr() & ".tmp")))
         End Using
         IO.Directory.Delete(dir, True)
     End Sub

@@ -70,6 +70,15 @@ Public Class SettingsTests
             TranStatus.ini_GA_Struct()
             f.loadIntoParasetting()                      ' Button19, without showing the dialog
             parasetting.pSet.TextBox3.Text = "100"       ' 手續費：大台
+            ' A zero tax rate, or letters in a number box, is refused before anything is applied.
+            Dim apply = Function() msgs(Sub() parasetting.GetType().GetMethod("Apply_Button_Click", NP).Invoke(parasetting, {Nothing, EventArgs.Empty}))
+            Dim tax As String = parasetting.pSet.TextBox13.Text, speed As String = parasetting.pSet.TextBox2.Text
+            parasetting.pSet.TextBox13.Text = "0"
+            Assert.Equal("交易稅率必須是大於 0 的數字。", apply())
+            parasetting.pSet.TextBox13.Text = tax : parasetting.pSet.TextBox2.Text = "x"
+            Assert.Equal("數值欄位必須是數字。", apply())
+            parasetting.pSet.TextBox2.Text = speed
+            Assert.Equal(was, transFee(0))
             ' 主題字型, OK in the font dialog: its font goes to every chart.
             msgs(Sub() parasetting.GetType().GetMethod("Button1_Click", NP).Invoke(parasetting, {parasetting.pSet.ButtonDefThemeFont, EventArgs.Empty}), onForm:=Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick())
             parasetting.GetType().GetMethod("Apply_Button_Click", NP).Invoke(parasetting, {Nothing, EventArgs.Empty})
