@@ -148,7 +148,8 @@ Partial Public Class JalnoTro
                 ' Takes the character after the full-width colon in the key text and stores
                 ' its character code as a string, e.g. "…：A" gives "65". With no colon InStr
                 ' returns 0 and the first character is used; with no character the key stays.
-                If Mid(tstrx, InStr(tstrx, "：") + 1) <> "" Then psSMKey = CStr(Val(Asc(Mid(tstrx, InStr(tstrx, "：") + 1))))
+                Dim tkey As String = Mid(tstrx, InStr(tstrx, "：") + 1)
+                If tkey <> "" Then psSMKey = CStr(Val(Asc(tkey)))
             End If
         End With
     End Sub
@@ -177,7 +178,8 @@ Partial Public Class JalnoTro
                     Case "以日跳動" : practiceSpeed = 86400
                     Case "步進模式" : psStepMode = True
                         Dim tstrx As String = uic.TSTB_SK.Text.Trim
-                        If Mid(tstrx, InStr(tstrx, "：") + 1) <> "" Then psSMKey = Val(Asc(Mid(tstrx, InStr(tstrx, "：") + 1)))
+                        Dim tkey As String = Mid(tstrx, InStr(tstrx, "：") + 1)
+                        If tkey <> "" Then psSMKey = Val(Asc(tkey))
 
                 End Select
             End If
